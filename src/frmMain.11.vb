@@ -209,7 +209,7 @@ Partial Public Class frmMain
     Private Sub mnupHCalibration_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnupHCalibration.Click
         ' TestMode exits before the serial port is touched, so calibration polling never starts in
         ' that mode.
-        If TestMode Then
+        If Pump.TestMode Then
             MessageBox.Show("Calibration can not checked in TestMode.", "TestMode Condition", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             Exit Sub
         End If
@@ -255,7 +255,7 @@ Partial Public Class frmMain
     ''' by the menu handler.
     ''' </summary>
     Private Sub CalibrationTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrationTimer.Tick
-        If TestMode Then
+        If Pump.TestMode Then
             txbpHReading.Text = "7.00"
             CalibrationTimer.Start()
         End If
@@ -495,13 +495,13 @@ Partial Public Class frmMain
             ' Reciprocating needs two modules with equal SyrigeSize values. Or evaluates both
             ' sides, so SyrigeSize(2) is read even with one module, and any exception reaches the
             ' Catch, which also disables the button.
-            If TotalModules = 1 Or Not SyrigeSize(1) = SyrigeSize(2) Then
+            If Pump.TotalModules = 1 Or Not Pump.SyrigeSize(1) = Pump.SyrigeSize(2) Then
                 btnUSReciprocating.Enabled = False
             Else
                 btnUSReciprocating.Enabled = True
             End If
             'Set the labels for the min and max rates based on the module type
-            Dim MinRate As Double = MinimumRate(1)
+            Dim MinRate As Double = Pump.MinimumRate(1)
             ' More decimals are used as the rate shrinks, so small rates still show significant
             ' digits: 0.0025 shows as 0.0025, 0.00025 as 0.00025 and 0.000025 as 0.000025.
             If MinRate >= 0.001 Then
@@ -512,7 +512,7 @@ Partial Public Class frmMain
                 lblCustomMin.Text = "Minumum continueous delivery rate (ml/min) : " & Format(MinRate, "0.000000") & " ml/min"
             End If
             ' Both limits are taken from module 1 only.
-            lblCustomMax.Text = "Maximum continueous delivery rate (ml/min) : " & Format(MaximumRate(1), "0.000")
+            lblCustomMax.Text = "Maximum continueous delivery rate (ml/min) : " & Format(Pump.MaximumRate(1), "0.000")
         Catch ex As Exception
             btnUSReciprocating.Enabled = False
         End Try
@@ -579,12 +579,12 @@ Partial Public Class frmMain
                 dgvReciprocating.Rows(e.RowIndex).Cells(4).ReadOnly = False
                 If dgvReciprocating.Rows(e.RowIndex).Cells(0).Value.ToString = "Withdraw" Then
                     dgvReciprocating.Rows(e.RowIndex).Cells(1).Value = "1"
-                    dgvReciprocating.Rows(e.RowIndex).Cells(3).Value = DefaultSpeed(1).ToString
+                    dgvReciprocating.Rows(e.RowIndex).Cells(3).Value = Pump.DefaultSpeed(1).ToString
                     dgvReciprocating.Rows(e.RowIndex).Cells(4).Value = ""
                     dgvReciprocating.Rows(e.RowIndex).Cells(5).Value = "- - -"
                 ElseIf dgvReciprocating.Rows(e.RowIndex).Cells(0).Value.ToString = "Dispense" Then
                     dgvReciprocating.Rows(e.RowIndex).Cells(1).Value = "1 or 2"
-                    dgvReciprocating.Rows(e.RowIndex).Cells(3).Value = DefaultSpeed(1).ToString
+                    dgvReciprocating.Rows(e.RowIndex).Cells(3).Value = Pump.DefaultSpeed(1).ToString
                     dgvReciprocating.Rows(e.RowIndex).Cells(4).Value = "All"
                     dgvReciprocating.Rows(e.RowIndex).Cells(4).ReadOnly = True
                     dgvReciprocating.Rows(e.RowIndex).Cells(5).Value = "- - -"

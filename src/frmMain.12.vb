@@ -323,7 +323,7 @@ TerminatePass:
                     If cnt1 = 5 Then
                         ' Each row holds the elapsed whole seconds since logging began (CInt
                         ' rounds) and the temperature with one decimal, for example "126,25.3".
-                        FileIO.WriteTextFile(TempLog.TempFileName, CInt(Now.Subtract(TempLog.StartTime).TotalSeconds) & "," & Format(MyTC.Cont.MyMeter.Data.Temperature, "0.0") & vbCrLf, False, True)
+                        ObdeVanDLL.FileIO.WriteTextFile(TempLog.TempFileName, CInt(Now.Subtract(TempLog.StartTime).TotalSeconds) & "," & Format(MyTC.Cont.MyMeter.Data.Temperature, "0.0") & vbCrLf, False, True)
                         cnt1 = 0
                     Else
                         cnt1 = cnt1 + 1
@@ -363,11 +363,11 @@ TerminatePass:
     ''' </summary>
     Private Sub mnuLogTemp_Click(sender As Object, e As EventArgs) Handles mnuPBLogTemp.Click, mnuUSLogTemp.Click, mnuMCLogTemp.Click, mnuPALogTemp.Click, mnuCALogTemp.Click, mnuMRLogTemp.Click, mnuTALogTemp.Click, mnuAnalogLogTemp.Click
         ' get file name to log to
-        TempLog.TempFileName = FileIO.GetFileName(False, ".csv", "Temperature Controller Logging File Name")
+        TempLog.TempFileName = ObdeVanDLL.FileIO.GetFileName(False, ".csv", "Temperature Controller Logging File Name")
         ' An empty file name, as from a cancelled dialog, leaves the logging state as it was.
         If TempLog.TempFileName <> "" Then
             ' write file header
-            FileIO.WriteTextFile(TempLog.TempFileName, "Time (sec),Temperature (C)" & vbCrLf, False, True)
+            ObdeVanDLL.FileIO.WriteTextFile(TempLog.TempFileName, "Time (sec),Temperature (C)" & vbCrLf, False, True)
             ' This start time is the zero point of the time column in every row that follows.
             TempLog.StartTime = Now()
             TempLog.IsLogging = True

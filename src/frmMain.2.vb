@@ -37,7 +37,7 @@ Partial Public Class frmMain
     Public TAPumpDrawLocation As New Point(576, 104)
     Private WithEvents PATimer As New Timer
     Private WithEvents PASecondsTimer As New Timer
-    Public PBCommPort As New SerialPort
+    Public WithEvents PBCommPort As New SerialPort
     Public pHstatPortOpen As Boolean
     Private WithEvents PBTimer As New Timer
     Private TempLog As New MyTempLog
@@ -157,7 +157,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuAbout_Click(sender As Object, e As EventArgs) Handles _
-              mnuMRAbout.Click, mnuTAAboutRALNOLIO.Click, mnuPBAboutRalnolio.Click, mnuPAAbout.Click, mnuCAAbout.Click, _
+              mnuMRAbout.Click, mnuTAAboutJKEM.Click, mnuPBAboutJkem.Click, mnuPAAbout.Click, mnuCAAbout.Click, _
               mnuPMAbout.Click, mnuUSAbout.Click
         ' A form shown with ShowDialog is hidden, not disposed, when it closes, so it is disposed
         ' explicitly after it returns.

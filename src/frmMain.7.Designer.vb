@@ -5,7 +5,7 @@ Partial Class frmMain
     Friend WithEvents mnuTA_Start As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTA_Abort As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTAabout As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuTAAboutRALNOLIO As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTAAboutJKEM As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuPBRemote As System.Windows.Forms.ToolStripMenuItem

@@ -252,7 +252,6 @@ Partial Public Class frmMain
 
 
 #Region "Program Builder"
-    Private WithEvents PBCommPort As SerialPort
 
     ''' <summary>
     ''' Fills the command list and the pump radio buttons from the hardware found, then loads the
