@@ -84,7 +84,7 @@ Partial Public Class frmMain
                             ' Withdraw always uses syringe 1: it sets the port from the letter in
                             ' column 2, the rate from column 3, then withdraws the volume in
                             ' column 4.
-                            Call Pump.Port(ReturnPortFromPortLetter(Port), (1), True)
+                            Call Pump.Port(1, ReturnPortFromPortLetter(Port), True)
                             Call Pump.Speed(1, CDbl(dgvReciprocating.Rows(s).Cells(3).Value.ToString))
                             Call Pump.Withdraw(1, CDbl(dgvReciprocating.Rows(s).Cells(4).Value.ToString), True)
                         ElseIf dgvReciprocating.Rows(s).Cells(0).Value.ToString = "Dispense" Then
@@ -93,11 +93,11 @@ Partial Public Class frmMain
                             ' any volume, otherwise syringe 2. This matters after a Reciprocate
                             ' step, which can leave the liquid in either syringe.
                             If (Pump.CurrentVolume(1)) > 0 Then
-                                Call Pump.Port(ReturnPortFromPortLetter(Port), 1, True)
+                                Call Pump.Port(1, ReturnPortFromPortLetter(Port), True)
                                 Call Pump.Speed(1, CDbl(dgvReciprocating.Rows(s).Cells(3).Value.ToString))
                                 Call Pump.Home(1, False, False)
                             Else
-                                Call Pump.Port(ReturnPortFromPortLetter(Port), 2, True)
+                                Call Pump.Port(2, ReturnPortFromPortLetter(Port), True)
                                 Call Pump.Speed(2, CDbl(dgvReciprocating.Rows(s).Cells(3).Value.ToString))
                                 Call Pump.Home(2, False, False)
                             End If
@@ -119,8 +119,8 @@ Partial Public Class frmMain
                             ' the liquid back and forth between them until the time in column 5
                             ' runs out.
                             Port = dgvReciprocating.Rows(s).Cells(2).Value.ToString
-                            Call Pump.Port(ReturnPortFromPortLetter(Port), 1, True)
-                            Call Pump.Port(ReturnPortFromPortLetter(Port), 2, True)
+                            Call Pump.Port(1, ReturnPortFromPortLetter(Port), True)
+                            Call Pump.Port(2, ReturnPortFromPortLetter(Port), True)
                             Call Pump.Speed(1, CDbl(dgvReciprocating.Rows(s).Cells(3).Value.ToString))
                             Call Pump.Speed(2, CDbl(dgvReciprocating.Rows(s).Cells(3).Value.ToString))
                             ' The volume shuttled each half cycle is whatever syringe 1 holds when

@@ -742,7 +742,7 @@ Partial Public Class frmMain
                     'The motor controller must be part of the overall 
                     'system for this command selection to appear in the
                     'program builder.
-                    If MyTC.IsPresent = False Then mnuTAFindTC_Click(Me, New System.EventArgs)
+                    If MyTC.IsPresent = False Then mnuTAFindTC_Click(mnuPBFindTC, New System.EventArgs)
 
                     'Setpoints must be within the range of the temperature sensor.
                     'The limits depend on the make and model of the sensor.
@@ -769,7 +769,7 @@ Partial Public Class frmMain
                 Case "Pause Below Temperature"
                     'Check if the temperature controller is present.  
                     'If not, search for it.
-                    If MyTC.IsPresent = False Then mnuTAFindTC_Click(Me, New System.EventArgs)
+                    If MyTC.IsPresent = False Then mnuTAFindTC_Click(mnuPBFindTC, New System.EventArgs)
 
                     'Input is the temperature that the system must reach before the program will proceed.
 
@@ -794,7 +794,7 @@ Partial Public Class frmMain
                 Case "Pause Above Temperature"
                     'Check if the temperature controller is present.  
                     'If not, search for it.
-                    If MyTC.IsPresent = False Then mnuTAFindTC_Click(Me, New System.EventArgs)
+                    If MyTC.IsPresent = False Then mnuTAFindTC_Click(mnuPBFindTC, New System.EventArgs)
 
                     'Input is the temperature that the system must reach before the program will proceed.
 

@@ -570,13 +570,13 @@ Partial Public Class frmMain
 
                         ' FindEndIf comes back ByRef, and True means an IF_INPUT condition failed.
                         ' The scan below then jumps to the first later line whose cleaned text
-                        ' contains EndIf, and execution resumes after it.
+                        ' contains Else or EndIf, and execution resumes after it.
                         InturpretCommand(command, FindEndIf)
                         If FindEndIf = True Then
-                            'Look in the source file for a corresponding endif
+                            'Look in the source file for a corresponding else or endif
                             For i = lineCount + 1 To rtbPBOutput.Lines.Length() - 2
                                 command = RemoveJunk(rtbPBOutput.Lines(i))
-                                If command.Contains("EndIf") Then
+                                If command.Contains("Else") Or command.Contains("EndIf") Then
                                     lineCount = i
                                     Exit For
                                 End If
@@ -754,13 +754,18 @@ Partial Public Class frmMain
                 lblPBDelay.Visible = False
                 txbPBDelay.Visible = False
             ElseIf command.ToUpper.Contains("120V_OUTLET") Then
-                ' On sends ActiveLow and Off sends ActiveHigh, on output 1 of address 1, whatever
-                ' the parsed pump number. Any other par1 returns False without touching the
+                ' On or High sends ActiveLow and Off or Low sends ActiveHigh, on output 5 (the
+                ' outlet, as in Manual Control) of address 1, whatever the parsed pump number.
+                ' Pulse powers it for 50 ms. Any other par1 returns False without touching the
                 ' output.
-                If par1 = "On" Then
-                    Pump.SetUserOutput(1, 1, SyringePumpDef.OutputStates.ActiveLow)
-                ElseIf par1 = "Off" Then
-                    Pump.SetUserOutput(1, 1, SyringePumpDef.OutputStates.ActiveHigh)
+                If par1 = "On" Or par1 = "High" Then
+                    Pump.SetUserOutput(1, 5, SyringePumpDef.OutputStates.ActiveLow)
+                ElseIf par1 = "Off" Or par1 = "Low" Then
+                    Pump.SetUserOutput(1, 5, SyringePumpDef.OutputStates.ActiveHigh)
+                ElseIf par1 = "Pulse" Then
+                    Pump.SetUserOutput(1, 5, SyringePumpDef.OutputStates.ActiveLow)
+                    DelayMS(50)
+                    Pump.SetUserOutput(1, 5, SyringePumpDef.OutputStates.ActiveHigh)
                 Else
                     InturpretCommand = False
                 End If
