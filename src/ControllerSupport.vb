@@ -588,6 +588,12 @@ Public Module ControllerSupport
         Public WithEvents MeterPhoto As New PictureBox
         Public WithEvents RedStar As New PictureBox
         Public WithEvents txbTemperature As New TextBox
+        ''' <summary>
+        ''' The temperature's context menu while the meter is powered and not in setpoint edit; its
+        ''' item posts the CreateRamp task, which opens the ramp editor on this meter.
+        ''' </summary>
+        Private RampMenu As New ContextMenuStrip
+        Private WithEvents mnuCreateRamp As New ToolStripMenuItem("Create Ramp")
         Public txbName As New TextBox
         Public txbRampLetter As New TextBox
         Public txbRampInfoPanel As New TextBox
@@ -730,6 +736,7 @@ Public Module ControllerSupport
             txbRampInfoPanel.Size = New Size(160, 32)
             txbRampInfoPanel.Font = New Font("Microsoft Sans Serif", 8.25F, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
 
+            RampMenu.Items.Add(mnuCreateRamp)
             frmMain.Controls.Add(MeterPhoto)
             frmMain.Controls.Add(RedStar)
             frmMain.Controls.Add(txbTemperature)
@@ -868,7 +875,16 @@ Public Module ControllerSupport
             Else
                 CommErrorCount = 0
                 IsPowered = True
+                If Not EditingSetpoint Then txbTemperature.ContextMenuStrip = RampMenu
             End If
+        End Sub
+
+        Private Sub mnuCreateRamp_Click(sender As Object, e As EventArgs) Handles mnuCreateRamp.Click
+            MeterInfoClass.ThisMeter = Me
+            MeterInfoClass.PendingTask = MeterInfoClass.MeterTasks.CreateRamp
+            MeterInfoClass.TaskRequestAbortTime = Now.AddSeconds(10)
+            MeterInfoClass.RequestIsActive = True
+            MeterInfoClass.TaskIsReady = True
         End Sub
 
         ''' <summary>

@@ -567,6 +567,10 @@ TerminatePass:
                         .EndEditSetpoint()
                     ElseIf MeterInfoClass.PendingTask = MeterInfoClass.MeterTasks.LoadSetPoint Then
                         .SetSetpoint(MeterInfoClass.NewSetpointValue)
+                    ElseIf MeterInfoClass.PendingTask = MeterInfoClass.MeterTasks.CreateRamp Then
+                        Using ramp As New frmRamp(MeterInfoClass.ThisMeter)
+                            ramp.ShowDialog()
+                        End Using
                     End If
                 End With
             End If

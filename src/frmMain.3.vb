@@ -127,6 +127,8 @@ Partial Public Class frmMain
 
         lblTA_Running.Text = "Running..."
         lblTA_Running.Visible = True
+        ' The log's time column counts from here.
+        TimedLogData.StartTime = Now
         ' Clears any abort request left from an earlier run before a new run starts.
         TAData.AbortRequest = False
 
@@ -288,6 +290,8 @@ Partial Public Class frmMain
     ''' with the columns time in seconds, volume dispensed and temperature. Turning it off only
     ''' marks logging inactive.
     ''' </summary>
+    Private TimedLogSecond As Integer = -1
+
     Private Sub mnuTimedLogging_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTimedLogging.Click
 
         Dim TempStr As String
@@ -308,6 +312,20 @@ Partial Public Class frmMain
             TimedLogData.IsActive = False
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' While a timed addition runs with logging on, each change of the delivered volume shown
+    ''' writes a row of seconds since the start, that volume and the temperature (empty without a
+    ''' controller), at most one row each second.
+    ''' </summary>
+    Private Sub txbTA_Delivered_ml_TextChanged(sender As Object, e As EventArgs) Handles txbTA_Delivered_ml.TextChanged
+        Dim seconds As Integer = CInt(Math.Floor(Now.Subtract(TimedLogData.StartTime).TotalSeconds))
+        If TimedLogData.IsActive AndAlso lblTA_Running.Visible AndAlso IsDouble(txbTA_Delivered_ml.Text) AndAlso seconds <> TimedLogSecond Then
+            TimedLogSecond = seconds
+            WriteTextFile(TimedLogData.FileName, seconds & "," & txbTA_Delivered_ml.Text & "," &
+                          If(MyTC.IsPresent, Format(MyTC.Cont.MyMeter.Data.Temperature, "0.0"), "") & vbCrLf, False, True)
+        End If
     End Sub
 
     ''' <summary>
