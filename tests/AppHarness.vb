@@ -1,5 +1,19 @@
 Imports System.Reflection
 Imports System.Threading
+Imports Xunit.Abstractions
+Imports Xunit.Sdk
+
+' The program is one process-wide set of forms and devices: tests run one at a time, the
+' driver's own tests first, while the program does not yet hold the pump line.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("ObdeVan.Tests.DriverTestsFirst", "ObdeVan.Tests")>
+
+Public Class DriverTestsFirst
+    Implements ITestCollectionOrderer
+    Public Function OrderTestCollections(collections As IEnumerable(Of ITestCollection)) As IEnumerable(Of ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return collections.OrderBy(Function(c) If(c.DisplayName.Contains("Driver"), 0, 1)).ThenBy(Function(c) c.DisplayName)
+    End Function
+End Class
 
 ''' <summary>
 ''' Runs the program once for the whole test run, as it runs itself: frmMain as its default
@@ -9,6 +23,10 @@ Imports System.Threading
 ''' </summary>
 Public Module App
     Private main As ObdeVan.frmMain
+    ''' <summary>The startup dialog's pump table (address, size, ports per row) and serial number
+    ''' label, as they stood when Initialize Pump was enabled.</summary>
+    Public StartupTable As List(Of String())
+    Public StartupSerial As String
     Private startLock As New Object
 
     ''' <summary>The running main window; the first call starts the program.</summary>
@@ -37,6 +55,10 @@ Public Module App
                       init = OpenForms.OfType(Of ObdeVan.frmInitialize).FirstOrDefault
                       Return init IsNot Nothing AndAlso UI(Function() init.btnInit.Enabled)
                   End Function, 60, "the startup dialog to find the pumps")
+        UI(Sub()
+               StartupTable = init.dgvPumps.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) If(c.Value, "").ToString).ToArray).ToList
+               StartupSerial = init.lblSerialnumber.Text
+           End Sub)
         Post(Sub() init.btnInit.PerformClick())
         WaitUntil(Function() UI(Function() main.Visible AndAlso Not OpenForms.OfType(Of ObdeVan.frmInitialize).Any), 60, "the main window")
     End Sub

@@ -1,0 +1,197 @@
+Imports System.Threading
+
+''' <summary>
+''' The pump driver against the pump line stand-in (stubs/devices.sh start: modules 1 and 2 with
+''' 10 ml syringes and 8 ports on /dev/ttyUSB0). Moves use small volumes and fast rates, and each
+''' test leaves both plungers at home and the configuration as it found it.
+''' </summary>
+<Collection("Pump line")>
+Public Class PumpDriverTests
+
+    ''' <summary>A driver on the open pump line with modules 1 and 2 discovered.</summary>
+    Private Shared Function OpenLine() As SyringePumpDef
+        Dim pump As New SyringePumpDef(Nothing)
+        Assert.True(pump.OpenCommunications, "no pump line answered")
+        Assert.True(pump.DiscoverModule(1))
+        Assert.True(pump.DiscoverModule(2))
+        Return pump
+    End Function
+
+    ''' <summary>Both plungers home at full speed, default speeds back.</summary>
+    Private Shared Sub HomeBoth(pump As SyringePumpDef)
+        For a As Integer = 1 To 2
+            pump.Terminate(a)
+            pump.Speed(a, pump.MaximumRate(a))
+            pump.Home(a)
+        Next
+        pump.WaitForReady(0)
+        pump.Speed(0, 0)
+    End Sub
+
+    Private Shared Function Seconds(watch As Stopwatch) As Double
+        Return watch.Elapsed.TotalSeconds
+    End Function
+
+    <Fact>
+    Public Sub DiscoveryFindsTheTwoModulesAndTheirConfiguration()
+        Dim pump As New SyringePumpDef(Nothing)
+        Try
+            Assert.True(pump.OpenCommunications)
+            Assert.Equal("/dev/ttyUSB0", pump.CommPortReference.PortName)
+            Dim watch As Stopwatch = Stopwatch.StartNew
+            Dim found As Integer() = Enumerable.Range(1, 16).Where(Function(a) pump.DiscoverModule(a)).ToArray
+            Assert.True(Seconds(watch) < 3, $"scanning 16 addresses took {Seconds(watch)} s")
+            Assert.Equal({1, 2}, found)
+            Assert.Equal(2, pump.TotalModules)
+            Assert.True(pump.IsModulePresent(2))
+            Assert.False(pump.IsModulePresent(3))
+            Assert.True(pump.IsPresent)
+            Assert.Equal(10.0, pump.SyrigeSize(1))
+            Assert.Equal(10.0, pump.SyringeSize(2))
+            Assert.Equal(8, pump.PortCount(2))
+            Assert.Equal(100.0, pump.ReadUserVariable(1, SyringePumpDef.UserVariable.StallPower))
+            Assert.True(pump.IspHModuleInstalled(1))
+            Assert.False(pump.IspHModuleInstalled(2))
+            Assert.True(pump.MinimumRate(1) <= pump.MaximumRate(1) / 3)
+            Assert.InRange(pump.DefaultSpeed(1), pump.MinimumRate(1), pump.MaximumRate(1))
+            Assert.True(pump.Initialize(0, 0))
+            Assert.Equal(0.0, pump.CurrentVolume(1))
+        Finally
+            pump.CloseCommPort()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MovesTakeTheTimeTheirVolumeAndRateImplyAndEndAtTheRightVolume()
+        Dim pump As SyringePumpDef = OpenLine()
+        Try
+            HomeBoth(pump)
+            ' Module 2 fills at its top rate (a 2 s stroke) while module 1 works.
+            Dim fillWatch As Stopwatch = Stopwatch.StartNew
+            pump.Speed(2, pump.MaximumRate(2))
+            pump.Fill(2)
+            Assert.True(Seconds(fillWatch) < 0.5, "Fill without wait should return at once")
+
+            pump.Port(1, 3, True)
+            Assert.Equal(3, pump.CurrentPort(1))
+            pump.Speed(1, 60) ' 1 ml/s
+            Assert.Equal(60.0, pump.CurrentSpeed(1))
+            Dim watch As Stopwatch = Stopwatch.StartNew
+            pump.Withdraw(1, 1.0, True)
+            Assert.InRange(Seconds(watch), 0.95, 1.5)
+            Assert.Equal(1.0, pump.CurrentVolume(1), 9)
+
+            watch.Restart()
+            pump.Dispense(1, 0.5)
+            Assert.False(pump.IsReady(1))
+            Thread.Sleep(250)
+            Assert.InRange(pump.CurrentVolume(1), 0.6, 0.85) ' live during the move
+            pump.WaitForReady(1)
+            Assert.InRange(Seconds(watch), 0.45, 1.0)
+            Assert.Equal(0.5, pump.CurrentVolume(1), 9)
+
+            pump.WaitForReady(2)
+            Assert.InRange(Seconds(fillWatch), 1.9, 2.8)
+            Assert.Equal(pump.SyringeSize(2), pump.CurrentVolume(2))
+
+            watch.Restart()
+            pump.Home(2, True)
+            Assert.InRange(Seconds(watch), 1.9, 2.8)
+            Assert.Equal(0.0, pump.CurrentVolume(2))
+            pump.Home(1, True)
+            Assert.Equal(0.0, pump.CurrentVolume(1))
+        Finally
+            HomeBoth(pump)
+            pump.CloseCommPort()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TerminateAndPauseStopAMoveWhereItIs()
+        Dim pump As SyringePumpDef = OpenLine()
+        Try
+            HomeBoth(pump)
+            pump.Speed(1, 60)
+            pump.Withdraw(1, 2.0)
+            Thread.Sleep(600)
+            pump.Terminate(1)
+            Assert.True(pump.IsReady(1))
+            Dim stoppedAt As Double = pump.CurrentVolume(1)
+            Assert.InRange(stoppedAt, 0.45, 1.0)
+            Thread.Sleep(300)
+            Assert.Equal(stoppedAt, pump.CurrentVolume(1))
+
+            ' A paused dispense stays busy and still, and finishes its volume after the resume.
+            pump.Dispense(1, 0.4)
+            Thread.Sleep(150)
+            pump.PauseRun = True
+            Dim pausing As New Thread(Sub() pump.ServicePause(1))
+            pausing.Start()
+            Thread.Sleep(200)
+            Dim pausedAt As Double = pump.CurrentVolume(1)
+            Thread.Sleep(300)
+            Assert.Equal(pausedAt, pump.CurrentVolume(1))
+            Assert.False(pump.IsReady(1))
+            Assert.True(pausing.IsAlive, "ServicePause returned while PauseRun was set")
+            pump.PauseRun = False
+            Assert.True(pausing.Join(2000))
+            pump.WaitForReady(1)
+            Assert.Equal(stoppedAt - 0.4, pump.CurrentVolume(1), 9)
+        Finally
+            pump.PauseRun = False
+            HomeBoth(pump)
+            pump.CloseCommPort()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationIsKeptByTheModuleAndReadBackAfterReopening()
+        Dim pump As SyringePumpDef = OpenLine()
+        Dim ports As Integer = pump.PortCount(2), paw As Integer = pump.PAW(2), speed As Double = pump.DefaultSpeed(2)
+        Try
+            pump.SetPortCount(2, 6)
+            pump.PAW(2) = 400
+            pump.DefaultSpeed(2) = 12.25
+            pump.CloseCommPort()
+            Assert.False(pump.IsPresent)
+
+            pump = OpenLine()
+            Assert.Equal(6, pump.PortCount(2))
+            Assert.Equal(400, pump.PAW(2))
+            Assert.Equal(12.25, pump.DefaultSpeed(2))
+            Assert.Equal(8, pump.PortCount(1))
+
+            ' Speed 0 runs at the default speed, and a withdraw is followed by the PAW delay.
+            pump.Speed(2, 0)
+            Assert.Equal(12.25, pump.CurrentSpeed(2))
+            pump.Speed(2, 30)
+            Dim watch As Stopwatch = Stopwatch.StartNew
+            pump.Withdraw(2, 0.25, True) ' 0.5 s, then 0.4 s
+            Assert.InRange(Seconds(watch), 0.85, 1.5)
+        Finally
+            If Not pump.IsPresent Then pump = OpenLine()
+            HomeBoth(pump)
+            pump.SetPortCount(2, ports)
+            pump.PAW(2) = paw
+            pump.DefaultSpeed(2) = speed
+            pump.CloseCommPort()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpenCommunicationsFailsWhenNoPumpLineAnswers()
+        Const link As String = "/dev/ttyUSB0", hidden As String = "/dev/hidden-pump-line"
+        Dim pump As New SyringePumpDef(Nothing)
+        File.Move(link, hidden)
+        Try
+            Dim watch As Stopwatch = Stopwatch.StartNew
+            Assert.False(pump.OpenCommunications)
+            Assert.True(Seconds(watch) < 2, $"the failed search took {Seconds(watch)} s")
+            Assert.False(pump.IsPresent)
+            Assert.Null(pump.CommPortReference)
+        Finally
+            File.Move(hidden, link)
+        End Try
+    End Sub
+
+End Class
