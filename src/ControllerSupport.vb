@@ -718,8 +718,8 @@ Public Module ControllerSupport
             ImagesFolder = System.Windows.Forms.Application.StartupPath
             ' Both images are loaded from the folder that holds the executable.
             Try
-                MeterPhoto.Image = Image.FromFile(ImagesFolder & "\meter.jpg")
-                RedStar.Image = Image.FromFile(ImagesFolder & "\redstar.jpg")
+                MeterPhoto.Image = Image.FromFile(IO.Path.Combine(ImagesFolder, "meter.jpg"))
+                RedStar.Image = Image.FromFile(IO.Path.Combine(ImagesFolder, "redstar.jpg"))
             Catch ex As Exception
                 MessageBox.Show("Meter image file can not be found.Application will exit.", "File Location Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 System.Windows.Forms.Application.Exit()

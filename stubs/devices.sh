@@ -12,29 +12,129 @@ bin=$here/bin
 
 build() {
     mkdir -p "$bin" "$run"
-    # (pump section) ptyshim.so
-    # (controller section) libftd2xx.so
+    # (pump section) ptyshim.so: lets Mono's SerialPort open the stand-ins' pseudo-terminals
+    gcc -shared -fPIC -O2 -o "$bin/ptyshim.so" "$here/ptyshim.c" -ldl
+    # (controller section) libftd2xx.so: the stand-in D2XX library the FTDI class calls
+    gcc -shared -fPIC -O2 -Wall -o "$bin/libftd2xx.so" "$here/ftd2xx.c"
     dotnet build "$here/DeviceSim/DeviceSim.vbproj" -o "$bin/DeviceSim" -nologo -v q >/dev/null
 }
 
 start_pumps() {
-    : # pump line on /dev/ttyUSB0
+    # pump line on /dev/ttyUSB0: modules 1 and 2, configuration in $run/pumps.state (fresh for
+    # each start, kept while the stand-in runs and across its restarts)
+    rm -f "$run/pumps.state" "$run/pumps.state.tmp"
+    setsid socat PTY,link=/dev/ttyUSB0,raw,echo=0 \
+        EXEC:"mono $bin/DeviceSim/DeviceSim.exe pumps --addresses 1+2 --state $run/pumps.state" \
+        </dev/null >"$run/pumps.log" 2>&1 &
+    echo $! >"$run/pumps.pid"
+    local i
+    for i in $(seq 50); do [ -c /dev/ttyUSB0 ] && break; sleep 0.1; done
+    if [ ! -c /dev/ttyUSB0 ]; then echo "socat made no /dev/ttyUSB0 (see $run/pumps.log)" >&2; return 1; fi
+    # A slave fd held open for the stand-in's life: when the program closes the port, socat
+    # would otherwise read EIO on the master and end.
+    sleep infinity 3<>/dev/ttyUSB0 </dev/null >/dev/null 2>&1 &
+    echo $! >"$run/pumps-holder.pid"
+    # Ready once module 1 answers (the tty is opened in a child, never by this shell). The
+    # reply is read only after a pause: bash's read -t, left waiting on a tty, can miss it.
+    if ! ( exec 3<>/dev/ttyUSB0
+           for i in $(seq 40); do
+               printf '1 PING\r' >&3
+               sleep 0.2
+               if read -r -t 0.05 -d $'\r' reply <&3 && [ "$reply" = "1 OK PING" ]; then exit 0; fi
+           done
+           exit 1 ); then
+        echo "pump stand-in did not answer on /dev/ttyUSB0 (see $run/pumps.log)" >&2
+        return 1
+    fi
 }
 
 start_ph() {
-    : # pH module on /dev/ttyUSB1
+    # pH module on /dev/ttyUSB1: reads pH ${OBDEVAN_PH:-7.00}, or the number written to
+    # $run/ph.value while that file exists (see DEVICESIM_PH_FILE in env_lines)
+    rm -f "$run/ph.value"
+    if [ -L /dev/ttyUSB1 ]; then rm -f /dev/ttyUSB1; fi
+    setsid socat PTY,link=/dev/ttyUSB1,raw,echo=0 \
+        EXEC:"mono $bin/DeviceSim/DeviceSim.exe ph --ph ${OBDEVAN_PH:-7.00} --file $run/ph.value" \
+        </dev/null >"$run/ph.log" 2>&1 &
+    echo $! >"$run/ph.pid"
+    local i
+    for i in $(seq 50); do [ -c /dev/ttyUSB1 ] && break; sleep 0.1; done
+    if [ ! -c /dev/ttyUSB1 ]; then echo "socat made no /dev/ttyUSB1 (see $run/ph.log)" >&2; return 1; fi
+    # A slave fd held open for the stand-in's life, as for the pump line.
+    sleep infinity 3<>/dev/ttyUSB1 </dev/null >/dev/null 2>&1 &
+    echo $! >"$run/ph-holder.pid"
+    # Ready once it identifies itself (the tty is opened in a child, never by this shell).
+    # cat, not bash's read: read -d on a tty turns ICRNL on while it waits, so a CR that
+    # arrives then becomes a line feed.
+    if ! ( exec 3<>/dev/ttyUSB1
+           stty raw -echo <&3 2>/dev/null || true
+           for i in $(seq 40); do
+               printf 'i\r' >&3
+               if { timeout 0.25 cat <&3 || true; } | grep -q 'pH,'; then exit 0; fi
+           done
+           exit 1 ); then
+        echo "pH stand-in did not answer on /dev/ttyUSB1 (see $run/ph.log)" >&2
+        return 1
+    fi
 }
 
 start_controller() {
-    : # temperature controller on $run/tc, reached through libftd2xx.so
+    # temperature controller on $run/tc (not a /dev/ttyUSB* name, so the serial port scans
+    # never touch it), reached through libftd2xx.so (FTD2XX_TTY in env_lines); serial number
+    # ${OBDEVAN_TC_SERIAL:-0012345}, model 210, type K, starting at 25.0 degrees
+    rm -f "$run/tc"
+    setsid socat PTY,link="$run/tc",raw,echo=0 \
+        EXEC:"mono $bin/DeviceSim/DeviceSim.exe controller --serial ${OBDEVAN_TC_SERIAL:-0012345} --temp 25.0 --setpoint 25.0" \
+        </dev/null >"$run/tc.log" 2>&1 &
+    echo $! >"$run/tc.pid"
+    local i
+    for i in $(seq 50); do [ -c "$run/tc" ] && break; sleep 0.1; done
+    if [ ! -c "$run/tc" ]; then echo "socat made no $run/tc (see $run/tc.log)" >&2; return 1; fi
+    sleep infinity 3<>"$run/tc" </dev/null >/dev/null 2>&1 &
+    echo $! >"$run/tc-holder.pid"
+    # Ready once it answers the identification request "*IDN?" CR.
+    if ! ( exec 3<>"$run/tc"
+           stty raw -echo <&3 2>/dev/null || true
+           for i in $(seq 40); do
+               printf '*IDN?\r' >&3
+               if { timeout 0.25 cat <&3 || true; } | grep -q ':.*-'; then exit 0; fi
+           done
+           exit 1 ); then
+        echo "controller stand-in did not answer on $run/tc (see $run/tc.log)" >&2
+        return 1
+    fi
 }
 
 env_lines() {
-    : # export lines
+    echo "export LD_PRELOAD=$bin/ptyshim.so"
+    echo "export MONO_IOMAP=all"
+    # (controller section) where Mono's dlopen finds libftd2xx.so, and the adapter's settings
+    echo "export LD_LIBRARY_PATH=$bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
+    echo "export FTD2XX_TTY=$run/tc"
+    echo "export FTD2XX_SERIAL=${OBDEVAN_TC_SERIAL:-0012345}"
+    # (pH section) a test writes a number here to change the reading; deleting it restores
+    # the starting value
+    echo "export DEVICESIM_PH_FILE=$run/ph.value"
 }
 
 stop() {
-    : # kill what start began
+    # kill what start began: each $run/NAME.pid is a process (socat ones lead their own group,
+    # with the DeviceSim they run)
+    local f pid pumps=0 ph=0
+    [ -e "$run/pumps.pid" ] && pumps=1
+    [ -e "$run/ph.pid" ] && ph=1
+    for f in "$run"/*.pid; do
+        [ -e "$f" ] || continue
+        pid=$(cat "$f")
+        kill -- "-$pid" 2>/dev/null || kill "$pid" 2>/dev/null || true
+        rm -f "$f"
+    done
+    # the pump line's link, when this run dir's pump stand-in was stopped and socat left it
+    if [ "$pumps" = 1 ] && [ -L /dev/ttyUSB0 ]; then rm -f /dev/ttyUSB0; fi
+    # (pH section) the same for the pH module's link
+    if [ "$ph" = 1 ] && [ -L /dev/ttyUSB1 ]; then rm -f /dev/ttyUSB1; fi
+    # (controller section) and the controller's, so FTD2XX_TTY names nothing once stopped
+    rm -f "$run/tc"
 }
 
 case "${1:-}" in
