@@ -60,7 +60,7 @@ Public Module App
                StartupSerial = init.lblSerialnumber.Text
            End Sub)
         Post(Sub() init.btnInit.PerformClick())
-        WaitUntil(Function() UI(Function() main.Visible AndAlso Not OpenForms.OfType(Of ObdeVan.frmInitialize).Any), 60, "the main window")
+        WaitUntil(Function() UI(Function() main.Visible AndAlso main.TabControl1.Enabled AndAlso Not OpenForms.OfType(Of ObdeVan.frmInitialize).Any), 60, "the main window")
     End Sub
 
     ''' <summary>The forms open now, read on the UI thread.</summary>
