@@ -272,7 +272,9 @@ Partial Public Class frmMain
                 End If
 
                 ' The flag stops a second Start from stacking timers; it is cleared in the tick
-                ' handler only when the timer really stops.
+                ' handler only when the timer really stops. A stop asked for earlier (Stop Control,
+                ' a tab change, calibration) must not end this run's timer.
+                pHstatData.StopTimerFlag = False
                 If Not BlockpHStatTabTimerStart Then
                     BlockpHStatTabTimerStart = True
                     pHStatTabTimer.Start()
@@ -327,6 +329,11 @@ Partial Public Class frmMain
         pnlpHStat.Visible = False
         If Pump.TotalModules > 1 Then gbxInfPump2.Enabled = True
         lblInfSolutionpH.Text = "Solution pH :"
+        ' The start button, hidden by the pause, comes back as Start Control for the next run.
+        btnpHStart.Text = "Start Control"
+        btnpHStart.BackColor = Color.Lime
+        btnpHStart.Visible = True
+        btnpHPrime.Visible = True
         UnlockTabpages()
     End Sub
     '---------------------- This event is fired when the user clicks the Test pH button. -----------------------
@@ -352,6 +359,7 @@ Partial Public Class frmMain
             pHstatData.Temperature = 25.0       'No temp compensation possible.  Set to generic value.
         End If
 
+        pHstatData.StopTimerFlag = False    'A stop asked for earlier must not end this display.
         If Not BlockpHStatTabTimerStart Then
             BlockpHStatTabTimerStart = True
             pHStatTabTimer.Start()
@@ -481,8 +489,9 @@ Partial Public Class frmMain
 
             End If
         End If
-        ' Example: total 12, remaining 7 and a current volume of 3 show 8.000.
-        txbInfRxVol.Text = Format(pHReagentData.TotalVolume_ml - pHReagentData.RemainingVolume_ml + Pump.CurrentVolume(2), "0.000")
+        ' The reagent added: what was drawn less what the syringe still holds. Example: total 12,
+        ' remaining 7 and a current volume of 3 show 2.000.
+        txbInfRxVol.Text = Format(pHReagentData.TotalVolume_ml - pHReagentData.RemainingVolume_ml - Pump.CurrentVolume(2), "0.000")
     End Sub
     '----------------------- Calculates and adds the correct amount of acid or base to titration the sample. -------------------
     Private Sub TitrateSample()
@@ -505,12 +514,13 @@ Partial Public Class frmMain
         '-------------------- First clear the pumps and set the ports if this is the first time. ---------------------------
         If pHstatData.PumpsInitialized = False Then  'This block is only run once during the experiment.
             ' The first call only fills and positions the pumps and logs a row; dosing starts on
-            ' the next tick. Pump 2 is filled here only when Pump 1 is also in use.
+            ' the next tick. Pump 2 is filled here only when Pump 1 is also in use, and not when
+            ' it adds a reagent, which AddInfReagent draws in its own measure.
             If pHstatData.Pump1Data.Inuse Then
                 Pump.Speed(1, 0)
                 Pump.Port(1, pHstatData.Pump1Data.InletPort, True)
                 Pump.Fill(1, False)
-                If pHstatData.Pump2Data.Inuse Then
+                If pHstatData.Pump2Data.Inuse And Not pHstatData.Pump2Data.PumpHasReagent Then
                     Pump.Port(2, pHstatData.Pump2Data.InletPort, True)
                     Pump.Fill(2, True)
                     Pump.Port(2, pHstatData.Pump2Data.OutletPort, True)
