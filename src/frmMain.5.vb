@@ -144,6 +144,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
             ' columns 0 to 3 is Nothing or empty; later rows are ignored.
             dgvCAPump1.EndEdit()
             PumpData = 0
+            ReDim CAInfo_1.StepData(7)
 
             For i = 0 To 7
                 If (dgvCAPump1.Rows(i).Cells(0).Value Is Nothing) Or (dgvCAPump1.Rows(i).Cells(1).Value Is Nothing) Or (dgvCAPump1.Rows(i).Cells(2).Value Is Nothing) Or (dgvCAPump1.Rows(i).Cells(3).Value Is Nothing) Then
@@ -222,6 +223,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
         Try
             dgvCAPump2.EndEdit()
             PumpData = 0
+            ReDim CAInfo_2.StepData(7)
 
             For i = 0 To 7
                 If (dgvCAPump2.Rows(i).Cells(0).Value Is Nothing) Or (dgvCAPump2.Rows(i).Cells(1).Value Is Nothing) Or (dgvCAPump2.Rows(i).Cells(2).Value Is Nothing) Or (dgvCAPump2.Rows(i).Cells(3).Value Is Nothing) Then
@@ -404,7 +406,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
                             Pump.Home(Me.CAInfo_1.Address, False, False)
                             CAInfo_1.IsFilling = False
                         End If
-                    Else
+                    ElseIf CAInfo_1.IsActive Then
                         ' While a pause runs, EmptyTime holds its end, and the pause cell counts
                         ' down the hours left, formatted by FormatTime.
                         If CAInfo_1.StepData(CAInfo_1.CurrentStep).PauseIsRunning Then
@@ -439,7 +441,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
                             Pump.Home(Me.CAInfo_2.Address, False, False)
                             CAInfo_2.IsFilling = False
                         End If
-                    Else
+                    ElseIf CAInfo_2.IsActive Then
                         If CAInfo_2.StepData(CAInfo_2.CurrentStep).PauseIsRunning = True Then
                             dgvCAPump2.Rows(CAInfo_2.CurrentStep).Cells(4).Value = FormatTime(CAInfo_2.StepData(CAInfo_2.CurrentStep).EmptyTime.Subtract(DateTime.Now).TotalHours, False)
                         Else

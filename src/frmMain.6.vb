@@ -537,8 +537,9 @@ Partial Public Class frmMain
                 'Perform the aliquote volume delivery
                 TotalVolumeAdded = 0
                 For rowCounter = 0 To dgvPA.Rows.Count - 1
-                    ' Finished rows (HasData False) and paused rows get no aliquot this cycle.
-                    If PAProg.PAStep(rowCounter).HasData And Not (PAProg.PAStep(rowCounter).IsPaused) Then
+                    ' Finished rows (HasData False) and paused rows get no aliquot this cycle, and no row does
+                    ' once End Experiment has stopped the run during this cycle.
+                    If PAProg.PAStep(rowCounter).HasData And Not (PAProg.PAStep(rowCounter).IsPaused) And PAProg.IsRunning Then
                         'Add the aliquote
                         Pump.Port(PAProg.Address, PAProg.PAStep(rowCounter).DispensePort, True)
                         Pump.Dispense(PAProg.Address, PAProg.PAStep(rowCounter).AliquoteVolume, True)
@@ -556,6 +557,7 @@ Partial Public Class frmMain
                         End If
                     End If
                 Next rowCounter
+                If Not PAProg.IsRunning Then Exit Sub
                 PAProg.VolumeRemainingInExperiment -= TotalVolumeAdded
                 ' The run ends once less than 0.001 ml remains. Otherwise the timer restarts for
                 ' the next cycle.

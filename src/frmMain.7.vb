@@ -11,6 +11,7 @@ Partial Public Class frmMain
     ''' runs CheckForEmpty.
     ''' </summary>
     Private Sub TerminateExpPA()
+        PAProg.IsRunning = False
         PATimer.Stop()
         PASecondsTimer.Stop()
         DelayMS(50) 'Allow 50 millisecond for timer execution to complete
