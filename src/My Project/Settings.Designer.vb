@@ -16,8 +16,21 @@ Namespace My
 
         Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()), MySettings)
 
+        ' Saved when the application shuts down, as SaveMySettingsOnExit asks.
+        Private Shared addedHandler As Boolean
+
+        Private Shared Sub AutoSaveSettings(sender As Global.System.Object, e As Global.System.EventArgs)
+            If My.Application.SaveMySettingsOnExit Then
+                My.Settings.Save()
+            End If
+        End Sub
+
         Public Shared ReadOnly Property [Default]() As MySettings
             Get
+                If Not addedHandler Then
+                    addedHandler = True
+                    AddHandler My.Application.Shutdown, AddressOf AutoSaveSettings
+                End If
                 Return defaultInstance
             End Get
         End Property

@@ -1,0 +1,379 @@
+Imports System.Reflection
+Imports System.Threading
+Imports ObdeVan.ControllerSupport
+
+''' <summary>
+''' The temperature controller's jobs through the real forms, against the stand-in controller
+''' (stubs/devices.sh: model 210, type K, serial 0012345, temperature following the setpoint with
+''' a 3 s time constant). Each test finds the controller from a tab's menu first and closes it at
+''' the end. The program never closes the D2XX device, so after Close Controller the adapter is
+''' "unplugged" (FTD2XX_TTY cleared for one device-list call) to let the next Find, or the driver
+''' test, open it again. Temperatures are set relative to the one read at the start.
+''' </summary>
+<Collection("Temperature controller")>
+Public Class TemperatureControllerTests
+
+    ' ---- helpers ----
+
+    ''' <summary>Clears the tty setting for one device-list call, as if the adapter were unplugged
+    ''' and plugged in again; run on the UI thread so that no meter read is under way.</summary>
+    Private Shared Sub Unplug()
+        UI(Sub()
+               Dim tty = Environment.GetEnvironmentVariable("FTD2XX_TTY")
+               Dim count As Integer
+               Try
+                   Environment.SetEnvironmentVariable("FTD2XX_TTY", Nothing)
+                   ObdeVanDLL.FTDI.FT_CreateDeviceInfoList(count)
+               Finally
+                   Environment.SetEnvironmentVariable("FTD2XX_TTY", tty)
+               End Try
+           End Sub)
+    End Sub
+
+    ''' <summary>Shows the tab and clicks its Find Controller item; returns the meter it adds.</summary>
+    Private Shared Function Find(tab As String, item As Func(Of ToolStripMenuItem)) As DigitalMeter
+        Dim main = App.Form
+        If UI(Function() main.MyTC.IsPresent) Then Close(item)
+        Unplug()
+        ShowTab(tab)
+        Post(Sub() item().PerformClick())
+        WaitUntil(Function() UI(Function() main.MyTC.IsPresent), 10, "the controller to be found")
+        Return UI(Function() main.MyTC.Cont.MyMeter)
+    End Function
+
+    ''' <summary>Clicks Close Controller when the controller is open, then frees the adapter.</summary>
+    Private Shared Sub Close(item As Func(Of ToolStripMenuItem))
+        Dim main = App.Form
+        If UI(Function() main.MyTC.IsPresent) Then
+            Post(Sub() item().PerformClick())
+            WaitUntil(Function() UI(Function() Not main.MyTC.IsPresent AndAlso item().Text = "Find Controller"), 10, "the controller to close")
+            ' The timer's tick already due still reads once through the closed meter.
+            Thread.Sleep(1100)
+        End If
+        Unplug()
+    End Sub
+
+    ''' <summary>Raises a mouse event on a control as a click there does (OnMouseDown, OnMouseUp).</summary>
+    Private Shared Sub Mouse(c As Control, what As String, x As Integer, y As Integer)
+        Dim m = GetType(Control).GetMethod(what, BindingFlags.NonPublic Or BindingFlags.Instance)
+        m.Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    End Sub
+
+    Private Shared Function Temperature(meter As DigitalMeter) As Double
+        Return UI(Function() meter.Data.Temperature)
+    End Function
+
+    Private Shared Function F1(value As Double) As String
+        Return value.ToString("0.0")
+    End Function
+
+    ''' <summary>The program's My.Settings (reached by reflection: its base class lives in an
+    ''' assembly the tests do not reference).</summary>
+    Private Shared Function Settings() As Object
+        Return GetType(ObdeVan.frmMain).Assembly.GetType("ObdeVan.My.MySettings").GetProperty("Default", BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing)
+    End Function
+
+    ' ---- J1, J2: find and close ----
+
+    <Fact>
+    Public Sub FindShowsTheMeterAndCloseRemovesItKeepingItsName()
+        Dim main = App.Form
+        Dim s As Object = Settings()
+        ' The settings as a first run leaves them: the seed entry and no name for this serial.
+        UI(Sub()
+               Dim fresh As New Specialized.StringCollection
+               fresh.Add("1,NoName")
+               s.MeterNames = fresh
+               s.Save()
+           End Sub)
+        Dim meter = Find("TabMultiReagent", Function() main.mnuMRFindTC)
+        Try
+            UI(Sub()
+                   Assert.Contains(meter.MeterPhoto, main.Controls.Cast(Of Control))
+                   Assert.Contains(meter.txbTemperature, main.Controls.Cast(Of Control))
+                   Assert.Equal(New Point(30, 374), meter.MeterPhoto.Location)
+                   Assert.Equal("", meter.txbName.Text)
+                   Assert.Equal({"Close Controller"}, {main.mnuFindTC, main.mnuMRFindTC, main.mnuPAFindTC, main.mnuMCFindTC, main.mnuUSFindTC, main.mnuCAFindTC, main.mnuPBFindTC, main.mnuAnalogFindTC}.Select(Function(m) m.Text).Distinct())
+                   Assert.True(main.mnuMRLogTemp.Enabled)
+                   Assert.True(main.dgvMR.Columns(1).Visible)
+                   Assert.True(main.dgvMR.Columns(8).Visible)
+                   Assert.Contains("Pause Above Temperature", main.lsbPBInput.Items.Cast(Of Object).Select(Function(i) i.ToString))
+               End Sub)
+            ' The live temperature, as the controller reports it (type K: -50 to 1200).
+            WaitUntil(Function() UI(Function() meter.txbTemperature.Text) = F1(Temperature(meter)), 5, "the temperature on the meter")
+            Assert.InRange(Temperature(meter), 0, 100)
+        Finally
+            Close(Function() main.mnuMRFindTC)
+        End Try
+        UI(Sub()
+               Assert.DoesNotContain(meter.MeterPhoto, main.Controls.Cast(Of Control))
+               Assert.DoesNotContain(meter.txbTemperature, main.Controls.Cast(Of Control))
+               Assert.Equal({"Find Controller"}, {main.mnuFindTC, main.mnuMRFindTC, main.mnuPAFindTC, main.mnuMCFindTC, main.mnuUSFindTC, main.mnuCAFindTC, main.mnuPBFindTC, main.mnuAnalogFindTC}.Select(Function(m) m.Text).Distinct())
+               Assert.False(main.dgvMR.Columns(1).Visible)
+               Assert.False(main.dgvMR.Columns(8).Visible)
+               Assert.DoesNotContain("Pause Above Temperature", main.lsbPBInput.Items.Cast(Of Object).Select(Function(i) i.ToString))
+               Assert.Contains("12345,", CType(s.MeterNames, Specialized.StringCollection).Cast(Of String))
+           End Sub)
+        ' Saved to the user's settings file: a fresh settings object reads it back.
+        Dim stored As Object = Activator.CreateInstance(s.GetType())
+        Assert.Contains("12345,", CType(stored.MeterNames, Specialized.StringCollection).Cast(Of String))
+
+        ' Found again, the meter takes the entry kept for its serial: no name shows as Position 1.
+        meter = Find("TabMultiReagent", Function() main.mnuMRFindTC)
+        Try
+            Assert.Equal("Position 1", UI(Function() meter.txbName.Text))
+        Finally
+            Close(Function() main.mnuMRFindTC)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FindWithNoAdapterAttachedChangesNothing()
+        Dim main = App.Form
+        Close(Function() main.mnuPAFindTC)
+        ShowTab("tabParallelAddition")
+        Dim before = UI(Function() main.Controls.Count)
+        Dim tty = Environment.GetEnvironmentVariable("FTD2XX_TTY")
+        Try
+            Environment.SetEnvironmentVariable("FTD2XX_TTY", Nothing)
+            Post(Sub() main.mnuPAFindTC.PerformClick())
+            Thread.Sleep(500)
+            UI(Sub()
+                   Assert.False(main.MyTC.IsPresent)
+                   Assert.Equal(before, main.Controls.Count)
+                   Assert.Equal("Find Controller", main.mnuPAFindTC.Text)
+                   Assert.False(main.dgvMR.Columns(8).Visible)
+                   Assert.False(main.gbxTATemp.Visible)
+               End Sub)
+            Assert.Equal({main}, OpenForms.Where(Function(f) UI(Function() f.Visible)))
+        Finally
+            Environment.SetEnvironmentVariable("FTD2XX_TTY", tty)
+        End Try
+    End Sub
+
+    ' ---- J5: setpoint edit on the meter ----
+
+    <Fact>
+    Public Sub TheMetersSquaresAndRedStarEditTheSetpoint()
+        Dim main = App.Form
+        Dim meter = Find("TabTimedAddition", Function() main.mnuFindTC)
+        Dim start = UI(Function() meter.GetSetpoint())
+        Try
+            ' The edit square (x 18-33, y 77-92) shows the setpoint and opens the box for typing.
+            UI(Sub()
+                   Mouse(meter.MeterPhoto, "OnMouseDown", 25, 85)
+                   Mouse(meter.MeterPhoto, "OnMouseUp", 25, 85)
+               End Sub)
+            WaitUntil(Function() UI(Function() meter.EditingSetpoint AndAlso Not meter.txbTemperature.ReadOnly), 5, "the setpoint edit")
+            Assert.Equal(F1(start), UI(Function() meter.txbTemperature.Text))
+            Dim typed = Math.Round(Temperature(meter) + 5, 1)
+            UI(Sub() meter.txbTemperature.Text = F1(typed))
+
+            ' A click on the up square (x 131-146) adds one step of 0.1.
+            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseDown", 138, 85))
+            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseUp", 138, 85))
+            Thread.Sleep(1000)
+            Assert.Equal(F1(typed + 0.1), UI(Function() meter.txbTemperature.Text))
+
+            ' Holding the down square (x 75-90) keeps stepping down after 0.7 s.
+            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseDown", 82, 85))
+            Thread.Sleep(1500)
+            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseUp", 82, 85))
+            Thread.Sleep(1000)
+            Dim edited = CDbl(UI(Function() meter.txbTemperature.Text))
+            Assert.InRange(edited, typed - 0.8, typed - 0.2)
+
+            ' The red star ends the edit: the setpoint goes to the controller and the box shows the
+            ' live temperature again, climbing toward it.
+            UI(Sub() Mouse(meter.RedStar, "OnMouseUp", 9, 9))
+            WaitUntil(Function() UI(Function() Not meter.EditingSetpoint AndAlso meter.txbTemperature.ReadOnly), 5, "the edit to end")
+            Assert.True(CDbl(UI(Function() meter.txbTemperature.Text)) < edited - 2)
+            Assert.Equal(edited, UI(Function() meter.GetSetpoint()), 1)
+            WaitUntil(Function() CDbl(UI(Function() meter.txbTemperature.Text)) > edited - 2, 10, "the temperature to climb toward the new setpoint")
+        Finally
+            UI(Sub() meter.SetSetpoint(start))
+            Close(Function() main.mnuFindTC)
+        End Try
+    End Sub
+
+    ' ---- J4: log temperature ----
+
+    <Fact>
+    Public Sub LogTemperatureDataWritesSecondsAndTemperatureRows()
+        Dim main = App.Form
+        Dim meter = Find("tabConcurrentAddition", Function() main.mnuCAFindTC)
+        ' Logging has no stop: later finds in this run go on adding rows to this file.
+        Dim file = Path.Combine(Path.GetTempPath(), "obdevan-temperature-log-test.csv")
+        IO.File.Delete(file)
+        Try
+            Dim before = Temperature(meter)
+            Post(Sub() main.mnuCALogTemp.PerformClick())
+            ' The save dialog: type the file name and click Save.
+            Dim box As Form = Nothing
+            WaitUntil(Function()
+                          box = OpenForms.FirstOrDefault(Function(f) UI(Function() f.Visible AndAlso f.Text = "Temperature Controller Logging File Name"))
+                          Return box IsNot Nothing
+                      End Function, 10, "the log file dialog")
+            UI(Sub()
+                   Dim owner = box.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
+                   Dim name = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), ComboBox)
+                   name.Text = file
+                   CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), Button).PerformClick()
+               End Sub)
+            WaitUntil(Function() IO.File.Exists(file) AndAlso IO.File.ReadAllLines(file).Length >= 3, 20, "two rows in the log")
+            Dim lines = IO.File.ReadAllLines(file)
+            Assert.Equal("Time (sec),Temperature (C)", lines(0))
+            Dim first = lines(1).Split(","c)
+            Dim second = lines(2).Split(","c)
+            Assert.InRange(CInt(first(0)), 4, 9)
+            Assert.InRange(CInt(second(0)) - CInt(first(0)), 5, 8)
+            ' The temperature is the meter's reading of the moment, between those before and after.
+            Assert.Matches("^-?\d+\.\d$", first(1))
+            Dim after = Temperature(meter)
+            Assert.InRange(CDbl(first(1)), Math.Min(before, after) - 0.1, Math.Max(before, after) + 0.1)
+        Finally
+            Close(Function() main.mnuCAFindTC)
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ' ---- C1: Multi-Reagent temperature steps ----
+
+    <Fact>
+    Public Sub MultiReagentHeatsCoolsAndSetsTheTemperature()
+        Dim main = App.Form
+        Dim meter = Find("TabMultiReagent", Function() main.mnuMRFindTC)
+        Try
+            Dim t0 = Math.Round(Temperature(meter), 1)
+            UI(Sub()
+                   main.mnuClearSequence.PerformClick()
+                   Dim rows = main.dgvMR.Rows
+                   rows(0).Cells(0).Value = "1"
+                   rows(0).Cells(1).Value = "Heat to Temp"
+                   rows(0).Cells(8).Value = F1(t0 + 2)
+                   rows(1).Cells(0).Value = "1"
+                   rows(1).Cells(1).Value = "Cool to Temp"
+                   rows(1).Cells(8).Value = F1(t0 - 1)
+                   rows(2).Cells(0).Value = "1"
+                   rows(2).Cells(1).Value = "Temperature"
+                   rows(2).Cells(8).Value = F1(t0)
+               End Sub)
+            Post(Sub() main.mnuMR_Start.PerformClick())
+            Answer("The current program has 3 steps", "Yes")
+            ' The temperature the moment each step begins.
+            Dim atStep As New Dictionary(Of String, Double)
+            WaitUntil(Function()
+                          Dim now = UI(Function() Tuple.Create(main.txbMRStep.Text, meter.Data.Temperature, main.mnuMR_Start.Enabled))
+                          If Not atStep.ContainsKey(now.Item1) Then atStep(now.Item1) = now.Item2
+                          Return now.Item3 AndAlso atStep.ContainsKey("3")
+                      End Function, 40, "the program to end")
+            Assert.True(atStep("2") >= t0 + 1.5, "heating ended at " & atStep("2"))
+            Assert.True(atStep("3") <= t0 - 0.5, "cooling ended at " & atStep("3"))
+            Assert.Equal(t0, UI(Function() meter.GetSetpoint()), 1)
+        Finally
+            UI(Sub() main.mnuClearSequence.PerformClick())
+            Close(Function() main.mnuMRFindTC)
+        End Try
+    End Sub
+
+    ' ---- F: Program Builder temperature commands ----
+
+    <Fact>
+    Public Sub ProgramBuilderSetsTheSetpointAndPausesOnTheTemperature()
+        Dim main = App.Form
+        Dim meter = Find("tabProgramBuilder", Function() main.mnuPBFindTC)
+        Try
+            Dim t0 = Math.Round(Temperature(meter), 1)
+            UI(Sub() main.rtbPBOutput.Text = "")
+            Dim add = Sub(item As String, prompt As String, value As Double)
+                          Dim lines = UI(Function() main.rtbPBOutput.Lines.Length)
+                          UI(Sub() main.lsbPBInput.SelectedItem = item)
+                          Post(Sub() Mouse(main.lsbPBInput, "OnMouseUp", 5, 5))
+                          Answer(prompt, "OK", F1(value))
+                          ' Until the line is written: the click's handler is still running.
+                          WaitUntil(Function() UI(Function() main.rtbPBOutput.Lines.Length) > lines, 5, "the line to be added")
+                      End Sub
+            add("Set Setpoint", "Enter the setpoint temperature", t0 + 2)
+            add("Pause Below Temperature", "must heat To before the program proceeds", t0 + 1.5)
+            add("Set Setpoint", "Enter the setpoint temperature", t0)
+            add("Pause Above Temperature", "must cool To before the program proceeds", t0 + 0.5)
+            Assert.Equal({"Setpoint(1, " & F1(t0 + 2) & ")", "Pause_Below_Temperature(1, " & F1(t0 + 1.5) & ")",
+                          "Setpoint(1, " & F1(t0) & ")", "Pause_Above_Temperature(1, " & F1(t0 + 0.5) & ")", ""},
+                         UI(Function() main.rtbPBOutput.Lines))
+
+            Post(Sub() main.mnuPBStart.PerformClick())
+            ' The highest temperature while it runs: the pause below holds the program until the
+            ' heating reaches its temperature, and the pause above until it cools back down.
+            Dim highest As Double = Double.MinValue
+            WaitUntil(Function()
+                          Dim now = UI(Function() Tuple.Create(meter.Data.Temperature, main.mnuPBStart.Enabled))
+                          highest = Math.Max(highest, now.Item1)
+                          Return now.Item2
+                      End Function, 40, "the program to end")
+            Assert.True(highest >= t0 + 1.5, "the highest temperature was " & highest)
+            Assert.True(Temperature(meter) <= t0 + 0.5, "the program ended at " & Temperature(meter))
+            Assert.Equal(t0, UI(Function() meter.GetSetpoint()), 1)
+        Finally
+            UI(Sub() main.rtbPBOutput.Text = "")
+            Close(Function() main.mnuPBFindTC)
+        End Try
+    End Sub
+
+    ' ---- J6: the ramp editor ----
+
+    <Fact>
+    Public Sub CreateRampEditsAndSavesTheRampShownAgainOnReopening()
+        Dim main = App.Form
+        Dim meter = Find("tabManualControl", Function() main.mnuMCFindTC)
+        Try
+            Dim ramp = OpenRampEditor(meter)
+            UI(Sub()
+                   Dim grid = ramp.dgvRamp
+                   Dim type = Sub(row As Integer, col As Integer, text As String)
+                                  grid.CurrentCell = grid.Rows(row).Cells(col)
+                                  grid.BeginEdit(True)
+                                  grid.EditingControl.Text = text
+                              End Sub
+                   type(0, 0, "25")
+                   type(0, 1, "40")
+                   type(0, 2, "60")
+                   type(1, 1, "30")
+                   type(1, 2, "20")
+                   grid.CurrentCell = grid.Rows(2).Cells(1)
+                   Assert.Equal("40.0", grid.Rows(1).Cells(0).Value)
+                   Assert.Equal("0.00", grid.Rows(0).Cells(4).Value)
+                   ramp.btnSave.PerformClick()
+               End Sub)
+            WaitUntil(Function() Not OpenForms.OfType(Of ObdeVan.frmRamp).Any, 5, "the ramp editor to close")
+
+            ramp = OpenRampEditor(meter)
+            UI(Sub()
+                   Dim cells = Function(row As Integer) ramp.dgvRamp.Rows(row).Cells.Cast(Of DataGridViewCell).Take(3).Select(Function(c) If(c.Value, "").ToString).ToArray
+                   Assert.Equal({25.0, 40.0, 60.0}, cells(0).Select(Function(v) CDbl(v)))
+                   Assert.Equal({40.0, 30.0, 20.0}, cells(1).Select(Function(v) CDbl(v)))
+                   Assert.Equal("", cells(2)(1))
+               End Sub)
+            Post(Sub() ramp.Close())
+            Answer("Do you want to save the ramp to the meter?", "No")
+            WaitUntil(Function() Not OpenForms.OfType(Of ObdeVan.frmRamp).Any, 5, "the ramp editor to close")
+        Finally
+            Close(Function() main.mnuMCFindTC)
+        End Try
+    End Sub
+
+    ''' <summary>Right-click menu of the meter's temperature, Create Ramp.</summary>
+    Private Shared Function OpenRampEditor(meter As DigitalMeter) As ObdeVan.frmRamp
+        WaitUntil(Function() UI(Function() meter.txbTemperature.ContextMenuStrip IsNot Nothing), 5, "the meter's menu")
+        UI(Sub()
+               Dim item = meter.txbTemperature.ContextMenuStrip.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Create Ramp")
+               item.PerformClick()
+           End Sub)
+        Dim ramp As ObdeVan.frmRamp = Nothing
+        WaitUntil(Function()
+                      ramp = OpenForms.OfType(Of ObdeVan.frmRamp).FirstOrDefault
+                      Return ramp IsNot Nothing AndAlso UI(Function() ramp.Visible)
+                  End Function, 5, "the ramp editor")
+        Return ramp
+    End Function
+
+End Class
