@@ -383,6 +383,7 @@ Partial Public Class frmMain
             Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
             btnPrimeStop.Visible = True
             Pump.Withdraw(AddressNum, txbPrimeWithdrawVol.Text, False)
+            TerminateRequested = False
             Do
                 DelayMS(50)
                 If TerminateRequested Then
