@@ -1,0 +1,106 @@
+Imports System.Threading
+
+''' <summary>
+''' The User Suggested tab's reciprocating program (jobs H1-H2) on the stand-in pump line: a step
+''' table for modules 1 and 2, run for one pass with its Start button.
+''' </summary>
+Public Class ReciprocatingTests
+
+    Private ReadOnly main As ObdeVan.frmMain = App.Form
+
+    ''' <summary>Types into a table cell as a user does: the cell becomes current, its editor takes
+    ''' the text (a combo box its item); leaving the cell later commits it.</summary>
+    Private Sub TypeCell(row As Integer, column As Integer, text As String)
+        UI(Sub()
+               Dim dgv As DataGridView = main.dgvReciprocating
+               dgv.CurrentCell = dgv.Rows(row).Cells(column)
+               dgv.BeginEdit(True)
+               If TypeOf dgv.EditingControl Is ComboBox Then
+                   CType(dgv.EditingControl, ComboBox).SelectedItem = text
+               Else
+                   dgv.EditingControl.Text = text
+               End If
+           End Sub)
+    End Sub
+
+    ''' <summary>Types one step: the action first (leaving its cell fills the row's defaults), then
+    ''' the port, rate, volume and duration given.</summary>
+    Private Sub TypeStep(row As Integer, action As String, Optional port As String = Nothing, Optional rate As String = Nothing,
+                         Optional volume As String = Nothing, Optional hours As String = Nothing)
+        TypeCell(row, 0, action)
+        If port IsNot Nothing Then TypeCell(row, 2, port)
+        If rate IsNot Nothing Then TypeCell(row, 3, rate)
+        If volume IsNot Nothing Then TypeCell(row, 4, volume)
+        If hours IsNot Nothing Then TypeCell(row, 5, hours)
+        UI(Sub() main.dgvReciprocating.CurrentCell = main.dgvReciprocating.Rows(row).Cells(6))
+    End Sub
+
+    Private Function Cell(row As Integer, column As Integer) As String
+        Return UI(Function() If(main.dgvReciprocating.Rows(row).Cells(column).Value, "").ToString)
+    End Function
+
+    <Fact>
+    Public Sub OnePassRunsTheTablesStepsOnBothPumpsAtTheRowsPorts()
+        ShowTab("tabUserSuggested")
+        UI(Sub()
+               For a As Integer = 1 To 2
+                   main.Pump.Speed(a, 0)
+                   main.Pump.Home(a, True)
+                   main.Pump.Port(a, 1, True)
+               Next
+               main.btnUSReciprocating.PerformClick()
+               Assert.True(main.dgvReciprocating.Visible)
+               Assert.Equal(8, main.dgvReciprocating.Rows.Count)
+               Assert.True(main.btnCustomStartRec.Visible)
+           End Sub)
+        ' Draw 0.1 ml into syringe 1 through B, shuttle it between the syringes through C for about
+        ' a second, deliver it through D, pause 0.36 s.
+        TypeStep(0, "Withdraw", port:="B", rate:="12", volume:="0.1")
+        TypeStep(1, "Reciprocate", port:="C", rate:="300", hours:="0.0003")
+        TypeStep(2, "Dispense", port:="D", rate:="300")
+        TypeStep(3, "Pause", hours:="0.0001")
+        UI(Sub()
+               main.dgvReciprocating.EndEdit()
+               main.txbRecipRepeat.Text = "0"
+           End Sub)
+        Assert.Equal("1", Cell(0, 1))
+        Assert.Equal("1 & 2", Cell(1, 1))
+        Assert.Equal("All", Cell(2, 4))
+        Assert.Equal("A", Cell(3, 2))
+
+        Dim samples As New List(Of Integer())
+        Dim done As New ManualResetEventSlim
+        Post(Sub()
+                 Try
+                     main.btnCustomStartRec.PerformClick()
+                 Finally
+                     done.Set()
+                 End Try
+             End Sub)
+        ' port 1, ml in syringe 1 (x1000), port 2, ml in syringe 2 (x1000), as the run goes
+        Do Until done.IsSet
+            samples.Add({main.Pump.CurrentPort(1), CInt(main.Pump.CurrentVolume(1) * 1000), main.Pump.CurrentPort(2), CInt(main.Pump.CurrentVolume(2) * 1000)})
+            Thread.Sleep(20)
+        Loop
+        UI(Sub() main.Pump.WaitForReady(0))
+
+        Assert.Contains(samples, Function(s) s(0) = 2 AndAlso s(1) > 0)
+        Assert.Contains(samples, Function(s) s(0) = 3 AndAlso s(2) = 3 AndAlso s(3) > 0)
+        ' The syringe that held the liquid delivered it through D; the other stayed at C.
+        Assert.Equal({3, 4}, {main.Pump.CurrentPort(1), main.Pump.CurrentPort(2)}.OrderBy(Function(p) p).ToArray)
+        Assert.Equal(0.0, main.Pump.CurrentVolume(1))
+        Assert.Equal(0.0, main.Pump.CurrentVolume(2))
+        UI(Sub()
+               Assert.Equal("Program Pass : 1", main.lblCustomProgPass.Text)
+               Assert.Equal("Start", main.btnCustomStartRec.Text)
+               Assert.True(main.TabControl1.TabPages.Cast(Of TabPage).All(Function(t) t.Enabled))
+               Assert.Equal(main.Pump.DefaultSpeed(1), main.Pump.CurrentSpeed(1))
+               main.btnUSReciprocating.PerformClick()
+               Assert.False(main.dgvReciprocating.Visible)
+               For a As Integer = 1 To 2
+                   main.Pump.Port(a, 1, True)
+               Next
+           End Sub)
+    End Sub
+
+End Class
