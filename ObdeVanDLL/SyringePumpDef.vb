@@ -407,9 +407,10 @@ Public Class SyringePumpDef
         StartMove(address, "FILL", "", wait)
     End Sub
 
-    ''' <summary>Aspirates volume_ml more through the current port.</summary>
+    ''' <summary>Aspirates volume_ml more through the current port; a shortfall of zero or less
+    ''' (the syringe already holds enough) draws nothing.</summary>
     Public Sub Withdraw(address As Integer, volume_ml As Double, Optional wait As Boolean = False)
-        StartMove(address, "WITHDRAW", Text(volume_ml), wait)
+        StartMove(address, "WITHDRAW", Text(Math.Max(volume_ml, 0)), wait)
     End Sub
 
     ''' <summary>Pushes volume_ml out through the current port.</summary>

@@ -4,7 +4,7 @@ Imports System.IO
 ''' Table helpers shared by the tabs' grids, used through the form's default instance. The form
 ''' itself is the list from which a saved method is picked. A methods file holds many named
 ''' tables: each is a "[name]" line followed by one line per row, its cells' values separated
-''' by tabs (an empty value stands for an empty cell).
+''' by tabs (an empty cell is saved, and recalled, as empty text, as Clear Sequence leaves it).
 ''' </summary>
 Public Class DGVSupport
 
@@ -60,7 +60,7 @@ Public Class DGVSupport
         For r As Integer = 0 To Math.Min(rows.Count, dgv.Rows.Count) - 1
             Dim values() As String = rows(r).Split(CChar(vbTab))
             For c As Integer = 0 To Math.Min(values.Length, dgv.Columns.Count) - 1
-                dgv.Rows(r).Cells(c).Value = If(values(c) = "", Nothing, values(c))
+                dgv.Rows(r).Cells(c).Value = values(c)
             Next
         Next
     End Sub

@@ -170,16 +170,16 @@ Partial Public Class frmMain
 
             returnValue = TimedDispense(PumpAddress_1, dispensedVolume, dispenseRate, toInletPort, toOutletPort,
                                     txbTA_Delivered_ml, fillRate)
-            ' Once the routine returns, the display shows the requested volume rather than the
-            ' last running figure from the dispense routine.
-            txbTA_Delivered_ml.Text = Format(dispensedVolume, "0.000")
+            ' Once the routine has delivered it all, the display shows the requested volume; after
+            ' an abort it keeps the last running figure.
+            If returnValue Then txbTA_Delivered_ml.Text = Format(dispensedVolume, "0.000")
         Else
             PumpAddress_1 = CInt(ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString))
             PumpAddress_2 = CInt(ExtractNumberFromString(lsbTAPump2.SelectedItem.ToString))
 
             returnValue = DualTimedDispense(PumpAddress_1, PumpAddress_2, dispensedVolume, dispenseRate,
                                             toInletPort, toOutletPort, txbTA_Delivered_ml, fillRate)
-            txbTA_Delivered_ml.Text = Format(dispensedVolume, "0.000")
+            If returnValue Then txbTA_Delivered_ml.Text = Format(dispensedVolume, "0.000")
         End If
 
         ' A flush runs only when the dispense returned True and the flush volume text passes
@@ -317,11 +317,13 @@ Partial Public Class frmMain
     ''' <summary>
     ''' While a timed addition runs with logging on, each change of the delivered volume shown
     ''' writes a row of seconds since the start, that volume and the temperature (empty without a
-    ''' controller), at most one row each second.
+    ''' controller), at most one row each second, and the row of the requested volume when it is
+    ''' reached, even within the second of the row before.
     ''' </summary>
     Private Sub txbTA_Delivered_ml_TextChanged(sender As Object, e As EventArgs) Handles txbTA_Delivered_ml.TextChanged
         Dim seconds As Integer = CInt(Math.Floor(Now.Subtract(TimedLogData.StartTime).TotalSeconds))
-        If TimedLogData.IsActive AndAlso lblTA_Running.Visible AndAlso IsDouble(txbTA_Delivered_ml.Text) AndAlso seconds <> TimedLogSecond Then
+        If TimedLogData.IsActive AndAlso lblTA_Running.Visible AndAlso IsDouble(txbTA_Delivered_ml.Text) AndAlso
+           (seconds <> TimedLogSecond OrElse txbTA_Delivered_ml.Text = Format(Val(txbTA_Volume_ml.Text), "0.000")) Then
             TimedLogSecond = seconds
             WriteTextFile(TimedLogData.FileName, seconds & "," & txbTA_Delivered_ml.Text & "," &
                           If(MyTC.IsPresent, Format(MyTC.Cont.MyMeter.Data.Temperature, "0.0"), "") & vbCrLf, False, True)

@@ -162,8 +162,8 @@ Partial Public Class frmMain
                 End If
             Else
                 'clear all row data
-                dgvMR.Rows(e.RowIndex).Cells(2) = Nothing
-                dgvMR.Rows(e.RowIndex).Cells(3) = Nothing
+                dgvMR.Rows(e.RowIndex).Cells(2).Value = Nothing
+                dgvMR.Rows(e.RowIndex).Cells(3).Value = Nothing
                 ' Only the refill and pause values are blanked here; the volume and rate in
                 ' columns 4 and 5 keep whatever was entered.
                 dgvMR.Rows(e.RowIndex).Cells(6).Value = ""
