@@ -12,21 +12,21 @@ Public Class DGVSupport
     Public LastSelectedMethod As String = ""
 
     ''' <summary>
-    ''' Fits the columns to their contents and the grid around them. With visibleRows above 0
-    ''' the grid is sized to show that many rows and scrolls the others.
+    ''' Widens each column to fit its header text, and fits the grid around the visible columns.
+    ''' With visibleRows above 0 the grid is sized to show that many rows and scrolls the others.
     ''' </summary>
     Public Sub SizeTable(dgv As DataGridView, widthMargin As Integer, heightMargin As Integer, keepWidth As Boolean,
                          keepHeight As Boolean, keepColumns As Boolean, visibleRows As Integer, minimumColumnWidth As Integer)
         If Not keepColumns Then
-            dgv.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
             For Each column As DataGridViewColumn In dgv.Columns
-                column.Width = Math.Max(column.Width, minimumColumnWidth)
+                Dim headerWidth As Integer = TextRenderer.MeasureText(column.HeaderText, If(dgv.ColumnHeadersDefaultCellStyle.Font, dgv.Font)).Width + 10
+                column.Width = Math.Max(column.Width, Math.Max(headerWidth, minimumColumnWidth))
             Next
         End If
         Dim rows As Integer = If(visibleRows > 0, Math.Min(visibleRows, dgv.Rows.Count), dgv.Rows.Count)
         Dim scrollBar As Integer = If(rows < dgv.Rows.Count, SystemInformation.VerticalScrollBarWidth, 0)
         If Not keepWidth Then
-            dgv.Width = If(dgv.RowHeadersVisible, dgv.RowHeadersWidth, 0) + dgv.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) + scrollBar + widthMargin + 3
+            dgv.Width = If(dgv.RowHeadersVisible, dgv.RowHeadersWidth, 0) + dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Sum(Function(c) c.Width) + scrollBar + widthMargin + 3
         End If
         If Not keepHeight Then
             dgv.Height = If(dgv.ColumnHeadersVisible, dgv.ColumnHeadersHeight, 0) + rows * dgv.RowTemplate.Height + heightMargin + 3
