@@ -35,14 +35,6 @@ Public Class ConcurrentAdditionTests
            End Sub)
     End Sub
 
-    Private Function Cell(dgv As DataGridView, row As Integer, col As Integer) As String
-        Return UI(Function() If(dgv.Rows(row).Cells(col).Value, "").ToString)
-    End Function
-
-    Private Function EmptyPrompt() As Form
-        Return OpenForms.FirstOrDefault(Function(f) f IsNot main AndAlso f.Visible AndAlso Describe(f).Contains("Empty Pump"))
-    End Function
-
     ''' <summary>
     ''' Clicks Start, confirms both tables' step counts and waits for the run to end. The
     ''' empty-syringe prompts that may follow are answered with each pump's last outlet port.
@@ -58,7 +50,7 @@ Public Class ConcurrentAdditionTests
         Dim left As Double() = UI(Function() {main.Pump.CurrentVolume(1), main.Pump.CurrentVolume(2)})
         Dim quiet As Integer = 0
         Do While quiet < 5
-            Dim prompt As Form = EmptyPrompt()
+            Dim prompt As Form = OpenBox("Empty Pump")
             If prompt Is Nothing Then
                 quiet += 1
                 Thread.Sleep(100)
@@ -73,14 +65,9 @@ Public Class ConcurrentAdditionTests
 
     ''' <summary>Leaves both syringes empty at home whatever happened in the test.</summary>
     Private Sub EmptyBothPumps()
-        While EmptyPrompt() IsNot Nothing
-            Answer("Empty Pump", "OK", "2")
-        End While
-        UI(Sub()
-               main.Pump.PauseRun = False
-               main.Pump.Home(1, True)
-               main.Pump.Home(2, True)
-           End Sub)
+        AnswerEmptyPrompts(2)
+        UI(Sub() main.Pump.PauseRun = False)
+        HomeBoth()
     End Sub
 
     ''' <summary>
@@ -203,21 +190,6 @@ Public Class ConcurrentAdditionTests
            End Sub)
     End Sub
 
-    ''' <summary>Picks a method in the method list dialog and clicks OK.</summary>
-    Private Sub PickMethod(name As String)
-        Dim dialog As ObdeVan.DGVSupport = Nothing
-        WaitUntil(Function()
-                      dialog = OpenForms.OfType(Of ObdeVan.DGVSupport).FirstOrDefault(Function(f) UI(Function() f.Visible))
-                      Return dialog IsNot Nothing
-                  End Function, 10, "the method list")
-        UI(Sub()
-               dialog.lsbMethods.SelectedItem = name
-               Assert.Equal(name, dialog.lsbMethods.SelectedItem)
-               dialog.btnOK.PerformClick()
-           End Sub)
-        WaitUntil(Function() Not OpenForms.OfType(Of ObdeVan.DGVSupport).Any(Function(f) UI(Function() f.Visible)), 10, "the method list to close")
-    End Sub
-
     ''' <summary>
     ''' D3: Save Method stores both tables under one name in ConcurrentAddition_1.txt and _2.txt;
     ''' Recall Method loads both back after a reset; Delete Method removes the name from both files.
@@ -246,7 +218,7 @@ Public Class ConcurrentAdditionTests
         Assert.Equal({"D", "1.5", "6", "H", "0", "50"}, Enumerable.Range(0, 6).Select(Function(c) Cell(main.dgvCAPump1, 1, c)))
         Assert.Equal({"B", "0.75", "24", "G", "1", "90"}, Enumerable.Range(0, 6).Select(Function(c) Cell(main.dgvCAPump2, 0, c)))
         Assert.Equal("", Cell(main.dgvCAPump2, 1, 0))
-        Assert.False(OpenForms.Any(Function(f) f IsNot main AndAlso UI(Function() f.Visible)), "a box left open by the recall")
+        Assert.False(OpenBoxes.Any, "a box left open by the recall")
 
         Post(Sub() main.mnuCADelete.PerformClick())
         PickMethod(name)

@@ -48,10 +48,9 @@ Public Class ConfigurationTests
             If left.Count = 0 Then Return
             Dim f As Form = left.Last
             Post(Sub()
-                     Dim field As Reflection.FieldInfo = f.GetType.GetField("buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                     Dim buttons As IEnumerable(Of Button) = If(field IsNot Nothing, CType(field.GetValue(f), Button()).Where(Function(b) b IsNot Nothing), AllControls(f).OfType(Of Button)())
-                     Dim choice As Button = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
-                     If choice Is Nothing Then choice = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
+                     Dim shown As IEnumerable(Of Button) = Buttons(f)
+                     Dim choice As Button = shown.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                     If choice Is Nothing Then choice = shown.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
                      If choice IsNot Nothing Then
                          choice.PerformClick()
                      Else
@@ -80,7 +79,7 @@ Public Class ConfigurationTests
     Private Sub CloseConfiguration(dialog As ObdeVan.frmSyringePump)
         Post(Sub() dialog.mnuFormClose.PerformClick())
         WaitUntil(Function()
-                      Dim ask As Form = OpenForms.FirstOrDefault(Function(f) f IsNot main AndAlso Describe(f).Contains("Do you want to save changes"))
+                      Dim ask As Form = OpenBox("Do you want to save changes")
                       If ask IsNot Nothing Then Answer("Do you want to save changes", "No")
                       Return Not OpenForms.OfType(Of ObdeVan.frmSyringePump).Any
                   End Function, 10, "the pump configuration dialog to close")

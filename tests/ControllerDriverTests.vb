@@ -29,21 +29,6 @@ Public Class ControllerDriverTests
         Return f.ToArray()
     End Function
 
-    ''' <summary>Clears the tty setting for one device-list call, as if the adapter were unplugged.</summary>
-    Private Shared Sub Unplug()
-        Dim tty = Environment.GetEnvironmentVariable("FTD2XX_TTY")
-        Dim count As Integer = -1
-        Try
-            Environment.SetEnvironmentVariable("FTD2XX_TTY", Nothing)
-            FT_CreateDeviceInfoList(count)
-            Assert.Equal(0, count)
-        Finally
-            Environment.SetEnvironmentVariable("FTD2XX_TTY", tty)
-        End Try
-        FT_CreateDeviceInfoList(count)
-        Assert.Equal(1, count)
-    End Sub
-
     <Fact>
     Public Sub OpensTheAdapterIdentifiesTheControllerAndReadsTheTemperature()
         Dim serialSetting = Environment.GetEnvironmentVariable("FTD2XX_SERIAL")
@@ -80,7 +65,11 @@ Public Class ControllerDriverTests
             Assert.Equal(New Byte(6) {}, silent)
             Assert.True(watch.ElapsedMilliseconds < 1000, "Send waited " & watch.ElapsedMilliseconds & " ms")
         Finally
-            Unplug()
+            ' Unplugged, the adapter is not listed; plugged in again, it is.
+            Assert.Equal(0, Unplug())
+            count = -1
+            FT_CreateDeviceInfoList(count)
+            Assert.Equal(1, count)
         End Try
     End Sub
 

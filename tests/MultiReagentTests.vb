@@ -23,44 +23,14 @@ Public Class MultiReagentTests
            End Sub)
     End Sub
 
-    Private Function Cell(row As Integer, column As Integer) As String
-        Return UI(Function() If(main.dgvMR.Rows(row).Cells(column).Value, "").ToString)
-    End Function
-
     Private Function CellNumber(row As Integer, column As Integer) As Double
         Dim value As Double
-        Return If(Double.TryParse(Cell(row, column), value), value, -1)
+        Return If(Double.TryParse(Cell(main.dgvMR, row, column), value), value, -1)
     End Function
 
     Private Sub ClearSequence()
         ShowTab("TabMultiReagent")
         UI(Sub() main.mnuClearSequence.PerformClick())
-    End Sub
-
-    ''' <summary>Both plungers at home, whatever a failed test left, at their default speeds.</summary>
-    Private Sub HomeBoth()
-        UI(Sub()
-               For a As Integer = 1 To 2
-                   main.Pump.Speed(a, main.Pump.MaximumRate(a))
-                   main.Pump.Home(a, True)
-                   main.Pump.Speed(a, 0)
-               Next
-           End Sub)
-    End Sub
-
-    ''' <summary>Picks a method in the list dialog (DGVSupport) the recall and delete menus open.</summary>
-    Private Sub PickMethod(name As String)
-        Dim box As ObdeVan.DGVSupport = Nothing
-        WaitUntil(Function()
-                      box = OpenForms.OfType(Of ObdeVan.DGVSupport).FirstOrDefault(Function(f) UI(Function() f.Visible))
-                      Return box IsNot Nothing
-                  End Function, 10, "the method list")
-        UI(Sub()
-               box.lsbMethods.SelectedItem = name
-               Assert.Equal(name, box.lsbMethods.SelectedItem)
-               box.btnOK.PerformClick()
-           End Sub)
-        WaitUntil(Function() Not OpenForms.OfType(Of ObdeVan.DGVSupport).Any(Function(f) UI(Function() f.Visible)), 10, "the method list to close")
     End Sub
 
     <Fact>
@@ -71,11 +41,11 @@ Public Class MultiReagentTests
         ' 1 ml at 60 ml/min refilled at 150 ml/min.
         SetStep(0, "1", "A", "B", "2", "60", pause:="0.02")
         SetStep(1, "2", "C", "D", "1", "60", refill:="150")
-        Assert.Equal("100.000", Cell(0, 6))
+        Assert.Equal("100.000", Cell(main.dgvMR, 0, 6))
         Try
             Post(Sub() main.mnuMR_Start.PerformClick())
             Answer("The current program has 2 steps.", "Yes")
-            WaitUntil(Function() Cell(0, 9) <> "" AndAlso CellNumber(0, 9) > 0.2 AndAlso CellNumber(0, 9) < 1.8, 10, "step 1 to count up")
+            WaitUntil(Function() Cell(main.dgvMR, 0, 9) <> "" AndAlso CellNumber(0, 9) > 0.2 AndAlso CellNumber(0, 9) < 1.8, 10, "step 1 to count up")
             UI(Sub()
                    Assert.Equal("1", main.txbMRStep.Text)
                    Assert.True(main.dgvMR.ReadOnly, "grid not read-only while running")
@@ -83,7 +53,7 @@ Public Class MultiReagentTests
                    Assert.False(main.TabTimedAddition.Enabled)
                End Sub)
             ' The pause counts down in its cell before step 2 starts.
-            WaitUntil(Function() Cell(0, 7) <> "0.02" AndAlso Cell(0, 9) = "2.000", 10, "the pause after step 1")
+            WaitUntil(Function() Cell(main.dgvMR, 0, 7) <> "0.02" AndAlso Cell(main.dgvMR, 0, 9) = "2.000", 10, "the pause after step 1")
             Assert.Equal("1", UI(Function() main.txbMRStep.Text))
             Assert.Equal(0.0, UI(Function() main.Pump.CurrentVolume(2)))
             WaitUntil(Function() UI(Function() main.txbMRStep.Text) = "2", 10, "step 2")
@@ -118,14 +88,14 @@ Public Class MultiReagentTests
 
             ClearSequence()
             For column As Integer = 0 To 9
-                Assert.Equal("", Cell(0, column))
+                Assert.Equal("", Cell(main.dgvMR, 0, column))
             Next
 
             Post(Sub() main.mnuMR_Recall.PerformClick())
             PickMethod(name)
-            WaitUntil(Function() Cell(0, 0) = "2", 10, "the recalled method")
-            Assert.Equal({"2", "C", "E", "0.7", "45", "90", "0"}, {0, 2, 3, 4, 5, 6, 7}.Select(Function(c) Cell(0, c)).ToArray)
-            Assert.Equal("", Cell(1, 0))
+            WaitUntil(Function() Cell(main.dgvMR, 0, 0) = "2", 10, "the recalled method")
+            Assert.Equal({"2", "C", "E", "0.7", "45", "90", "0"}, {0, 2, 3, 4, 5, 6, 7}.Select(Function(c) Cell(main.dgvMR, 0, c)).ToArray)
+            Assert.Equal("", Cell(main.dgvMR, 1, 0))
 
             Post(Sub() main.mnuMR_Delete.PerformClick())
             PickMethod(name)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
@@ -35,55 +34,34 @@ Public Class ParallelAdditionTests
                For Each entry In {Tuple.Create(0, outlet), Tuple.Create(1, total), Tuple.Create(2, rate)}
                    ' Stepping onto another cell first gives the target cell a fresh editor.
                    dgv.CurrentCell = dgv.Rows(row).Cells(If(entry.Item1 = 1, 2, 1))
-                   dgv.CurrentCell = dgv.Rows(row).Cells(entry.Item1)
-                   dgv.BeginEdit(True)
-                   If TypeOf dgv.EditingControl Is ComboBox Then
-                       CType(dgv.EditingControl, ComboBox).SelectedItem = entry.Item2
-                   Else
-                       dgv.EditingControl.Text = entry.Item2
-                   End If
-                   dgv.EndEdit()
+                   TypeCell(dgv, row, entry.Item1, entry.Item2, commit:=True)
                    Assert.Equal(entry.Item2, dgv.Rows(row).Cells(entry.Item1).Value)
                Next
            End Sub)
     End Sub
-
-    Private Function Cell(row As Integer, col As Integer) As String
-        Return UI(Function() If(main.dgvPA.Rows(row).Cells(col).Value, "").ToString)
-    End Function
 
     ''' <summary>Clicks a row's Status cell as the mouse does: a button press and release over the cell.</summary>
     Private Sub ClickStatus(row As Integer)
         UI(Sub()
                Dim r As Rectangle = main.dgvPA.GetCellDisplayRectangle(4, row, False)
                Dim at As New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2)
-               Dim args As New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0)
-               Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-               GetType(DataGridView).GetMethod("OnMouseDown", flags).Invoke(main.dgvPA, {args})
-               GetType(DataGridView).GetMethod("OnMouseUp", flags).Invoke(main.dgvPA, {args})
+               RaiseMouse(main.dgvPA, "OnMouseDown", at.X, at.Y)
+               RaiseMouse(main.dgvPA, "OnMouseUp", at.X, at.Y)
            End Sub)
     End Sub
 
     ''' <summary>Waits for the run to stop, answering the empty-syringe prompt that may follow with port 2.</summary>
     Private Sub WaitForEnd(seconds As Double)
-        WaitUntil(Function() UI(Function() main.mnuPAStart.Enabled) OrElse EmptyPrompt() IsNot Nothing, seconds, "the run to end")
+        WaitUntil(Function() UI(Function() main.mnuPAStart.Enabled) OrElse OpenBox("Empty Pump") IsNot Nothing, seconds, "the run to end")
         Thread.Sleep(300)
-        While EmptyPrompt() IsNot Nothing
-            Answer("Empty Pump", "OK", "2")
-        End While
+        AnswerEmptyPrompts(2)
         WaitUntil(Function() UI(Function() main.mnuPAStart.Enabled AndAlso main.Pump.IsReady(1)), 10, "the pump to come to rest")
     End Sub
-
-    Private Function EmptyPrompt() As Form
-        Return OpenForms.FirstOrDefault(Function(f) f IsNot main AndAlso f.Visible AndAlso Describe(f).Contains("Empty Pump"))
-    End Function
 
     Private Sub Cleanup()
         If Not UI(Function() main.mnuPAStart.Enabled) Then Post(Sub() main.mnuPAEnd.PerformClick())
         Thread.Sleep(300)
-        While EmptyPrompt() IsNot Nothing
-            Answer("Empty Pump", "OK", "2")
-        End While
+        AnswerEmptyPrompts(2)
         UI(Sub() main.Pump.Home(1, True))
     End Sub
 
@@ -99,13 +77,13 @@ Public Class ParallelAdditionTests
         TypeRow(1, "C", "0.75", "7.5")
         Try
             Post(Sub() main.mnuPAStart.PerformClick())
-            WaitUntil(Function() Cell(0, 3) = "0.250" AndAlso Cell(1, 3) = "0.250", 10, "the first cycle")
-            Assert.Equal("Running", Cell(0, 4))
+            WaitUntil(Function() Cell(main.dgvPA, 0, 3) = "0.250" AndAlso Cell(main.dgvPA, 1, 3) = "0.250", 10, "the first cycle")
+            Assert.Equal("Running", Cell(main.dgvPA, 0, 4))
             Assert.True(UI(Function() main.lblPARunning.Visible))
             WaitForEnd(15)
-            Assert.Equal({"0.500", "Done"}, {Cell(0, 3), Cell(0, 4)})
-            Assert.Equal({"0.750", "Done"}, {Cell(1, 3), Cell(1, 4)})
-            Assert.Equal("", Cell(2, 3))
+            Assert.Equal({"0.500", "Done"}, {Cell(main.dgvPA, 0, 3), Cell(main.dgvPA, 0, 4)})
+            Assert.Equal({"0.750", "Done"}, {Cell(main.dgvPA, 1, 3), Cell(main.dgvPA, 1, 4)})
+            Assert.Equal("", Cell(main.dgvPA, 2, 3))
             UI(Sub()
                    Assert.False(main.lblPARunning.Visible)
                    Assert.False(main.dgvPA.ReadOnly)
@@ -130,17 +108,17 @@ Public Class ParallelAdditionTests
         TypeRow(1, "C", "0.5", "7.5")
         Try
             Post(Sub() main.mnuPAStart.PerformClick())
-            WaitUntil(Function() Cell(1, 3) = "0.250", 10, "the first cycle")
+            WaitUntil(Function() Cell(main.dgvPA, 1, 3) = "0.250", 10, "the first cycle")
             ClickStatus(1)
-            Assert.Equal("Paused", Cell(1, 4))
-            WaitUntil(Function() Cell(0, 4) = "Done", 10, "outlet B to be done")
-            Assert.Equal("0.500", Cell(0, 3))
-            Assert.Equal("0.250", Cell(1, 3))
-            Assert.Equal("Paused", Cell(1, 4))
+            Assert.Equal("Paused", Cell(main.dgvPA, 1, 4))
+            WaitUntil(Function() Cell(main.dgvPA, 0, 4) = "Done", 10, "outlet B to be done")
+            Assert.Equal("0.500", Cell(main.dgvPA, 0, 3))
+            Assert.Equal("0.250", Cell(main.dgvPA, 1, 3))
+            Assert.Equal("Paused", Cell(main.dgvPA, 1, 4))
             ClickStatus(1)
-            Assert.Equal("Running", Cell(1, 4))
+            Assert.Equal("Running", Cell(main.dgvPA, 1, 4))
             WaitForEnd(10)
-            Assert.Equal({"0.500", "Done"}, {Cell(1, 3), Cell(1, 4)})
+            Assert.Equal({"0.500", "Done"}, {Cell(main.dgvPA, 1, 3), Cell(main.dgvPA, 1, 4)})
             Assert.Equal(0.0, UI(Function() main.Pump.CurrentVolume(1)))
         Finally
             Cleanup()
@@ -158,15 +136,19 @@ Public Class ParallelAdditionTests
         TypeRow(0, "B", "2.5", "15")
         Try
             Post(Sub() main.mnuPAStart.PerformClick())
-            WaitUntil(Function() Cell(0, 3) = "0.500", 10, "the first dose")
+            WaitUntil(Function() Cell(main.dgvPA, 0, 3) = "0.500", 10, "the first dose")
             WaitUntil(Function() Not main.Pump.IsReady(1), 5, "the second dose to be moving")
             Post(Sub() main.mnuPAEnd.PerformClick())
             Answer("Empty Pump 1 on what port?", "OK", "2")
             WaitUntil(Function() UI(Function() main.mnuPAStart.Enabled AndAlso main.Pump.CurrentVolume(1) = 0 AndAlso main.Pump.IsReady(1)), 10, "the run to stop and the syringe to empty")
-            Dim delivered As String = Cell(0, 3)
+            ' The dose that was moving when End was clicked still counts once it finishes; none
+            ' follows it.
+            Thread.Sleep(1000)
+            Dim delivered As String = Cell(main.dgvPA, 0, 3)
+            Assert.Contains(delivered, {"0.500", "1.000"})
             Thread.Sleep(2500)
-            Assert.Null(EmptyPrompt())
-            Assert.Equal(delivered, Cell(0, 3))
+            Assert.Null(OpenBox("Empty Pump"))
+            Assert.Equal(delivered, Cell(main.dgvPA, 0, 3))
             UI(Sub()
                    Assert.False(main.lblPARunning.Visible)
                    Assert.Equal(0.0, main.Pump.CurrentVolume(1))

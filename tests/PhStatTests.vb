@@ -51,28 +51,13 @@ Public Class PhStatTests
         Post(Sub() main.btnpHStart.PerformClick())
         Dim box As Form = Nothing
         WaitUntil(Function()
-                      box = OpenForms.FirstOrDefault(Function(f) f IsNot main AndAlso f.Visible AndAlso (Describe(f).Contains("prime the pumps") OrElse Describe(f).Contains("log titration data")))
+                      box = If(OpenBox("prime the pumps"), OpenBox("log titration data"))
                       Return box IsNot Nothing
                   End Function, 20, "the prime or log question")
         If Describe(box).Contains("prime the pumps") Then Answer("prime the pumps", "No")
         Answer("Do you want to log titration data?", If(logFile Is Nothing, "No", "Yes"))
-        If logFile IsNot Nothing Then SaveAs("pH Stat File Name", logFile)
+        If logFile IsNot Nothing Then AnswerFileDialog("pH Stat File Name", logFile)
         WaitUntil(Function() UI(Function() main.btnpHStart.Text = "Pause"), 20, "the run to start")
-    End Sub
-
-    ''' <summary>Types a file name into the save dialog of the given title and clicks Save.</summary>
-    Private Shared Sub SaveAs(title As String, path As String)
-        Dim dialogForm As Form = Nothing
-        WaitUntil(Function()
-                      dialogForm = OpenForms.FirstOrDefault(Function(f) f.Visible AndAlso UI(Function() f.Text) = title)
-                      Return dialogForm IsNot Nothing
-                  End Function, 20, "the save dialog")
-        UI(Sub()
-               Dim owner As FileDialog = CType(dialogForm.GetType.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialogForm), FileDialog)
-               Dim field = Function(name As String) GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner)
-               CType(field("fileNameComboBox"), ComboBox).Text = path
-               CType(field("openSaveButton"), Button).PerformClick()
-           End Sub)
     End Sub
 
     Private Shared Function Total(box As TextBox) As Double
@@ -90,14 +75,7 @@ Public Class PhStatTests
         ' A tab change is what ends a Show Solution pH display.
         ShowTab("TabTimedAddition")
         WaitUntil(Function() Not TimerOn("pHStatTabTimer") AndAlso Not TimerOn("CalibrationTimer"), 15, "the pH tab's timers to stop")
-        UI(Sub()
-               For a As Integer = 1 To 2
-                   main.Pump.WaitForReady(a, -1)
-                   main.Pump.Speed(a, 300)
-                   main.Pump.Home(a, True)
-                   main.Pump.Speed(a, 0)
-               Next
-           End Sub)
+        HomeBoth()
         File.Delete(Environment.GetEnvironmentVariable("DEVICESIM_PH_FILE"))
     End Sub
 
@@ -169,7 +147,7 @@ Public Class PhStatTests
             Assert.Equal("0.297", UI(Function() main.txbInfAcidAdded.Text))
 
             ' Clicking the acid total offers to reset it.
-            Post(Sub() GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.txbInfAcidAdded, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)}))
+            Post(Sub() RaiseMouse(main.txbInfAcidAdded, "OnMouseUp", 5, 5))
             Answer("Reset acid volume to 0.0 ml?", "Yes")
             WaitUntil(Function() UI(Function() main.txbInfAcidAdded.Text) = "0.000", 5, "the acid total to reset")
 

@@ -28,12 +28,7 @@ Public Class PrimeAndManualTests
         Next
         UI(Sub()
                If main.gbxPrime.Visible Then main.ClosePrimeBox()
-               For a As Integer = 1 To 2
-                   main.Pump.Terminate(a)
-                   main.Pump.Speed(a, 300)
-                   main.Pump.Home(a, True)
-                   main.Pump.Speed(a, 0)
-               Next
+               HomeBoth(main.Pump, stopFirst:=True)
            End Sub)
     End Sub
 
@@ -50,10 +45,6 @@ Public Class PrimeAndManualTests
         UI(Sub()
            End Sub)
     End Sub
-
-    Private Function OtherForms() As List(Of Form)
-        Return OpenForms.Where(Function(f) f IsNot main AndAlso f.Visible).ToList
-    End Function
 
     <Fact>
     Public Sub ThePrimeBoxSetsSpeedAndPortAndHomesFillsWithdrawsAndDispenses()
@@ -184,7 +175,7 @@ Public Class PrimeAndManualTests
                main.btnMC_Withdraw.PerformClick()
            End Sub)
         Thread.Sleep(200)
-        Assert.Empty(OtherForms())
+        Assert.Empty(OpenBoxes())
         Assert.True(main.Pump.IsReady(1))
         Assert.Equal(0.0, main.Pump.CurrentVolume(1))
     End Sub
@@ -317,7 +308,7 @@ Public Class PrimeAndManualTests
         Answer("Empty Pump 1 on what port? [Enter 1-8]", "OK", "3")
         ' A port outside 1-8 skips that pump.
         Answer("Empty Pump 2 on what port? [Enter 1-8]", "OK", "9")
-        WaitUntil(Function() Not OtherForms.Any, 10, "the port prompts to close")
+        WaitUntil(Function() Not OpenBoxes.Any, 10, "the port prompts to close")
         ' The speed was raised to twice the syringe size before homing.
         Assert.Equal(20.0, main.Pump.CurrentSpeed(1))
         Assert.Equal(3, main.Pump.CurrentPort(1))

@@ -11,18 +11,6 @@ Public Class ProgramBuilderTests
 
     Private ReadOnly main As ObdeVan.frmMain = App.Form
 
-    ''' <summary>Releases the mouse over a control, as a click on it ends.</summary>
-    Private Shared Sub MouseUp(c As Control)
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).
-            Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)})
-    End Sub
-
-    ''' <summary>Picks a command in the list; its prompt (if any) is left open for the caller.</summary>
-    Private Sub PickCommand(item As String)
-        UI(Sub() main.lsbPBInput.SelectedItem = item)
-        Post(Sub() MouseUp(main.lsbPBInput))
-    End Sub
-
     ''' <summary>Waits until the editor holds the given number of lines: a command's prompt has
     ''' been answered and its line written, as a user sees before picking the next.</summary>
     Private Sub WaitForLines(count As Integer)
@@ -39,45 +27,13 @@ Public Class ProgramBuilderTests
         WaitUntil(Function() UI(Function() Not main.pnlWaitForReady.Visible), 10, "the input panel to close")
     End Sub
 
-    ''' <summary>Clicks a menu item whose handler may stay running (a script run, a file box); the
-    ''' returned event is set when the handler has returned.</summary>
-    Private Function Click(item As ToolStripItem) As ManualResetEventSlim
-        Dim done As New ManualResetEventSlim
-        Post(Sub()
-                 Try
-                     item.PerformClick()
-                 Finally
-                     done.Set()
-                 End Try
-             End Sub)
-        Return done
-    End Function
-
-    ''' <summary>Fills the open or save file box with the given title: types the full path in the
-    ''' file name box and clicks Open or Save.</summary>
-    Private Sub AnswerFileBox(title As String, path As String)
-        Dim box As Form = Nothing
-        WaitUntil(Function()
-                      box = OpenForms.FirstOrDefault(Function(f) f IsNot main AndAlso f.Visible AndAlso UI(Function() f.Text) = title)
-                      Return box IsNot Nothing
-                  End Function, 20, "the file box """ & title & """")
-        UI(Sub()
-               Dim all As List(Of Control) = AllControls(box).ToList
-               Dim label As Label = all.OfType(Of Label).First(Function(l) l.Text = "File name:")
-               Dim name As ComboBox = all.OfType(Of ComboBox).OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First
-               name.Text = path
-               all.OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
-           End Sub)
-        WaitUntil(Function() Not OpenForms.Contains(box) OrElse Not UI(Function() box.Visible), 10, "the file box to close")
-    End Sub
-
     ''' <summary>Puts a script in the editor, as typed (Nothing: the one there), and runs it with
     ''' Start. The caller answers the run's prompts through whileRunning, which is given the event
     ''' set when the run's handler returns; returns when the run has ended.</summary>
     Private Sub RunScript(script As String, Optional whileRunning As Action(Of ManualResetEventSlim) = Nothing)
         ShowTab("tabProgramBuilder")
         If script IsNot Nothing Then UI(Sub() main.rtbPBOutput.Text = script)
-        Dim done As ManualResetEventSlim = Click(main.mnuPBStart)
+        Dim done As ManualResetEventSlim = Post(Sub() main.mnuPBStart.PerformClick())
         If whileRunning IsNot Nothing Then whileRunning(done)
         WaitUntil(Function() done.IsSet, 30, "the script run to end")
         UI(Sub()
@@ -91,7 +47,7 @@ Public Class ProgramBuilderTests
     Private Function RunScriptAndEmpty(script As String, Optional atTheEnd As Action = Nothing) As Double
         Dim left As Double = 0
         RunScript(script, Sub(done)
-                              WaitUntil(Function() done.IsSet OrElse OpenForms.Any(Function(f) f IsNot main AndAlso Describe(f).Contains("Empty Pump 1")), 20, "the run's end")
+                              WaitUntil(Function() done.IsSet OrElse OpenBox("Empty Pump 1") IsNot Nothing, 20, "the run's end")
                               If done.IsSet Then Return
                               left = Pump.CurrentVolume(1)
                               If atTheEnd IsNot Nothing Then atTheEnd()
@@ -108,12 +64,8 @@ Public Class ProgramBuilderTests
     ''' <summary>Both syringes empty at home, default speed, valves at port 1, outputs off.</summary>
     Private Sub StartClean()
         ShowTab("tabProgramBuilder")
+        HomeBoth(valvePort:=1)
         UI(Sub()
-               For a As Integer = 1 To 2
-                   main.Pump.Speed(a, 0)
-                   main.Pump.Home(a, True)
-                   main.Pump.Port(a, 1, True)
-               Next
                For o As Integer = 1 To 3
                    main.Pump.SetUserOutput(1, o, ObdeVanDLL.SyringePumpDef.OutputStates.Off)
                Next
@@ -189,33 +141,33 @@ Public Class ProgramBuilderTests
         Dim script As String = "Port(1, 2)" & vbLf & "Port(1, 3)" & vbLf
         Try
             UI(Sub() main.rtbPBOutput.Text = script)
-            Click(main.mnuPBSave)
-            AnswerFileBox("Save Program File", program)
+            Post(Sub() main.mnuPBSave.PerformClick())
+            AnswerFileDialog("Save Program File", program)
             WaitUntil(Function() File.Exists(program), 10, "the program file")
             Assert.Equal(script, File.ReadAllText(program))
 
             UI(Sub() main.rtbPBOutput.Text = "Beep(1)" & vbLf)
-            Dim done As ManualResetEventSlim = Click(main.mnuPBRecall)
-            AnswerFileBox("Recall File", program)
+            Dim done As ManualResetEventSlim = Post(Sub() main.mnuPBRecall.PerformClick())
+            AnswerFileDialog("Recall File", program)
             WaitUntil(Function() done.IsSet, 10, "the recall")
             Assert.Equal(script, UI(Function() main.rtbPBOutput.Text))
 
             ' Save Code Block writes the selection only: the second line.
             UI(Sub() main.rtbPBOutput.Select(script.IndexOf("Port(1, 3)"), "Port(1, 3)".Length + 1))
-            Click(main.mnuPBSaveFragment)
-            AnswerFileBox("Code Segment", block)
+            Post(Sub() main.mnuPBSaveFragment.PerformClick())
+            AnswerFileDialog("Code Segment", block)
             WaitUntil(Function() File.Exists(block), 10, "the code block file")
             Assert.Equal("Port(1, 3)" & vbLf, File.ReadAllText(block))
 
             ' Insert Code Block below the caret's line: the first line.
             UI(Sub() main.rtbPBOutput.Select(0, 0))
-            done = Click(main.mnuPBInsert)
-            AnswerFileBox("Code Segment", block)
+            done = Post(Sub() main.mnuPBInsert.PerformClick())
+            AnswerFileDialog("Code Segment", block)
             WaitUntil(Function() done.IsSet, 10, "the insert")
             Assert.Equal("Port(1, 2)" & vbLf & "Port(1, 3)" & vbLf & vbLf & "Port(1, 3)" & vbLf, UI(Function() main.rtbPBOutput.Text))
 
-            done = Click(main.mnuPBDelete)
-            AnswerFileBox("Delete File", program)
+            done = Post(Sub() main.mnuPBDelete.PerformClick())
+            AnswerFileDialog("Delete File", program)
             WaitUntil(Function() done.IsSet, 10, "the delete")
             Assert.False(File.Exists(program))
             Assert.True(File.Exists(block))
@@ -230,10 +182,7 @@ Public Class ProgramBuilderTests
         UI(Sub() main.mnuPBComments.PerformClick())
         UI(Sub()
                Assert.True(main.gbxPBComments.Visible)
-               main.dgvComment.CurrentCell = main.dgvComment.Rows(2).Cells(0)
-               main.dgvComment.BeginEdit(True)
-               main.dgvComment.EditingControl.Text = "Add the buffer now"
-               main.dgvComment.EndEdit()
+               TypeCell(main.dgvComment, 2, 0, "Add the buffer now", commit:=True)
                main.btnPBComments.PerformClick()
                Assert.False(main.gbxPBComments.Visible)
            End Sub)

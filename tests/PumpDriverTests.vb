@@ -17,17 +17,6 @@ Public Class PumpDriverTests
         Return pump
     End Function
 
-    ''' <summary>Both plungers home at full speed, default speeds back.</summary>
-    Private Shared Sub HomeBoth(pump As SyringePumpDef)
-        For a As Integer = 1 To 2
-            pump.Terminate(a)
-            pump.Speed(a, pump.MaximumRate(a))
-            pump.Home(a)
-        Next
-        pump.WaitForReady(0)
-        pump.Speed(0, 0)
-    End Sub
-
     Private Shared Function Seconds(watch As Stopwatch) As Double
         Return watch.Elapsed.TotalSeconds
     End Function
@@ -65,7 +54,7 @@ Public Class PumpDriverTests
     Public Sub MovesTakeTheTimeTheirVolumeAndRateImplyAndEndAtTheRightVolume()
         Dim pump As SyringePumpDef = OpenLine()
         Try
-            HomeBoth(pump)
+            HomeBoth(pump, stopFirst:=True)
             ' Module 2 fills at its top rate (a 2 s stroke) while module 1 works.
             Dim fillWatch As Stopwatch = Stopwatch.StartNew
             pump.Speed(2, pump.MaximumRate(2))
@@ -101,7 +90,7 @@ Public Class PumpDriverTests
             pump.Home(1, True)
             Assert.Equal(0.0, pump.CurrentVolume(1))
         Finally
-            HomeBoth(pump)
+            HomeBoth(pump, stopFirst:=True)
             pump.CloseCommPort()
         End Try
     End Sub
@@ -110,7 +99,7 @@ Public Class PumpDriverTests
     Public Sub TerminateAndPauseStopAMoveWhereItIs()
         Dim pump As SyringePumpDef = OpenLine()
         Try
-            HomeBoth(pump)
+            HomeBoth(pump, stopFirst:=True)
             pump.Speed(1, 60)
             pump.Withdraw(1, 2.0)
             Thread.Sleep(600)
@@ -139,7 +128,7 @@ Public Class PumpDriverTests
             Assert.Equal(stoppedAt - 0.4, pump.CurrentVolume(1), 9)
         Finally
             pump.PauseRun = False
-            HomeBoth(pump)
+            HomeBoth(pump, stopFirst:=True)
             pump.CloseCommPort()
         End Try
     End Sub
@@ -170,7 +159,7 @@ Public Class PumpDriverTests
             Assert.InRange(Seconds(watch), 0.85, 1.5)
         Finally
             If Not pump.IsPresent Then pump = OpenLine()
-            HomeBoth(pump)
+            HomeBoth(pump, stopFirst:=True)
             pump.SetPortCount(2, ports)
             pump.PAW(2) = paw
             pump.DefaultSpeed(2) = speed

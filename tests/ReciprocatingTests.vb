@@ -8,46 +8,23 @@ Public Class ReciprocatingTests
 
     Private ReadOnly main As ObdeVan.frmMain = App.Form
 
-    ''' <summary>Types into a table cell as a user does: the cell becomes current, its editor takes
-    ''' the text (a combo box its item); leaving the cell later commits it.</summary>
-    Private Sub TypeCell(row As Integer, column As Integer, text As String)
-        UI(Sub()
-               Dim dgv As DataGridView = main.dgvReciprocating
-               dgv.CurrentCell = dgv.Rows(row).Cells(column)
-               dgv.BeginEdit(True)
-               If TypeOf dgv.EditingControl Is ComboBox Then
-                   CType(dgv.EditingControl, ComboBox).SelectedItem = text
-               Else
-                   dgv.EditingControl.Text = text
-               End If
-           End Sub)
-    End Sub
-
     ''' <summary>Types one step: the action first (leaving its cell fills the row's defaults), then
     ''' the port, rate, volume and duration given.</summary>
     Private Sub TypeStep(row As Integer, action As String, Optional port As String = Nothing, Optional rate As String = Nothing,
                          Optional volume As String = Nothing, Optional hours As String = Nothing)
-        TypeCell(row, 0, action)
-        If port IsNot Nothing Then TypeCell(row, 2, port)
-        If rate IsNot Nothing Then TypeCell(row, 3, rate)
-        If volume IsNot Nothing Then TypeCell(row, 4, volume)
-        If hours IsNot Nothing Then TypeCell(row, 5, hours)
+        TypeCell(main.dgvReciprocating, row, 0, action)
+        If port IsNot Nothing Then TypeCell(main.dgvReciprocating, row, 2, port)
+        If rate IsNot Nothing Then TypeCell(main.dgvReciprocating, row, 3, rate)
+        If volume IsNot Nothing Then TypeCell(main.dgvReciprocating, row, 4, volume)
+        If hours IsNot Nothing Then TypeCell(main.dgvReciprocating, row, 5, hours)
         UI(Sub() main.dgvReciprocating.CurrentCell = main.dgvReciprocating.Rows(row).Cells(6))
     End Sub
-
-    Private Function Cell(row As Integer, column As Integer) As String
-        Return UI(Function() If(main.dgvReciprocating.Rows(row).Cells(column).Value, "").ToString)
-    End Function
 
     <Fact>
     Public Sub OnePassRunsTheTablesStepsOnBothPumpsAtTheRowsPorts()
         ShowTab("tabUserSuggested")
+        HomeBoth(valvePort:=1)
         UI(Sub()
-               For a As Integer = 1 To 2
-                   main.Pump.Speed(a, 0)
-                   main.Pump.Home(a, True)
-                   main.Pump.Port(a, 1, True)
-               Next
                main.btnUSReciprocating.PerformClick()
                Assert.True(main.dgvReciprocating.Visible)
                Assert.Equal(8, main.dgvReciprocating.Rows.Count)
@@ -63,20 +40,13 @@ Public Class ReciprocatingTests
                main.dgvReciprocating.EndEdit()
                main.txbRecipRepeat.Text = "0"
            End Sub)
-        Assert.Equal("1", Cell(0, 1))
-        Assert.Equal("1 & 2", Cell(1, 1))
-        Assert.Equal("All", Cell(2, 4))
-        Assert.Equal("A", Cell(3, 2))
+        Assert.Equal("1", Cell(main.dgvReciprocating, 0, 1))
+        Assert.Equal("1 & 2", Cell(main.dgvReciprocating, 1, 1))
+        Assert.Equal("All", Cell(main.dgvReciprocating, 2, 4))
+        Assert.Equal("A", Cell(main.dgvReciprocating, 3, 2))
 
         Dim samples As New List(Of Integer())
-        Dim done As New ManualResetEventSlim
-        Post(Sub()
-                 Try
-                     main.btnCustomStartRec.PerformClick()
-                 Finally
-                     done.Set()
-                 End Try
-             End Sub)
+        Dim done As ManualResetEventSlim = Post(Sub() main.btnCustomStartRec.PerformClick())
         ' port 1, ml in syringe 1 (x1000), port 2, ml in syringe 2 (x1000), as the run goes
         Do Until done.IsSet
             samples.Add({main.Pump.CurrentPort(1), CInt(main.Pump.CurrentVolume(1) * 1000), main.Pump.CurrentPort(2), CInt(main.Pump.CurrentVolume(2) * 1000)})

@@ -15,26 +15,12 @@ Public Class TemperatureControllerTests
 
     ' ---- helpers ----
 
-    ''' <summary>Clears the tty setting for one device-list call, as if the adapter were unplugged
-    ''' and plugged in again; run on the UI thread so that no meter read is under way.</summary>
-    Private Shared Sub Unplug()
-        UI(Sub()
-               Dim tty = Environment.GetEnvironmentVariable("FTD2XX_TTY")
-               Dim count As Integer
-               Try
-                   Environment.SetEnvironmentVariable("FTD2XX_TTY", Nothing)
-                   ObdeVanDLL.FTDI.FT_CreateDeviceInfoList(count)
-               Finally
-                   Environment.SetEnvironmentVariable("FTD2XX_TTY", tty)
-               End Try
-           End Sub)
-    End Sub
-
     ''' <summary>Shows the tab and clicks its Find Controller item; returns the meter it adds.</summary>
     Private Shared Function Find(tab As String, item As Func(Of ToolStripMenuItem)) As DigitalMeter
         Dim main = App.Form
         If UI(Function() main.MyTC.IsPresent) Then Close(item)
-        Unplug()
+        ' On the UI thread, so that no meter read is under way.
+        UI(Sub() Unplug())
         ShowTab(tab)
         Post(Sub() item().PerformClick())
         WaitUntil(Function() UI(Function() main.MyTC.IsPresent), 10, "the controller to be found")
@@ -50,13 +36,7 @@ Public Class TemperatureControllerTests
             ' The timer's tick already due still reads once through the closed meter.
             Thread.Sleep(1100)
         End If
-        Unplug()
-    End Sub
-
-    ''' <summary>Raises a mouse event on a control as a click there does (OnMouseDown, OnMouseUp).</summary>
-    Private Shared Sub Mouse(c As Control, what As String, x As Integer, y As Integer)
-        Dim m = GetType(Control).GetMethod(what, BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+        UI(Sub() Unplug())
     End Sub
 
     Private Shared Function Temperature(meter As DigitalMeter) As Double
@@ -161,8 +141,8 @@ Public Class TemperatureControllerTests
         Try
             ' The edit square (x 18-33, y 77-92) shows the setpoint and opens the box for typing.
             UI(Sub()
-                   Mouse(meter.MeterPhoto, "OnMouseDown", 25, 85)
-                   Mouse(meter.MeterPhoto, "OnMouseUp", 25, 85)
+                   RaiseMouse(meter.MeterPhoto, "OnMouseDown", 25, 85)
+                   RaiseMouse(meter.MeterPhoto, "OnMouseUp", 25, 85)
                End Sub)
             WaitUntil(Function() UI(Function() meter.EditingSetpoint AndAlso Not meter.txbTemperature.ReadOnly), 5, "the setpoint edit")
             Assert.Equal(F1(start), UI(Function() meter.txbTemperature.Text))
@@ -170,22 +150,22 @@ Public Class TemperatureControllerTests
             UI(Sub() meter.txbTemperature.Text = F1(typed))
 
             ' A click on the up square (x 131-146) adds one step of 0.1.
-            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseDown", 138, 85))
-            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseUp", 138, 85))
+            Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseDown", 138, 85))
+            Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseUp", 138, 85))
             Thread.Sleep(1000)
             Assert.Equal(F1(typed + 0.1), UI(Function() meter.txbTemperature.Text))
 
             ' Holding the down square (x 75-90) keeps stepping down after 0.7 s.
-            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseDown", 82, 85))
+            Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseDown", 82, 85))
             Thread.Sleep(1500)
-            Post(Sub() Mouse(meter.MeterPhoto, "OnMouseUp", 82, 85))
+            Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseUp", 82, 85))
             Thread.Sleep(1000)
             Dim edited = CDbl(UI(Function() meter.txbTemperature.Text))
             Assert.InRange(edited, typed - 0.8, typed - 0.2)
 
             ' The red star ends the edit: the setpoint goes to the controller and the box shows the
             ' live temperature again, climbing toward it.
-            UI(Sub() Mouse(meter.RedStar, "OnMouseUp", 9, 9))
+            UI(Sub() RaiseMouse(meter.RedStar, "OnMouseUp", 9, 9))
             WaitUntil(Function() UI(Function() Not meter.EditingSetpoint AndAlso meter.txbTemperature.ReadOnly), 5, "the edit to end")
             Assert.True(CDbl(UI(Function() meter.txbTemperature.Text)) < edited - 2)
             Assert.Equal(edited, UI(Function() meter.GetSetpoint()), 1)
@@ -208,18 +188,7 @@ Public Class TemperatureControllerTests
         Try
             Dim before = Temperature(meter)
             Post(Sub() main.mnuCALogTemp.PerformClick())
-            ' The save dialog: type the file name and click Save.
-            Dim box As Form = Nothing
-            WaitUntil(Function()
-                          box = OpenForms.FirstOrDefault(Function(f) UI(Function() f.Visible AndAlso f.Text = "Temperature Controller Logging File Name"))
-                          Return box IsNot Nothing
-                      End Function, 10, "the log file dialog")
-            UI(Sub()
-                   Dim owner = box.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
-                   Dim name = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), ComboBox)
-                   name.Text = file
-                   CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), Button).PerformClick()
-               End Sub)
+            AnswerFileDialog("Temperature Controller Logging File Name", file, 10)
             WaitUntil(Function() IO.File.Exists(file) AndAlso IO.File.ReadAllLines(file).Length >= 3, 20, "two rows in the log")
             Dim lines = IO.File.ReadAllLines(file)
             Assert.Equal("Time (sec),Temperature (C)", lines(0))
@@ -287,8 +256,7 @@ Public Class TemperatureControllerTests
             UI(Sub() main.rtbPBOutput.Text = "")
             Dim add = Sub(item As String, prompt As String, value As Double)
                           Dim lines = UI(Function() main.rtbPBOutput.Lines.Length)
-                          UI(Sub() main.lsbPBInput.SelectedItem = item)
-                          Post(Sub() Mouse(main.lsbPBInput, "OnMouseUp", 5, 5))
+                          PickCommand(item)
                           Answer(prompt, "OK", F1(value))
                           ' Until the line is written: the click's handler is still running.
                           WaitUntil(Function() UI(Function() main.rtbPBOutput.Lines.Length) > lines, 5, "the line to be added")
@@ -329,16 +297,11 @@ Public Class TemperatureControllerTests
             Dim ramp = OpenRampEditor(meter)
             UI(Sub()
                    Dim grid = ramp.dgvRamp
-                   Dim type = Sub(row As Integer, col As Integer, text As String)
-                                  grid.CurrentCell = grid.Rows(row).Cells(col)
-                                  grid.BeginEdit(True)
-                                  grid.EditingControl.Text = text
-                              End Sub
-                   type(0, 0, "25")
-                   type(0, 1, "40")
-                   type(0, 2, "60")
-                   type(1, 1, "30")
-                   type(1, 2, "20")
+                   TypeCell(grid, 0, 0, "25")
+                   TypeCell(grid, 0, 1, "40")
+                   TypeCell(grid, 0, 2, "60")
+                   TypeCell(grid, 1, 1, "30")
+                   TypeCell(grid, 1, 2, "20")
                    grid.CurrentCell = grid.Rows(2).Cells(1)
                    Assert.Equal("40.0", grid.Rows(1).Cells(0).Value)
                    Assert.Equal("0.00", grid.Rows(0).Cells(4).Value)

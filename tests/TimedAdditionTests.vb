@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports System.Reflection
 
 ''' <summary>
 ''' The Timed Addition tab's jobs, run from its own controls on the stand-in pump line (modules 1
@@ -48,42 +47,6 @@ Public Class TimedAdditionTests
                                           main.TabMultiReagent.Enabled), seconds, "the addition to end")
     End Sub
 
-    ''' <summary>Both plungers at home, whatever a failed test left, at their default speeds.</summary>
-    Private Sub HomeBoth()
-        UI(Sub()
-               For a As Integer = 1 To 2
-                   main.Pump.Speed(a, main.Pump.MaximumRate(a))
-                   main.Pump.Home(a, True)
-                   main.Pump.Speed(a, 0)
-               Next
-           End Sub)
-    End Sub
-
-    ''' <summary>
-    ''' Answers the save dialog FileIO.GetFileName opens: Mono's SaveFileDialog shows a form whose
-    ''' caption is the dialog's title and whose owner is the dialog; the file name goes into the
-    ''' dialog's name box and its Save button is clicked.
-    ''' </summary>
-    Private Sub ChooseSaveFile(title As String, fileName As String)
-        Dim box As Form = Nothing
-        WaitUntil(Function()
-                      box = OpenForms.FirstOrDefault(Function(f) f IsNot main AndAlso UI(Function() f.Visible AndAlso f.Text = title))
-                      Return box IsNot Nothing
-                  End Function, 30, "the save dialog """ & title & """")
-        UI(Sub()
-               Dim ownerField As FieldInfo = Nothing
-               Dim t As Type = box.GetType
-               While ownerField Is Nothing AndAlso t IsNot Nothing
-                   ownerField = t.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
-                   t = t.BaseType
-               End While
-               Dim dialog As FileDialog = CType(ownerField.GetValue(box), FileDialog)
-               Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-               CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
-               CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-           End Sub)
-    End Sub
-
     <Fact>
     Public Sub SingleAdditionCountsUpToTheVolumeFlushesTheLineAndLogsItsProgress()
         Dim logFile As String = Path.Combine(Path.GetTempPath, "h5b-timed-addition-log.csv")
@@ -92,7 +55,7 @@ Public Class TimedAdditionTests
         SetUp("3", "60", "300", False, "1", "120")
         Try
             Post(Sub() main.mnuTimedLogging.PerformClick())
-            ChooseSaveFile("Timed Addition Data File Name", logFile)
+            AnswerFileDialog("Timed Addition Data File Name", logFile, 30)
             WaitUntil(Function() UI(Function() main.mnuTimedLogging.Checked), 10, "logging to be on")
 
             Post(Sub() main.mnuTA_Start.PerformClick())
@@ -203,7 +166,7 @@ Public Class TimedAdditionTests
                    Assert.Equal(0.0, main.Pump.CurrentVolume(1))
                End Sub)
         Finally
-            If OpenForms.Any(Function(f) f IsNot main AndAlso Describe(f).Contains("Empty Pump")) Then Answer("Empty Pump", "Cancel")
+            If OpenBox("Empty Pump") IsNot Nothing Then Answer("Empty Pump", "Cancel")
             WaitForIdle(30)
             UI(Sub() main.ckbTAaddContent.Checked = False)
             HomeBoth()
@@ -219,7 +182,7 @@ Public Class TimedAdditionTests
         Post(Sub() main.mnuTA_Start.PerformClick())
         Answer("The volume to deliver is not correct.", "OK")
         Answer("The addition rate is a non-allowed value.", "OK")
-        WaitUntil(Function() Not OpenForms.Any(Function(f) f IsNot main AndAlso UI(Function() f.Visible)), 10, "the boxes to close")
+        WaitUntil(Function() Not OpenBoxes.Any, 10, "the boxes to close")
         UI(Sub()
                Assert.False(main.lblTA_Running.Visible)
                Assert.True(main.mnuTA_Start.Enabled)
