@@ -320,6 +320,9 @@ Public Class ProgramBuilderTests
             If UI(Function() main.mnuPBRemote.Checked) Then UI(Sub() main.mnuPBRemote.PerformClick())
             If Not socat.HasExited Then socat.Kill()
             socat.WaitForExit(5000)
+            ' A killed socat leaves its links behind.
+            File.Delete("/dev/ttyUSB5")
+            File.Delete(other)
             UI(Sub()
                    main.Pump.Speed(1, 0)
                    main.Pump.Home(1, True)
