@@ -12,9 +12,9 @@ bin=$here/bin
 
 build() {
     mkdir -p "$bin" "$run"
-    # (pump section) ptyshim.so: lets Mono's SerialPort open the stand-ins' pseudo-terminals
+    # ptyshim.so: lets Mono's SerialPort open the stand-ins' pseudo-terminals
     gcc -shared -fPIC -O2 -o "$bin/ptyshim.so" "$here/ptyshim.c" -ldl
-    # (controller section) libftd2xx.so: the stand-in D2XX library the FTDI class calls
+    # libftd2xx.so: the stand-in D2XX library the FTDI class calls
     gcc -shared -fPIC -O2 -Wall -o "$bin/libftd2xx.so" "$here/ftd2xx.c"
     dotnet build "$here/DeviceSim/DeviceSim.vbproj" -o "$bin/DeviceSim" -nologo -v q >/dev/null
 }
@@ -108,11 +108,11 @@ start_controller() {
 env_lines() {
     echo "export LD_PRELOAD=$bin/ptyshim.so"
     echo "export MONO_IOMAP=all"
-    # (controller section) where Mono's dlopen finds libftd2xx.so, and the adapter's settings
+    # where Mono's dlopen finds libftd2xx.so, and the adapter's settings
     echo "export LD_LIBRARY_PATH=$bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
     echo "export FTD2XX_TTY=$run/tc"
     echo "export FTD2XX_SERIAL=${OBDEVAN_TC_SERIAL:-0012345}"
-    # (pH section) a test writes a number here to change the reading; deleting it restores
+    # a test writes a number here to change the reading; deleting it restores
     # the starting value
     echo "export DEVICESIM_PH_FILE=$run/ph.value"
 }
@@ -131,9 +131,9 @@ stop() {
     done
     # the pump line's link, when this run dir's pump stand-in was stopped and socat left it
     if [ "$pumps" = 1 ] && [ -L /dev/ttyUSB0 ]; then rm -f /dev/ttyUSB0; fi
-    # (pH section) the same for the pH module's link
+    # the same for the pH module's link
     if [ "$ph" = 1 ] && [ -L /dev/ttyUSB1 ]; then rm -f /dev/ttyUSB1; fi
-    # (controller section) and the controller's, so FTD2XX_TTY names nothing once stopped
+    # and the controller's, so FTD2XX_TTY names nothing once stopped
     rm -f "$run/tc"
 }
 
