@@ -19,90 +19,56 @@ build() {
     dotnet build "$here/DeviceSim/DeviceSim.vbproj" -o "$bin/DeviceSim" -nologo -v q >/dev/null
 }
 
+# start_device NAME LINK PROBE PATTERN DEVICESIM-ARGS...: runs DeviceSim on a pseudo-terminal
+# that socat links at LINK, and waits until it answers PROBE (a CR is added) with a reply
+# matching PATTERN.
+start_device() {
+    local name=$1 link=$2 probe=$3 pattern=$4 i
+    shift 4
+    if [ -L "$link" ]; then rm -f "$link"; fi
+    setsid socat PTY,link="$link",raw,echo=0 EXEC:"mono $bin/DeviceSim/DeviceSim.exe $*" \
+        </dev/null >"$run/$name.log" 2>&1 &
+    echo $! >"$run/$name.pid"
+    for i in $(seq 50); do [ -c "$link" ] && break; sleep 0.1; done
+    if [ ! -c "$link" ]; then echo "socat made no $link (see $run/$name.log)" >&2; return 1; fi
+    # A slave fd held open for the stand-in's life: when the program closes the port, socat
+    # would otherwise read EIO on the master and end.
+    sleep infinity 3<>"$link" </dev/null >/dev/null 2>&1 &
+    echo $! >"$run/$name-holder.pid"
+    # Ready once it answers (the tty is opened in a child, never by this shell). cat, not
+    # bash's read: read -d on a tty turns ICRNL on while it waits, so a CR that arrives then
+    # becomes a line feed.
+    if ! ( exec 3<>"$link"
+           stty raw -echo <&3 2>/dev/null || true
+           for i in $(seq 40); do
+               printf '%s\r' "$probe" >&3
+               if { timeout 0.25 cat <&3 || true; } | grep -q "$pattern"; then exit 0; fi
+           done
+           exit 1 ); then
+        echo "$name stand-in did not answer on $link (see $run/$name.log)" >&2
+        return 1
+    fi
+}
+
 start_pumps() {
     # pump line on /dev/ttyUSB0: modules 1 and 2, configuration in $run/pumps.state (fresh for
     # each start, kept while the stand-in runs and across its restarts)
     rm -f "$run/pumps.state" "$run/pumps.state.tmp"
-    setsid socat PTY,link=/dev/ttyUSB0,raw,echo=0 \
-        EXEC:"mono $bin/DeviceSim/DeviceSim.exe pumps --addresses 1+2 --state $run/pumps.state" \
-        </dev/null >"$run/pumps.log" 2>&1 &
-    echo $! >"$run/pumps.pid"
-    local i
-    for i in $(seq 50); do [ -c /dev/ttyUSB0 ] && break; sleep 0.1; done
-    if [ ! -c /dev/ttyUSB0 ]; then echo "socat made no /dev/ttyUSB0 (see $run/pumps.log)" >&2; return 1; fi
-    # A slave fd held open for the stand-in's life: when the program closes the port, socat
-    # would otherwise read EIO on the master and end.
-    sleep infinity 3<>/dev/ttyUSB0 </dev/null >/dev/null 2>&1 &
-    echo $! >"$run/pumps-holder.pid"
-    # Ready once module 1 answers (the tty is opened in a child, never by this shell). The
-    # reply is read only after a pause: bash's read -t, left waiting on a tty, can miss it.
-    if ! ( exec 3<>/dev/ttyUSB0
-           for i in $(seq 40); do
-               printf '1 PING\r' >&3
-               sleep 0.2
-               if read -r -t 0.05 -d $'\r' reply <&3 && [ "$reply" = "1 OK PING" ]; then exit 0; fi
-           done
-           exit 1 ); then
-        echo "pump stand-in did not answer on /dev/ttyUSB0 (see $run/pumps.log)" >&2
-        return 1
-    fi
+    start_device pumps /dev/ttyUSB0 "1 PING" "1 OK PING" pumps --addresses 1+2 --state "$run/pumps.state"
 }
 
 start_ph() {
     # pH module on /dev/ttyUSB1: reads pH ${OBDEVAN_PH:-7.00}, or the number written to
     # $run/ph.value while that file exists (see DEVICESIM_PH_FILE in env_lines)
     rm -f "$run/ph.value"
-    if [ -L /dev/ttyUSB1 ]; then rm -f /dev/ttyUSB1; fi
-    setsid socat PTY,link=/dev/ttyUSB1,raw,echo=0 \
-        EXEC:"mono $bin/DeviceSim/DeviceSim.exe ph --ph ${OBDEVAN_PH:-7.00} --file $run/ph.value" \
-        </dev/null >"$run/ph.log" 2>&1 &
-    echo $! >"$run/ph.pid"
-    local i
-    for i in $(seq 50); do [ -c /dev/ttyUSB1 ] && break; sleep 0.1; done
-    if [ ! -c /dev/ttyUSB1 ]; then echo "socat made no /dev/ttyUSB1 (see $run/ph.log)" >&2; return 1; fi
-    # A slave fd held open for the stand-in's life, as for the pump line.
-    sleep infinity 3<>/dev/ttyUSB1 </dev/null >/dev/null 2>&1 &
-    echo $! >"$run/ph-holder.pid"
-    # Ready once it identifies itself (the tty is opened in a child, never by this shell).
-    # cat, not bash's read: read -d on a tty turns ICRNL on while it waits, so a CR that
-    # arrives then becomes a line feed.
-    if ! ( exec 3<>/dev/ttyUSB1
-           stty raw -echo <&3 2>/dev/null || true
-           for i in $(seq 40); do
-               printf 'i\r' >&3
-               if { timeout 0.25 cat <&3 || true; } | grep -q 'pH,'; then exit 0; fi
-           done
-           exit 1 ); then
-        echo "pH stand-in did not answer on /dev/ttyUSB1 (see $run/ph.log)" >&2
-        return 1
-    fi
+    start_device ph /dev/ttyUSB1 "i" "pH," ph --ph "${OBDEVAN_PH:-7.00}" --file "$run/ph.value"
 }
 
 start_controller() {
     # temperature controller on $run/tc (not a /dev/ttyUSB* name, so the serial port scans
     # never touch it), reached through libftd2xx.so (FTD2XX_TTY in env_lines); serial number
     # ${OBDEVAN_TC_SERIAL:-0012345}, model 210, type K, starting at 25.0 degrees
-    rm -f "$run/tc"
-    setsid socat PTY,link="$run/tc",raw,echo=0 \
-        EXEC:"mono $bin/DeviceSim/DeviceSim.exe controller --serial ${OBDEVAN_TC_SERIAL:-0012345} --temp 25.0 --setpoint 25.0" \
-        </dev/null >"$run/tc.log" 2>&1 &
-    echo $! >"$run/tc.pid"
-    local i
-    for i in $(seq 50); do [ -c "$run/tc" ] && break; sleep 0.1; done
-    if [ ! -c "$run/tc" ]; then echo "socat made no $run/tc (see $run/tc.log)" >&2; return 1; fi
-    sleep infinity 3<>"$run/tc" </dev/null >/dev/null 2>&1 &
-    echo $! >"$run/tc-holder.pid"
-    # Ready once it answers the identification request "*IDN?" CR.
-    if ! ( exec 3<>"$run/tc"
-           stty raw -echo <&3 2>/dev/null || true
-           for i in $(seq 40); do
-               printf '*IDN?\r' >&3
-               if { timeout 0.25 cat <&3 || true; } | grep -q ':.*-'; then exit 0; fi
-           done
-           exit 1 ); then
-        echo "controller stand-in did not answer on $run/tc (see $run/tc.log)" >&2
-        return 1
-    fi
+    start_device tc "$run/tc" "*IDN?" ":.*-" controller --serial "${OBDEVAN_TC_SERIAL:-0012345}" --temp 25.0 --setpoint 25.0
 }
 
 env_lines() {
