@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Threading
 Imports Xunit.Abstractions
 Imports Xunit.Sdk
 

@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ''' <summary>
 ''' The Concurrent Addition tab (jobs D1-D3) on the stand-in pump line: two grids of steps, one

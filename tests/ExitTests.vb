@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ''' <summary>
 ''' File, Exit closes the shared program, so this collection runs last: DriverTestsFirst orders

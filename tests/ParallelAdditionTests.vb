@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ''' <summary>
 ''' The Parallel Addition tab (jobs E1-E3) on the stand-in pump line: module 1 doses several

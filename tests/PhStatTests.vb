@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Globalization
 
 ''' <summary>
 ''' The pH Stat Program tab with the stand-in pH module on /dev/ttyUSB1 (its reading is the number
@@ -20,7 +18,7 @@ Public Class PhStatTests
     Private Shared Function TimerOn(name As String) As Boolean
         Dim main As ObdeVan.frmMain = App.Form
         Dim p As PropertyInfo = GetType(ObdeVan.frmMain).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        Return UI(Function() CType(p.GetValue(main), Timer).Enabled)
+        Return UI(Function() CType(p.GetValue(main), Windows.Forms.Timer).Enabled)
     End Function
 
     ''' <summary>Sets up the tab as the user does: pump choices by clicking their radio buttons,

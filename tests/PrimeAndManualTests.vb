@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ''' <summary>
 ''' The shared prime box (any tab's Prime Pump and Lines button), the Manual Control tab and the

@@ -1,6 +1,4 @@
 Imports System.IO.Ports
-Imports System.Reflection
-Imports System.Threading
 
 ''' <summary>
 ''' The Program Builder tab (jobs F1-F6) on the stand-in pump line: scripts built from the command

@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ''' <summary>
 ''' The pump driver against the pump line stand-in (stubs/devices.sh start: modules 1 and 2 with

@@ -1,4 +1,3 @@
-Imports System.Threading
 
 ''' <summary>
 ''' The User Suggested tab's reciprocating program (jobs H1-H2) on the stand-in pump line: a step

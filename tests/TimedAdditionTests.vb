@@ -1,4 +1,3 @@
-Imports System.Globalization
 
 ''' <summary>
 ''' The Timed Addition tab's jobs, run from its own controls on the stand-in pump line (modules 1
