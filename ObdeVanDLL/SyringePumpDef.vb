@@ -294,9 +294,7 @@ Public Class SyringePumpDef
     End Property
 
     Public Sub SetSyringeSize(address As Integer, size_ml As Double)
-        For Each a As Integer In Targets(address)
-            Ask(a, "SIZE", Text(size_ml))
-        Next
+        AskEach(address, "SIZE", Text(size_ml))
     End Sub
 
     Public ReadOnly Property PortCount(address As Integer) As Integer
@@ -306,9 +304,7 @@ Public Class SyringePumpDef
     End Property
 
     Public Sub SetPortCount(address As Integer, count As Integer)
-        For Each a As Integer In Targets(address)
-            Ask(a, "PORTS", Text(count))
-        Next
+        AskEach(address, "PORTS", Text(count))
     End Sub
 
     ''' <summary>The pause after withdraw, in ms: the module stays busy this long after an
@@ -318,9 +314,7 @@ Public Class SyringePumpDef
             Return CInt(QueryDouble(address, "PAW?"))
         End Get
         Set(value As Integer)
-            For Each a As Integer In Targets(address)
-                Ask(a, "PAW", Text(value))
-            Next
+            AskEach(address, "PAW", Text(value))
         End Set
     End Property
 
@@ -330,9 +324,7 @@ Public Class SyringePumpDef
             Return QueryDouble(address, "DEFSPEED?")
         End Get
         Set(value As Double)
-            For Each a As Integer In Targets(address)
-                Ask(a, "DEFSPEED", Text(value))
-            Next
+            AskEach(address, "DEFSPEED", Text(value))
         End Set
     End Property
 
@@ -341,9 +333,7 @@ Public Class SyringePumpDef
             Return CInt(QueryDouble(address, "BACKLASH?"))
         End Get
         Set(value As Integer)
-            For Each a As Integer In Targets(address)
-                Ask(a, "BACKLASH", Text(value))
-            Next
+            AskEach(address, "BACKLASH", Text(value))
         End Set
     End Property
 
@@ -353,9 +343,7 @@ Public Class SyringePumpDef
             Return CInt(QueryDouble(address, "HOMEPORT?"))
         End Get
         Set(value As Integer)
-            For Each a As Integer In Targets(address)
-                Ask(a, "HOMEPORT", Text(value))
-            Next
+            AskEach(address, "HOMEPORT", Text(value))
         End Set
     End Property
 
@@ -379,9 +367,7 @@ Public Class SyringePumpDef
     End Function
 
     Public Sub SaveUserVariable(address As Integer, variable As Integer, value As Integer)
-        For Each a As Integer In Targets(address)
-            Ask(a, "USER", Text(variable) & " " & Text(value))
-        Next
+        AskEach(address, "USER", Text(variable) & " " & Text(value))
     End Sub
 
 #End Region
@@ -391,9 +377,7 @@ Public Class SyringePumpDef
     ''' <summary>Sets the rate in ml/min of the following moves; 0 means the default speed.
     ''' Rates outside MinimumRate..MaximumRate are held to the nearer limit by the module.</summary>
     Public Sub Speed(address As Integer, rate As Double)
-        For Each a As Integer In Targets(address)
-            Ask(a, "SPEED", Text(rate))
-        Next
+        AskEach(address, "SPEED", Text(rate))
     End Sub
 
     ''' <summary>Turns the valve to a port (1..PortCount) once the module is idle; with wait set
@@ -453,9 +437,7 @@ Public Class SyringePumpDef
     Public Sub Terminate(address As Integer)
         Interlocked.Increment(terminateCount)
         If line Is Nothing Then Throw New InvalidOperationException("The pump line is not open.")
-        For Each a As Integer In Targets(address)
-            Ask(a, "STOP")
-        Next
+        AskEach(address, "STOP")
     End Sub
 
     ''' <summary>True when the module (address 0: every module) has finished its move,
@@ -547,9 +529,7 @@ Public Class SyringePumpDef
     ''' <summary>Turns a user output (1-3; 5 is the 120 V outlet) on or off.</summary>
     Public Sub SetUserOutput(address As Integer, output As Integer, state As OutputStates)
         Dim isOn As Boolean = state = OutputStates.On OrElse state = OutputStates.High OrElse state = OutputStates.ActiveLow
-        For Each a As Integer In Targets(address)
-            Ask(a, "OUT", Text(output) & If(isOn, " 1", " 0"))
-        Next
+        AskEach(address, "OUT", Text(output) & If(isOn, " 1", " 0"))
     End Sub
 
     ''' <summary>A digital input: 1 high, 0 low.</summary>
@@ -640,6 +620,13 @@ Public Class SyringePumpDef
     Private Shared Function ParseDouble(value As String) As Double
         Return Double.Parse(value, NumberStyles.Float, CultureInfo.InvariantCulture)
     End Function
+
+    ''' <summary>Sends the command to the module, or to every found module for address 0.</summary>
+    Private Sub AskEach(address As Integer, command As String, Optional args As String = "")
+        For Each a As Integer In Targets(address)
+            Ask(a, command, args)
+        Next
+    End Sub
 
     ''' <summary>One exchange; the reply's values. Throws when the module does not answer.</summary>
     Private Function Ask(address As Integer, command As String, Optional args As String = "") As String
