@@ -290,8 +290,6 @@ Partial Public Class frmMain
     ''' with the columns time in seconds, volume dispensed and temperature. Turning it off only
     ''' marks logging inactive.
     ''' </summary>
-    Private TimedLogSecond As Integer = -1
-
     Private Sub mnuTimedLogging_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTimedLogging.Click
 
         Dim TempStr As String
@@ -313,6 +311,8 @@ Partial Public Class frmMain
         End If
 
     End Sub
+
+    Private TimedLogSecond As Integer = -1
 
     ''' <summary>
     ''' While a timed addition runs with logging on, each change of the delivered volume shown
