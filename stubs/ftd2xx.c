@@ -11,8 +11,8 @@
  *
  * Both are read again at every FT_CreateDeviceInfoList and FT_Open call, so a process can
  * change them (setenv) while it runs. The device reports ID 0x0403A988, type FT_DEVICE_232R.
- * Baud rate, data characteristics and flow control are recorded; on a pseudo-terminal they
- * have no effect. FT_Read waits up to the read timeout from FT_SetTimeouts (0: no limit, the
+ * Baud rate, data characteristics and flow control are checked and accepted; on a
+ * pseudo-terminal they have no effect. FT_Read waits up to the read timeout from FT_SetTimeouts (0: no limit, the
  * library's default) for the bytes asked for. Like the real library, a device already open
  * cannot be opened again (FT_DEVICE_NOT_OPENED) until it is unplugged: here, until its tty
  * hangs up or the tty setting names another tty. There is no FT_Close because the program never
@@ -61,7 +61,6 @@ struct device {
     int fd;                 /* -1 while closed */
     ULONG read_timeout_ms;  /* 0: wait without limit */
     ULONG write_timeout_ms;
-    ULONG baud;
 };
 
 /* The open device, or NULL. Each FT_Open makes a new one, so a handle from before an unplug
@@ -186,7 +185,6 @@ FT_STATUS FT_Open(int deviceNumber, FT_HANDLE *pHandle)
     struct device *d = calloc(1, sizeof *d);
     if (!d) { close(fd); return FT_DEVICE_NOT_OPENED; }
     d->fd = fd;
-    d->baud = 9600;
     open_dev = d;
     *pHandle = (FT_HANDLE)d;
     return FT_OK;
@@ -197,7 +195,6 @@ FT_STATUS FT_SetBaudRate(FT_HANDLE ftHandle, ULONG dwBaudRate)
     struct device *d = from_handle(ftHandle);
     if (!d) return FT_INVALID_HANDLE;
     if (dwBaudRate < 183 || dwBaudRate > 3000000) return FT_INVALID_BAUD_RATE;
-    d->baud = dwBaudRate;
     return FT_OK;
 }
 

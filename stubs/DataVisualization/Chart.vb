@@ -63,7 +63,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Using fg As New SolidBrush(ForeColor)
                 For i As Integer = 0 To Series.Count - 1
                     Dim y As Integer = box.Top + 3 + i * lineH + lineH \ 2
-                    Using pen As New Pen(SeriesColor(Series(i)), Math.Max(2, Series(i).BorderWidth))
+                    Using pen As New Pen(Series(i).Color, Math.Max(2, Series(i).BorderWidth))
                         g.DrawLine(pen, box.Left + 5, y, box.Left + 23, y)
                     End Using
                     g.DrawString(Series(i).Name, Font, fg, box.Left + 27, y - Font.Height \ 2)
@@ -75,22 +75,17 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Private Sub DrawArea(g As Graphics, area As ChartArea, r As Rectangle)
             Dim mine As New List(Of Series)
             For Each s As Series In Series
-                If s.ChartArea = area.Name OrElse (s.ChartArea = "" AndAlso area Is ChartAreas(0)) Then mine.Add(s)
+                If s.ChartArea = area.Name Then mine.Add(s)
             Next
             Dim xs = AxisScale(area.AxisX, mine, True), ys = AxisScale(area.AxisY, mine, False)
 
-            ' The plot rectangle: InnerPlotPosition gives it in percent of the area, else leave margins.
-            Dim p As RectangleF, ip As ElementPosition = area.InnerPlotPosition
-            If ip.Auto Then
-                p = RectangleF.FromLTRB(r.Left + 60, r.Top + 10, r.Right - 15, r.Bottom - 2 * Font.Height - 14)
-            Else
-                p = New RectangleF(r.X + r.Width * ip.X / 100, r.Y + r.Height * ip.Y / 100, r.Width * ip.Width / 100, r.Height * ip.Height / 100)
-            End If
+            ' The plot rectangle: InnerPlotPosition gives it in percent of the area.
+            Dim ip As ElementPosition = area.InnerPlotPosition
+            Dim p As New RectangleF(r.X + r.Width * ip.X / 100, r.Y + r.Height * ip.Y / 100, r.Width * ip.Width / 100, r.Height * ip.Height / 100)
             If p.Width < 2 OrElse p.Height < 2 Then Return
             Dim mapX = Function(v As Double) CSng(Math.Max(-100000, Math.Min(100000, p.Left + (v - xs.Min) / (xs.Max - xs.Min) * p.Width)))
             Dim mapY = Function(v As Double) CSng(Math.Max(-100000, Math.Min(100000, p.Bottom - (v - ys.Min) / (ys.Max - ys.Min) * p.Height)))
 
-            Dim labelW As Single = 0
             Using grid As New Pen(Color.LightGray), fg As New SolidBrush(ForeColor)
                 For Each v As Double In Ticks(xs.Min, xs.Max, xs.Interval)
                     Dim x As Single = mapX(v), t As String = Label(v, xs.Interval, area.AxisX)
@@ -101,7 +96,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 For Each v As Double In Ticks(ys.Min, ys.Max, ys.Interval)
                     Dim y As Single = mapY(v), t As String = Label(v, ys.Interval, area.AxisY)
                     Dim sz As SizeF = g.MeasureString(t, Font)
-                    labelW = Math.Max(labelW, sz.Width)
                     g.DrawLine(grid, p.Left, y, p.Right, y)
                     g.DrawLine(Pens.Black, p.Left - 4, y, p.Left, y)
                     g.DrawString(t, Font, fg, p.Left - 5 - sz.Width, Math.Max(r.Top, y - sz.Height / 2))
@@ -113,13 +107,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                     Dim w As Single = g.MeasureString(area.AxisX.Title, Font).Width
                     g.DrawString(area.AxisX.Title, Font, fg, p.Left + (p.Width - w) / 2, p.Bottom + Font.Height + 8)
                 End If
-                If area.AxisY.Title <> "" Then
-                    Dim state As GraphicsState = g.Save()
-                    g.TranslateTransform(Math.Max(r.Left, p.Left - 8 - labelW - Font.Height), p.Top + p.Height / 2)
-                    g.RotateTransform(-90)
-                    g.DrawString(area.AxisY.Title, Font, fg, -g.MeasureString(area.AxisY.Title, Font).Width / 2, 0)
-                    g.Restore(state)
-                End If
             End Using
 
             ' Each series is a polyline through its points, clipped to the plot rectangle.
@@ -128,11 +115,10 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             For Each s As Series In mine
                 Dim pts As New List(Of PointF)
                 For Each d As DataPoint In s.Points
-                    Dim y As Double = If(d.YValues Is Nothing OrElse d.YValues.Length = 0, Double.NaN, d.YValues(0))
-                    If Finite(d.XValue) AndAlso Finite(y) Then pts.Add(New PointF(mapX(d.XValue), mapY(y)))
+                    If Finite(d.XValue) AndAlso Finite(d.YValues(0)) Then pts.Add(New PointF(mapX(d.XValue), mapY(d.YValues(0))))
                 Next
                 If pts.Count >= 2 Then
-                    Using pen As New Pen(SeriesColor(s), Math.Max(1, s.BorderWidth))
+                    Using pen As New Pen(s.Color, Math.Max(1, s.BorderWidth))
                         g.DrawLines(pen, pts.ToArray())
                     End Using
                 End If
@@ -146,7 +132,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Dim lo As Double = Double.PositiveInfinity, hi As Double = Double.NegativeInfinity
             For Each s As Series In list
                 For Each d As DataPoint In s.Points
-                    Dim v As Double = If(isX, d.XValue, If(d.YValues Is Nothing OrElse d.YValues.Length = 0, Double.NaN, d.YValues(0)))
+                    Dim v As Double = If(isX, d.XValue, d.YValues(0))
                     If Finite(v) Then lo = Math.Min(lo, v) : hi = Math.Max(hi, v)
                 Next
             Next
@@ -182,10 +168,6 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
         Private Shared Function Finite(v As Double) As Boolean
             Return Not Double.IsNaN(v) AndAlso Not Double.IsInfinity(v)
-        End Function
-
-        Private Shared Function SeriesColor(s As Series) As Color
-            Return If(s.Color.IsEmpty, Color.Blue, s.Color)
         End Function
     End Class
 

@@ -10,13 +10,11 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     End Enum
 
     Public Enum ChartValueType
-        Auto
         [Double]
     End Enum
 
     Public Enum IntervalAutoMode
         FixedCount
-        VariableCount
     End Enum
 
     ''' <summary>Something with a name that a Chart keeps in one of its collections.</summary>
@@ -50,9 +48,10 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         End Sub
     End Class
 
-    ''' <summary>Percent (0-100) position of a plot inside its chart area; Auto lets the chart choose.</summary>
+    ''' <summary>Percent (0-100) position of a plot inside its chart area (the designer code turns
+    ''' Auto off and gives it).</summary>
     Public Class ElementPosition
-        Public Property Auto As Boolean = True
+        Public Property Auto As Boolean
         Public Property X As Single
         Public Property Y As Single
         Public Property Width As Single
@@ -71,7 +70,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property Minimum As Double = Double.NaN
         ''' <summary>Distance between labels; 0 (the default) means choose one.</summary>
         Public Property Interval As Double
-        Public Property IntervalAutoMode As IntervalAutoMode = IntervalAutoMode.FixedCount
+        Public Property IntervalAutoMode As IntervalAutoMode
         Public Property LabelStyle As New LabelStyle
     End Class
 
@@ -90,10 +89,10 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Inherits ChartElement
         Public Property ChartArea As String = ""
         Public Property ChartType As SeriesChartType = SeriesChartType.Line
-        Public Property Color As Color = Color.Empty
+        Public Property Color As Color
         Public Property BorderWidth As Integer = 1
         Public Property Legend As String = ""
-        Public Property XValueType As ChartValueType = ChartValueType.Auto
+        Public Property XValueType As ChartValueType
         Public ReadOnly Property Points As DataPointCollection
 
         Public Sub New()

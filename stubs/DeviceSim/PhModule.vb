@@ -6,19 +6,18 @@
 '
 '   i              "?I,pH,1.0"                       identification, contains "pH,"
 '   R              the reading, e.g. "7.000"          three decimals, invariant culture
-'   RT,<t>         sets the temperature, then the reading
-'   T,<t>          sets the temperature               (T,? answers "?T,<t>")
-'   Cal,mid|low|high,<pH>  records a calibration point (pH 0 to 14, else *ER)
-'   Cal,clear      forgets the points                 (Cal,? answers "?Cal,<points>")
+'   RT,<t>         the temperature, then the reading
+'   T,<t>          the temperature
+'   Cal,mid|low|high,<pH>  a calibration point (pH 0 to 14, else *ER)
 '   *OK,1 / *OK,0  response codes on / off
 ' While response codes are on (the default), a setting or calibration command answers "*OK" and
 ' a command it cannot read answers "*ER"; while they are off those answers are not sent.
-' Readings, identification and queries never add a response code.
+' Readings and identification never add a response code.
 '
 ' The reading is the solution's pH, taken from a setting: --ph 7.00 (default 7.00), or, with
 ' --file PATH, the number in that file, read again for every reading (the --ph value while the
 ' file is missing or holds no number), so a test can change it while the stand-in runs. The
-' temperature and calibration points are kept but do not change the reading.
+' temperature and calibration points are checked but do not change the reading.
 Imports System.IO
 Imports System.Globalization
 Imports System.Text
@@ -28,9 +27,7 @@ Module PhModule
     Private ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
     Private DefaultpH As Double = 7.0
     Private ReadingFile As String = Nothing
-    Private Temperature As Double = 25.0
     Private ResponseCodes As Boolean = True
-    Private ReadOnly CalibrationPoints As New Dictionary(Of String, Double)
     Private Output As Stream
 
     Function Run(args As String()) As Integer
@@ -104,32 +101,20 @@ Module PhModule
                 Answer(Reading().ToString("0.000", Inv))
             Case "RT"
                 If parts.Length = 2 AndAlso TryNumber(parts(1), v) Then
-                    Temperature = v
                     Answer(Reading().ToString("0.000", Inv))
                 Else
                     Er()
                 End If
             Case "T"
-                If parts.Length = 2 AndAlso parts(1).Trim() = "?" Then
-                    Answer("?T," & Temperature.ToString("0.0", Inv))
-                ElseIf parts.Length = 2 AndAlso TryNumber(parts(1), v) Then
-                    Temperature = v
+                If parts.Length = 2 AndAlso TryNumber(parts(1), v) Then
                     Ok()
                 Else
                     Er()
                 End If
             Case "CAL"
                 Dim what = If(parts.Length > 1, parts(1).Trim().ToLowerInvariant(), "")
-                If parts.Length = 2 AndAlso what = "?" Then
-                    Answer("?Cal," & CalibrationPoints.Count.ToString(Inv))
-                ElseIf parts.Length = 2 AndAlso what = "clear" Then
-                    CalibrationPoints.Clear()
-                    Ok()
-                ElseIf parts.Length = 3 AndAlso (what = "mid" OrElse what = "low" OrElse what = "high") _
+                If parts.Length = 3 AndAlso (what = "mid" OrElse what = "low" OrElse what = "high") _
                         AndAlso TryNumber(parts(2), v) AndAlso v >= 0 AndAlso v <= 14 Then
-                    ' A midpoint starts a new calibration, as it forgets the other points.
-                    If what = "mid" Then CalibrationPoints.Clear()
-                    CalibrationPoints(what) = v
                     Ok()
                 Else
                     Er()
@@ -140,8 +125,6 @@ Module PhModule
                     Ok()
                 ElseIf parts.Length = 2 AndAlso parts(1).Trim() = "0" Then
                     ResponseCodes = False
-                ElseIf parts.Length = 2 AndAlso parts(1).Trim() = "?" Then
-                    Answer("?*OK," & If(ResponseCodes, "1", "0"))
                 Else
                     Er()
                 End If

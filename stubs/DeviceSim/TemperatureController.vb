@@ -12,21 +12,16 @@
 '   CRC get no answer; bytes of a frame more than 100 ms apart start a new frame.
 '     3  read holding registers (start, count 1..16): address, 3, 2*count, values high byte
 '        first, CRC. Register 28 is the process temperature and 127 the setpoint, both signed
-'        tenths of a degree; any other register reads as last written (0 before).
+'        tenths of a degree; any other register reads 0.
 '     6  write one register (register, value): the reply echoes the frame. Writing 5 and then 0
 '        to &H0300 and &H1500 enters program mode, 6 and then 0 to &H0300 and &H1600 leaves it.
-'        Other registers may only be written in program mode; outside it the reply is the
-'        exception address, &H86, 4, CRC.
-'     5  write one bit (offset, &HFF00 or 0): the reply echoes the frame; program mode needed
-'        as for function 6.
-'     1  read bits (offset, count 1..8): address, 1, 1, the bits in one byte, CRC.
+'        The setpoint may only be written in program mode; outside it, and for any other
+'        register, the reply is the exception address, &H86, 4, CRC.
 '   Another function gets the exception address, function+&H80, 1, CRC.
-' * Temperature. It moves toward the setpoint as a first-order lag with time constant --tau
-'   seconds (default 3), its rate capped at --rate degrees per second (default 5), computed
-'   from the clock at each read.
+' * Temperature. It moves toward the setpoint as a first-order lag with a time constant of 3
+'   seconds, its rate capped at 5 degrees per second, computed from the clock at each read.
 '
-' Options: --serial 0012345 --model 210 --sensor K --meters 1 --date 061524 --address 1
-'          --temp 25.0 (starting temperature) --setpoint 25.0 --tau 3 --rate 5
+' Options: --serial 0012345 --temp 25.0 (starting temperature) --setpoint 25.0
 Imports System.IO
 Imports System.Threading
 Imports System.Collections.Concurrent
@@ -37,21 +32,19 @@ Module TemperatureController
     Private Const TemperatureRegister As Integer = 28
     Private Const SetpointRegister As Integer = 127
 
+    Private Const Model As String = "210"
+    Private Const Sensor As String = "K"
+    Private Const Meters As String = "1"
+    Private Const BuildDate As String = "061524"
+    Private Const Address As Integer = 1
+    Private Const Tau As Double = 3.0
+    Private Const MaxRate As Double = 5.0
     Private Serial As String = "0012345"
-    Private Model As String = "210"
-    Private Sensor As String = "K"
-    Private Meters As String = "1"
-    Private BuildDate As String = "061524"
-    Private Address As Integer = 1
-    Private Tau As Double = 3.0
-    Private MaxRate As Double = 5.0
 
-    ' The state: temperature at LastUpdate, setpoint, other registers and bits, program mode.
+    ' The state: temperature at LastUpdate, setpoint, program mode.
     Private Temperature As Double = 25.0
     Private Setpoint As Double = 25.0
     Private LastUpdate As DateTime
-    Private ReadOnly Registers As New Dictionary(Of Integer, Integer)
-    Private ReadOnly Bits As New Dictionary(Of Integer, Boolean)
     Private ProgramMode As Boolean
     ' Value 5 (enter) or 6 (leave) last written to &H0300, waiting for its second write.
     Private ModeStep As Integer
@@ -64,15 +57,8 @@ Module TemperatureController
             Dim v = args(i + 1)
             Select Case args(i)
                 Case "--serial" : Serial = v
-                Case "--model" : Model = v
-                Case "--sensor" : Sensor = v
-                Case "--meters" : Meters = v
-                Case "--date" : BuildDate = v
-                Case "--address" : Address = Integer.Parse(v, inv)
                 Case "--temp" : Temperature = Double.Parse(v, inv)
                 Case "--setpoint" : Setpoint = Double.Parse(v, inv)
-                Case "--tau" : Tau = Double.Parse(v, inv)
-                Case "--rate" : MaxRate = Double.Parse(v, inv)
                 Case Else
                     Console.Error.WriteLine("controller: unknown option " & args(i))
                     Return 2
@@ -174,7 +160,7 @@ Module TemperatureController
         Dim dt = (now - LastUpdate).TotalSeconds
         LastUpdate = now
         If dt <= 0 Then Exit Sub
-        Dim target = Temperature + (Setpoint - Temperature) * (1 - Math.Exp(-dt / Math.Max(Tau, 0.001)))
+        Dim target = Temperature + (Setpoint - Temperature) * (1 - Math.Exp(-dt / Tau))
         Dim maxStep = MaxRate * dt
         Dim change = Math.Max(-maxStep, Math.Min(maxStep, target - Temperature))
         Temperature += change
@@ -192,9 +178,7 @@ Module TemperatureController
             Case SetpointRegister
                 Return Tenths(Setpoint)
             Case Else
-                Dim v As Integer
-                Registers.TryGetValue(register, v)
-                Return v
+                Return 0
         End Select
     End Function
 
@@ -218,19 +202,6 @@ Module TemperatureController
             Case 6
                 If Not WriteRegister(a, v) Then Reply(WithCrc(Bytes(f(0), &H86, 4))) : Exit Sub
                 Reply(f)
-            Case 5
-                If v <> &HFF00 AndAlso v <> 0 Then Reply(WithCrc(Bytes(f(0), &H85, 3))) : Exit Sub
-                If Not ProgramMode Then Reply(WithCrc(Bytes(f(0), &H85, 4))) : Exit Sub
-                Bits(a) = (v = &HFF00)
-                Reply(f)
-            Case 1
-                If v < 1 OrElse v > 8 Then Reply(WithCrc(Bytes(f(0), &H81, 3))) : Exit Sub
-                Dim value As Integer = 0
-                For k = 0 To v - 1
-                    Dim bit As Boolean
-                    If Bits.TryGetValue(a + k, bit) AndAlso bit Then value = value Or (1 << k)
-                Next
-                Reply(WithCrc(Bytes(f(0), 1, 1, value)))
             Case Else
                 Reply(WithCrc(Bytes(f(0), func Or &H80, 1)))
         End Select
@@ -251,16 +222,9 @@ Module TemperatureController
                 ModeStep = 0
                 Return True
         End Select
-        If Not ProgramMode Then Return False
-        Dim signed As Integer = If(value >= &H8000, value - &H10000, value)
-        If register = SetpointRegister Then
-            Advance()
-            Setpoint = signed / 10.0
-        ElseIf register = TemperatureRegister Then
-            Return False
-        Else
-            Registers(register) = signed
-        End If
+        If Not ProgramMode OrElse register <> SetpointRegister Then Return False
+        Advance()
+        Setpoint = If(value >= &H8000, value - &H10000, value) / 10.0
         Return True
     End Function
 
