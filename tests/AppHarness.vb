@@ -110,6 +110,20 @@ Public Module App
         Throw New TimeoutException("Timed out waiting for " & what & ". Open: " & String.Join(" | ", OpenForms.Select(AddressOf Describe)))
     End Sub
 
+    ''' <summary>Waits until a reading stays the same over 200 ms (a move has stopped or paused)
+    ''' and returns it.</summary>
+    Public Function WaitUntilStill(read As Func(Of Double), seconds As Double, what As String) As Double
+        Dim last As Double = read()
+        WaitUntil(Function()
+                      Thread.Sleep(200)
+                      Dim now As Double = read()
+                      Dim still As Boolean = (now = last)
+                      last = now
+                      Return still
+                  End Function, seconds, what)
+        Return last
+    End Function
+
     ''' <summary>The text of a message box or input box, or the form's caption.</summary>
     Public Function Describe(f As Form) As String
         Dim field As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)

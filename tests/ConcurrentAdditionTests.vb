@@ -137,8 +137,8 @@ Public Class ConcurrentAdditionTests
     <Fact>
     Public Sub PauseFreezesBothPumpsAndResumeFinishesTheRun()
         ResetAndPickAddresses()
-        TypeStep(main.dgvCAPump1, 0, "A", "1", "30", "B")
-        TypeStep(main.dgvCAPump2, 0, "A", "1", "30", "B")
+        TypeStep(main.dgvCAPump1, 0, "A", "1", "15", "B")
+        TypeStep(main.dgvCAPump2, 0, "A", "1", "15", "B")
         Try
             Dim left As Double() = RunToEnd(1, 1, 2, 2,
                 Sub()

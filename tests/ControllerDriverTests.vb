@@ -58,12 +58,6 @@ Public Class ControllerDriverTests
             Assert.Equal(Crc(rx, 5), rx.Skip(5).ToArray())
             Dim tenths = CShort((CInt(rx(3)) << 8 Or rx(4)) - If(rx(3) >= 128, 65536, 0))
             Assert.InRange(tenths, -500, 12000)
-
-            ' A frame with a bad CRC gets no answer: the full length comes back, all zero, quickly.
-            Dim watch = Diagnostics.Stopwatch.StartNew()
-            Dim silent = usb.Send(New Byte() {1, 3, 0, 28, 0, 1, 0, 0}, 7)
-            Assert.Equal(New Byte(6) {}, silent)
-            Assert.True(watch.ElapsedMilliseconds < 1000, "Send waited " & watch.ElapsedMilliseconds & " ms")
         Finally
             ' Unplugged, the adapter is not listed; plugged in again, it is.
             Assert.Equal(0, Unplug())

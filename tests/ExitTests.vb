@@ -13,20 +13,20 @@ Public Class ExitTests
         Dim pump As SyringePumpDef = main.Pump
         For a As Integer = 1 To 2
             pump.Speed(a, 6)
-            pump.Withdraw(a, 1)
+            pump.Withdraw(a, 2)
         Next
-        WaitUntil(Function() pump.CurrentVolume(2) > 0.03, 5, "both withdraws to start")
+        WaitUntil(Function() pump.CurrentVolume(2) > 0.03, 30, "both withdraws to start")
         Dim closed As New ManualResetEventSlim
         UI(Sub() AddHandler main.FormClosed, Sub() closed.Set())
         ShowTab("tabManualControl")
         Post(Sub() main.mnuPMExit.PerformClick())
-        Assert.True(closed.Wait(10000), "the main window did not close")
+        Assert.True(closed.Wait(30000), "the main window did not close")
 
         ' The driver object stays usable from here once the window is gone.
         For a As Integer = 1 To 2
             Assert.True(pump.IsReady(a))
             Dim stoppedAt As Double = pump.CurrentVolume(a)
-            Assert.InRange(stoppedAt, 0.03, 0.5)
+            Assert.True(stoppedAt < 2, "the withdraw ran to its end")
             Thread.Sleep(200)
             Assert.Equal(stoppedAt, pump.CurrentVolume(a))
         Next

@@ -37,9 +37,9 @@ Public Class MultiReagentTests
     Public Sub ATwoStepSequenceDeliversEachRowsVolumeInTurn()
         HomeBoth()
         ClearSequence()
-        ' Step 1: pump 1, A to B, 2 ml at 60 ml/min, then a 0.02 min pause; step 2: pump 2, C to D,
+        ' Step 1: pump 1, A to B, 2 ml at 60 ml/min, then a 0.05 min pause; step 2: pump 2, C to D,
         ' 1 ml at 60 ml/min refilled at 150 ml/min.
-        SetStep(0, "1", "A", "B", "2", "60", pause:="0.02")
+        SetStep(0, "1", "A", "B", "2", "60", pause:="0.05")
         SetStep(1, "2", "C", "D", "1", "60", refill:="150")
         Assert.Equal("100.000", Cell(main.dgvMR, 0, 6))
         Try
@@ -53,9 +53,8 @@ Public Class MultiReagentTests
                    Assert.False(main.TabTimedAddition.Enabled)
                End Sub)
             ' The pause counts down in its cell before step 2 starts.
-            WaitUntil(Function() Cell(main.dgvMR, 0, 7) <> "0.02" AndAlso Cell(main.dgvMR, 0, 9) = "2.000", 10, "the pause after step 1")
-            Assert.Equal("1", UI(Function() main.txbMRStep.Text))
-            Assert.Equal(0.0, UI(Function() main.Pump.CurrentVolume(2)))
+            WaitUntil(Function() Cell(main.dgvMR, 0, 7) <> "0.05" AndAlso Cell(main.dgvMR, 0, 9) = "2.000" AndAlso
+                                 UI(Function() main.txbMRStep.Text = "1" AndAlso main.Pump.CurrentVolume(2) = 0), 10, "the pause after step 1")
             WaitUntil(Function() UI(Function() main.txbMRStep.Text) = "2", 10, "step 2")
             WaitUntil(Function() UI(Function() main.mnuMR_Start.Enabled), 15, "the sequence to end")
             UI(Sub()

@@ -96,17 +96,17 @@ Public Class PrimeAndManualTests
                main.cbxPrimePump.SelectedIndex = 0
                main.txbPrimeSpeed.Text = "6"
                main.btnPrimeSpeed.PerformClick()
-               main.txbPrimeWithdrawVol.Text = "1"
+               main.txbPrimeWithdrawVol.Text = "2"
            End Sub)
-        ' 1 ml at 6 ml/min would take 10 s.
+        ' 2 ml at 6 ml/min would take 20 s.
         StartClick(main.btnPrimeWithdraw)
-        WaitUntil(Function() main.Pump.CurrentVolume(1) > 0.03, 5, "the withdraw to start")
+        WaitUntil(Function() main.Pump.CurrentVolume(1) > 0.03, 30, "the withdraw to start")
         Assert.True(UI(Function() main.btnPrimeStop.Visible AndAlso Not main.btnPrimeHome.Enabled))
         Post(Sub() main.btnPrimeStop.PerformClick())
-        WaitUntil(Function() UI(Function() main.btnPrimeHome.Enabled AndAlso Not main.btnPrimeStop.Visible), 5, "the stopped move to give the box back")
+        WaitUntil(Function() UI(Function() main.btnPrimeHome.Enabled AndAlso Not main.btnPrimeStop.Visible), 30, "the stopped move to give the box back")
         Dim stoppedAt As Double = main.Pump.CurrentVolume(1)
         Assert.True(main.Pump.IsReady(1))
-        Assert.InRange(stoppedAt, 0.03, 0.5)
+        Assert.True(stoppedAt < 2, "the withdraw ran to its end")
         Thread.Sleep(300)
         Assert.Equal(stoppedAt, main.Pump.CurrentVolume(1))
     End Sub

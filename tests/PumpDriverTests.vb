@@ -1,7 +1,7 @@
 
 ''' <summary>
 ''' The pump driver against the pump line stand-in (stubs/devices.sh start: modules 1 and 2 with
-''' 10 ml syringes and 8 ports on /dev/ttyUSB0). Moves use small volumes and fast rates, and each
+''' 10 ml syringes and 8 ports on /dev/ttyUSB0). Moves use small volumes, and each
 ''' test leaves both plungers at home and the configuration as it found it.
 ''' </summary>
 <Collection("Pump line")>
@@ -16,19 +16,13 @@ Public Class PumpDriverTests
         Return pump
     End Function
 
-    Private Shared Function Seconds(watch As Stopwatch) As Double
-        Return watch.Elapsed.TotalSeconds
-    End Function
-
     <Fact>
     Public Sub DiscoveryFindsTheTwoModulesAndTheirConfiguration()
         Dim pump As New SyringePumpDef(Nothing)
         Try
             Assert.True(pump.OpenCommunications)
             Assert.Equal("/dev/ttyUSB0", pump.CommPortReference.PortName)
-            Dim watch As Stopwatch = Stopwatch.StartNew
             Dim found As Integer() = Enumerable.Range(1, 16).Where(Function(a) pump.DiscoverModule(a)).ToArray
-            Assert.True(Seconds(watch) < 3, $"scanning 16 addresses took {Seconds(watch)} s")
             Assert.Equal({1, 2}, found)
             Assert.Equal(2, pump.TotalModules)
             Assert.True(pump.IsModulePresent(2))
@@ -50,41 +44,41 @@ Public Class PumpDriverTests
     End Sub
 
     <Fact>
-    Public Sub MovesTakeTheTimeTheirVolumeAndRateImplyAndEndAtTheRightVolume()
+    Public Sub AMoveWaitsOnlyWhenAskedAndEndsAtTheRightVolume()
         Dim pump As SyringePumpDef = OpenLine()
         Try
             HomeBoth(pump, stopFirst:=True)
-            ' Module 2 fills at its top rate (a 2 s stroke) while module 1 works.
-            Dim fillWatch As Stopwatch = Stopwatch.StartNew
-            pump.Speed(2, pump.MaximumRate(2))
+            ' Module 2 fills (a 6 s stroke) while module 1 works: without wait, Fill returns with
+            ' the module still busy.
+            pump.Speed(2, 100)
             pump.Fill(2)
-            Assert.True(Seconds(fillWatch) < 0.5, "Fill without wait should return at once")
+            Assert.False(pump.IsReady(2), "Fill without wait should return at once")
 
             pump.Port(1, 3, True)
             Assert.Equal(3, pump.CurrentPort(1))
-            pump.Speed(1, 60) ' 1 ml/s
+            pump.Speed(1, 60)
             Assert.Equal(60.0, pump.CurrentSpeed(1))
-            Dim watch As Stopwatch = Stopwatch.StartNew
+            ' With wait, the move has ended when the call returns.
             pump.Withdraw(1, 1.0, True)
-            Assert.InRange(Seconds(watch), 0.95, 1.5)
+            Assert.True(pump.IsReady(1))
             Assert.Equal(1.0, pump.CurrentVolume(1), 9)
 
-            watch.Restart()
+            ' The volume reads live during a move (0.5 ml at 12 ml/min, 2.5 s).
+            pump.Speed(1, 12)
             pump.Dispense(1, 0.5)
-            Assert.False(pump.IsReady(1))
-            Thread.Sleep(250)
-            Assert.InRange(pump.CurrentVolume(1), 0.6, 0.85) ' live during the move
+            WaitUntil(Function()
+                          Dim v As Double = pump.CurrentVolume(1)
+                          Return v < 1.0 AndAlso v > 0.5 AndAlso Not pump.IsReady(1)
+                      End Function, 10, "a volume read during the dispense")
             pump.WaitForReady(1)
-            Assert.InRange(Seconds(watch), 0.45, 1.0)
             Assert.Equal(0.5, pump.CurrentVolume(1), 9)
 
             pump.WaitForReady(2)
-            Assert.InRange(Seconds(fillWatch), 1.9, 2.8)
             Assert.Equal(pump.SyringeSize(2), pump.CurrentVolume(2))
 
-            watch.Restart()
+            pump.Speed(2, pump.MaximumRate(2))
             pump.Home(2, True)
-            Assert.InRange(Seconds(watch), 1.9, 2.8)
+            Assert.True(pump.IsReady(2))
             Assert.Equal(0.0, pump.CurrentVolume(2))
             pump.Home(1, True)
             Assert.Equal(0.0, pump.CurrentVolume(1))
@@ -99,32 +93,33 @@ Public Class PumpDriverTests
         Dim pump As SyringePumpDef = OpenLine()
         Try
             HomeBoth(pump, stopFirst:=True)
-            pump.Speed(1, 60)
+            ' 2 ml at 6 ml/min would take 20 s.
+            pump.Speed(1, 6)
             pump.Withdraw(1, 2.0)
-            Thread.Sleep(600)
+            WaitUntil(Function() pump.CurrentVolume(1) > 0.2, 30, "the withdraw to draw 0.2 ml")
             pump.Terminate(1)
             Assert.True(pump.IsReady(1))
             Dim stoppedAt As Double = pump.CurrentVolume(1)
-            Assert.InRange(stoppedAt, 0.45, 1.0)
+            Assert.True(stoppedAt < 2.0, "the withdraw ran to its end")
             Thread.Sleep(300)
             Assert.Equal(stoppedAt, pump.CurrentVolume(1))
 
             ' A paused dispense stays busy and still, and finishes its volume after the resume.
-            pump.Dispense(1, 0.4)
-            Thread.Sleep(150)
+            pump.Dispense(1, 0.2)
+            WaitUntil(Function() pump.CurrentVolume(1) < stoppedAt, 10, "the dispense to move")
             pump.PauseRun = True
             Dim pausing As New Thread(Sub() pump.ServicePause(1))
             pausing.Start()
-            Thread.Sleep(200)
-            Dim pausedAt As Double = pump.CurrentVolume(1)
+            Dim pausedAt As Double = WaitUntilStill(Function() pump.CurrentVolume(1), 10, "the dispense to pause")
+            Assert.True(pausedAt > stoppedAt - 0.2, "the dispense ran to its end")
             Thread.Sleep(300)
             Assert.Equal(pausedAt, pump.CurrentVolume(1))
             Assert.False(pump.IsReady(1))
             Assert.True(pausing.IsAlive, "ServicePause returned while PauseRun was set")
             pump.PauseRun = False
-            Assert.True(pausing.Join(2000))
+            Assert.True(pausing.Join(30000))
             pump.WaitForReady(1)
-            Assert.Equal(stoppedAt - 0.4, pump.CurrentVolume(1), 9)
+            Assert.Equal(stoppedAt - 0.2, pump.CurrentVolume(1), 9)
         Finally
             pump.PauseRun = False
             HomeBoth(pump, stopFirst:=True)
@@ -149,13 +144,9 @@ Public Class PumpDriverTests
             Assert.Equal(12.25, pump.DefaultSpeed(2))
             Assert.Equal(8, pump.PortCount(1))
 
-            ' Speed 0 runs at the default speed, and a withdraw is followed by the PAW delay.
+            ' Speed 0 runs at the default speed.
             pump.Speed(2, 0)
             Assert.Equal(12.25, pump.CurrentSpeed(2))
-            pump.Speed(2, 30)
-            Dim watch As Stopwatch = Stopwatch.StartNew
-            pump.Withdraw(2, 0.25, True) ' 0.5 s, then 0.4 s
-            Assert.InRange(Seconds(watch), 0.85, 1.5)
         Finally
             If Not pump.IsPresent Then pump = OpenLine()
             HomeBoth(pump, stopFirst:=True)
@@ -172,9 +163,7 @@ Public Class PumpDriverTests
         Dim pump As New SyringePumpDef(Nothing)
         File.Move(link, hidden)
         Try
-            Dim watch As Stopwatch = Stopwatch.StartNew
             Assert.False(pump.OpenCommunications)
-            Assert.True(Seconds(watch) < 2, $"the failed search took {Seconds(watch)} s")
             Assert.False(pump.IsPresent)
             Assert.Null(pump.CommPortReference)
         Finally

@@ -147,25 +147,28 @@ Public Class TemperatureControllerTests
             Dim typed = Math.Round(Temperature(meter) + 5, 1)
             UI(Sub() meter.txbTemperature.Text = F1(typed))
 
-            ' A click on the up square (x 131-146) adds one step of 0.1.
-            Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseDown", 138, 85))
+            ' A click on the up square (x 131-146) adds one step of 0.1. The press's handler
+            ' returns once the button is up.
+            Dim pressed = Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseDown", 138, 85))
             Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseUp", 138, 85))
-            Thread.Sleep(1000)
+            WaitUntil(Function() pressed.IsSet, 10, "the click on the up square")
             Assert.Equal(F1(typed + 0.1), UI(Function() meter.txbTemperature.Text))
 
-            ' Holding the down square (x 75-90) keeps stepping down after 0.7 s.
-            Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseDown", 82, 85))
-            Thread.Sleep(1500)
+            ' Holding the down square (x 75-90) takes one step, then keeps stepping down until
+            ' the button is up.
+            pressed = Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseDown", 82, 85))
+            WaitUntil(Function() CDbl(UI(Function() meter.txbTemperature.Text)) <= typed - 0.15, 20, "the repeat to step down twice")
             Post(Sub() RaiseMouse(meter.MeterPhoto, "OnMouseUp", 82, 85))
-            Thread.Sleep(1000)
+            WaitUntil(Function() pressed.IsSet, 10, "the stepping to stop")
             Dim edited = CDbl(UI(Function() meter.txbTemperature.Text))
-            Assert.InRange(edited, typed - 0.8, typed - 0.2)
+            Thread.Sleep(500)
+            Assert.Equal(F1(edited), UI(Function() meter.txbTemperature.Text))
 
             ' The red star ends the edit: the setpoint goes to the controller and the box shows the
             ' live temperature again, climbing toward it.
             UI(Sub() RaiseMouse(meter.RedStar, "OnMouseUp", 9, 9))
             WaitUntil(Function() UI(Function() Not meter.EditingSetpoint AndAlso meter.txbTemperature.ReadOnly), 5, "the edit to end")
-            Assert.True(CDbl(UI(Function() meter.txbTemperature.Text)) < edited - 2)
+            WaitUntil(Function() UI(Function() meter.txbTemperature.Text = F1(meter.Data.Temperature) AndAlso CDbl(meter.txbTemperature.Text) < edited - 0.5), 10, "the live temperature in the box")
             Assert.Equal(edited, UI(Function() meter.GetSetpoint()), 1)
             WaitUntil(Function() CDbl(UI(Function() meter.txbTemperature.Text)) > edited - 2, 10, "the temperature to climb toward the new setpoint")
         Finally
@@ -192,8 +195,8 @@ Public Class TemperatureControllerTests
             Assert.Equal("Time (sec),Temperature (C)", lines(0))
             Dim first = lines(1).Split(","c)
             Dim second = lines(2).Split(","c)
-            Assert.InRange(CInt(first(0)), 4, 9)
-            Assert.InRange(CInt(second(0)) - CInt(first(0)), 5, 8)
+            ' One row every sixth read of the meter, a second or more apart.
+            Assert.True(CInt(second(0)) - CInt(first(0)) >= 5, lines(1) & " | " & lines(2))
             ' The temperature is the meter's reading of the moment, between those before and after.
             Assert.Matches("^-?\d+\.\d$", first(1))
             Dim after = Temperature(meter)

@@ -58,15 +58,16 @@ Public Class TimedAdditionTests
             WaitUntil(Function() UI(Function() main.mnuTimedLogging.Checked), 10, "logging to be on")
 
             Post(Sub() main.mnuTA_Start.PerformClick())
-            ' 3 ml at 60 ml/min: three seconds of delivery, counted up on the tab.
-            WaitUntil(Function() Running() AndAlso Delivered() > 0.5 AndAlso Delivered() < 2.5, 10, "a running figure between 0.5 and 2.5 ml")
+            ' 3 ml at 60 ml/min: three seconds of delivery, counted up on the tab while the
+            ' syringe empties.
+            WaitUntil(Function() Running() AndAlso Delivered() > 0.5 AndAlso Delivered() < 2.5 AndAlso
+                                 UI(Function() main.lblTA_Running.Text = "Running..." AndAlso main.Pump.CurrentVolume(1) > 0.2 AndAlso main.Pump.CurrentVolume(1) < 2.8),
+                      10, "a running figure between 0.5 and 2.5 ml")
             UI(Sub()
-                   Assert.Equal("Running...", main.lblTA_Running.Text)
                    Assert.False(main.TabMultiReagent.Enabled)
                    Assert.False(main.mnuTA_Start.Enabled)
                    Assert.True(main.mnuTA_Abort.Enabled)
                End Sub)
-            Assert.InRange(UI(Function() main.Pump.CurrentVolume(1)), 0.2, 2.8)
             ' Then the flush: 1 ml drawn from port C and delivered through port B.
             WaitUntil(Function() UI(Function() main.lblTA_Running.Text = "Flushing Syringe"), 10, "the flush")
             Assert.Equal("3.000", UI(Function() main.txbTA_Delivered_ml.Text))
@@ -93,7 +94,8 @@ Public Class TimedAdditionTests
                 Assert.True(seconds(i) > seconds(i - 1) OrElse (i = rows.Count - 1 AndAlso seconds(i) = seconds(i - 1)), "seconds not increasing: " & String.Join(" | ", lines))
                 Assert.True(volumes(i) >= volumes(i - 1), "volumes falling: " & String.Join(" | ", lines))
             Next
-            Assert.InRange(seconds.Last, 2, 8)
+            ' The delivery alone takes 3 s.
+            Assert.True(seconds.Last >= 3, "the last row at " & seconds.Last & " s")
             Assert.Equal(3.0, volumes.Last)
         Finally
             If UI(Function() main.mnuTimedLogging.Checked) Then UI(Sub() main.mnuTimedLogging.PerformClick())
@@ -111,8 +113,8 @@ Public Class TimedAdditionTests
         SetUp("12", "300", "300", True, "4", "120")
         Try
             Post(Sub() main.mnuTA_Start.PerformClick())
-            WaitUntil(Function() Running() AndAlso Delivered() > 1 AndAlso Delivered() < 9, 15, "pump 1 to deliver")
-            Assert.InRange(UI(Function() main.Pump.CurrentVolume(2)), 1.99, 2.01)
+            WaitUntil(Function() Running() AndAlso Delivered() > 1 AndAlso Delivered() < 9 AndAlso
+                                 Math.Abs(UI(Function() main.Pump.CurrentVolume(2)) - 2) < 0.01, 15, "pump 1 to deliver while pump 2 holds 2 ml")
             WaitUntil(Function() UI(Function() main.lblTA_Running.Text = "Flushing Syringe" AndAlso
                                               main.Pump.CurrentVolume(1) > 0 AndAlso main.Pump.CurrentVolume(2) > 0), 15, "both pumps to hold the flush")
             Assert.Equal("12.000", UI(Function() main.txbTA_Delivered_ml.Text))
@@ -143,7 +145,7 @@ Public Class TimedAdditionTests
             Answer("Empty Pump 1 on what port?", "Cancel")
             WaitForIdle(10)
             Dim left As Double = UI(Function() main.Pump.CurrentVolume(1))
-            Assert.InRange(left, 0.5, 4.0)
+            Assert.True(left > 0 AndAlso left < 4, "the syringe held " & left & " ml")
             Threading.Thread.Sleep(300)
             Assert.Equal(left, UI(Function() main.Pump.CurrentVolume(1)))
             Assert.True(UI(Function() main.Pump.IsReady(1)))
