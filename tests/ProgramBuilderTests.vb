@@ -220,28 +220,30 @@ Public Class ProgramBuilderTests
     End Sub
 
     ''' <summary>
-    ''' Raises the port's DataReceived event whenever new bytes wait on it, from a thread of its own,
+    ''' Raises the port's DataReceived event when new bytes wait on it, from a thread of its own,
     ''' as .NET's SerialPort does. Mono's SerialPort never raises it (its internal OnDataReceived has
-    ''' no caller), so on Mono this calls that method; elsewhere it does nothing.
+    ''' no caller), so on Mono this calls that method; elsewhere it does nothing. The event is raised
+    ''' once the bytes waiting have stopped growing, as Mono's ReadLine drops what it has read when
+    ''' it times out; a line that comes in while the last event is still being raised (the remote
+    ''' answers the reply at once) gets an event of its own.
     ''' </summary>
     Private Shared Function RaiseDataReceived(port As SerialPort, cancel As CancellationToken) As Thread
         Dim raise As MethodInfo = GetType(SerialPort).GetMethod("OnDataReceived", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(SerialDataReceivedEventArgs)}, Nothing)
         Dim thread As New Thread(Sub()
                                      If raise Is Nothing OrElse Type.GetType("Mono.Runtime") Is Nothing Then Return
                                      Dim args As Object = Activator.CreateInstance(GetType(SerialDataReceivedEventArgs), BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, {SerialData.Chars}, Nothing)
-                                     Dim seen As Integer = 0
+                                     Dim last As Integer = 0
                                      Do Until cancel.IsCancellationRequested
                                          Try
                                              Dim waiting As Integer = If(port.IsOpen, port.BytesToRead, 0)
-                                             If waiting > 0 AndAlso waiting <> seen Then
+                                             If waiting > 0 AndAlso waiting = last Then
                                                  raise.Invoke(port, {args})
-                                                 seen = If(port.IsOpen, port.BytesToRead, 0)
-                                             ElseIf waiting = 0 Then
-                                                 seen = 0
+                                                 waiting = 0
                                              End If
+                                             last = waiting
                                          Catch ex As Exception
                                          End Try
-                                         Thread.Sleep(10)
+                                         Thread.Sleep(50)
                                      Loop
                                  End Sub)
         thread.IsBackground = True
