@@ -270,12 +270,11 @@ Public Module ControllerSupport
                 temp = My.Settings.MeterNames
                 If Not (temp Is Nothing) Then
                     For i = 1 To temp.Count - 1
-                        ' Contains is a substring test and the loop does not stop at a match, so
-                        ' when several entries contain the serial the last one applied wins. If no
-                        ' serial number was read, MySerialNumber is Nothing, Contains throws
-                        ' ArgumentNullException, and the empty Catch leaves the meter name as it
-                        ' was.
-                        If temp(i).Contains(MySerialNumber) Then
+                        ' The serial before the comma must match exactly, so "123" does not take
+                        ' the entry of serial "41234". If no serial number was read,
+                        ' MySerialNumber is Nothing, no entry matches and the meter name stays as
+                        ' it was.
+                        If String.Compare(temp(i).Split(","c)(0), MySerialNumber) = 0 Then
                             'we have matching serial number
                             Dim data() As String
                             data = temp(i).Split(","c)
@@ -324,7 +323,7 @@ Public Module ControllerSupport
                     Dim c As Boolean = False
                     ' Starts at 1 to skip the seed entry at index 0, as RecallMeterNames does.
                     For i = 1 To temp.Count - 1
-                        If temp(i).Contains(MySerialNumber) Then
+                        If String.Compare(temp(i).Split(","c)(0), MySerialNumber) = 0 Then
                             'we have matching serial number
                             c = True
                             If String.Compare(str, temp(i)) = 0 Then
@@ -562,7 +561,8 @@ Public Module ControllerSupport
                 End If
             Next
             If hyphens = 4 Then
-                str = data.Substring(0, data.LastIndexOf("-"))
+                ' With four hyphens the date is the last field: "...-1-MMDDYY" keeps "MMDDYY".
+                str = data.Substring(data.LastIndexOf("-") + 1)
             Else
                 ' With any count other than four, the date is the field between the last two
                 ' hyphens: "...-2-MMDDYY-x" keeps "MMDDYY". Its first six characters are then read
@@ -824,7 +824,8 @@ Public Module ControllerSupport
         End Sub
 
         ''' <summary>
-        ''' Only removes the six controls from the form; the USB object is left as it is.
+        ''' Removes the six controls from the form and releases them and the two images loaded for
+        ''' them; the USB object is left as it is.
         ''' </summary>
         Public Sub DeleteMeter()
             frmMain.Controls.Remove(MeterPhoto)
@@ -833,6 +834,11 @@ Public Module ControllerSupport
             frmMain.Controls.Remove(txbName)
             frmMain.Controls.Remove(txbRampLetter)
             frmMain.Controls.Remove(txbRampInfoPanel)
+            If MeterPhoto.Image IsNot Nothing Then MeterPhoto.Image.Dispose()
+            If RedStar.Image IsNot Nothing Then RedStar.Image.Dispose()
+            For Each c As Control In {MeterPhoto, RedStar, txbTemperature, txbName, txbRampLetter, txbRampInfoPanel}
+                c.Dispose()
+            Next
         End Sub
 
         ''' <summary>
@@ -1014,9 +1020,9 @@ Public Module ControllerSupport
             Dim result As Double
 
             ' Example: raw 2505 gives a setpoint of 250.5; GetRegister returns a Short, so
-            ' negative setpoints come back as negative tenths.
+            ' negative setpoints come back as negative tenths, and -32768 is its failure value.
             result = GetRegister(127)
-            If result >= -32768 Then
+            If result > -32768 Then
                 Data.Setpoint = result / 10
                 CommError = False
             Else
@@ -1194,6 +1200,11 @@ Public Module ControllerSupport
                         DelayMS(50)                 'pause after failure before next retry
                     End If
                 Next
+                ' No echo in three attempts: program mode is still left, but the write failed.
+                If errorcount > 2 Then
+                    ExitProgramMode()
+                    Return False
+                End If
             Else
                 Return False
             End If
@@ -1241,6 +1252,11 @@ Public Module ControllerSupport
                             DelayMS(50) 'pause after failure before next retry
                         End If
                     Next
+                    If errorcount > 2 Then
+                        ExitProgramMode()
+                        CommError = True
+                        Return False
+                    End If
                     i += 1 ' point to the next register
 
                 Loop
@@ -1293,6 +1309,10 @@ Public Module ControllerSupport
                         Exit For
                     End If
                 Next
+                If errorcount > 2 Then
+                    ExitProgramMode()
+                    Return False
+                End If
             Else
                 CommError = True
                 Return False
@@ -1339,7 +1359,7 @@ Public Module ControllerSupport
                             Exit For
                         End If
                     Next
-                    If errorcount >= 2 Then
+                    If errorcount > 2 Then
                         CommError = True
                         Return False
                     End If

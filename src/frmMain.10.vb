@@ -287,10 +287,12 @@ Partial Public Class frmMain
                 btnpHPrime.Visible = False
             Catch ex As Exception
                 ' Any exception during setup, including a failed text-to-number conversion, ends
-                ' here and re-enables the pump group boxes.
+                ' here and re-enables the pump group boxes and the menus.
                 MessageBox.Show("There is an error in the Experiment Setup information." + "   Correct the error, then select Start Control again.",
                                 "Input Setup Error", MessageBoxButtons.OK, MessageBoxIcon.Error,
                                 MessageBoxDefaultButton.Button1)
+                mnuAnaFile.Enabled = True
+                mnuAnaInstrument.Enabled = True
                 gbxInfPump1.Enabled = True
                 If Pump.TotalModules > 1 Then gbxInfPump2.Enabled = True
                 pHstatData.IsRunning = False

@@ -228,6 +228,9 @@ Partial Public Class frmMain
         ' acidic at 2 and the basic at 3.
         pHCalibrationStep = 1
         gbxpHStep.Text = "Step 1    Calibration with the NEUTRAL buffer"
+        ' An earlier run may have ended with the Load button hidden and the basic buffer label.
+        lblpH.Text = "Neutral buffer pH"
+        btnLoadpH.Visible = True
         lblStepInstruction.Text = "Enter the value and the temperature of the neutral buffer." & vbNewLine & "When the pH reading stabilizes, click the Load button."
         gbxpHCalibration.Visible = True
         ' Both serial buffers are emptied so the first polled read sees only replies to the
@@ -264,8 +267,13 @@ Partial Public Class frmMain
         ' not pile up during a slow read.
         CalibrationTimer.Stop()
         ' ReadLine waits for a newline-terminated reply up to ReadTimeout, which is 1200 ms
-        ' outside the command exchanges in btnLoadpH_Click.
-        CalibrationSupportString = AnalogPort.ReadLine()
+        ' outside the command exchanges in btnLoadpH_Click. A module that sends no line in that
+        ' time leaves the reading as it was, and polling goes on.
+        Try
+            CalibrationSupportString = AnalogPort.ReadLine()
+        Catch ex As TimeoutException
+            CalibrationSupportString = ""
+        End Try
         ' Only numeric replies update the display, so any other text leaves the last reading
         ' showing.
         If IsDouble(CalibrationSupportString, Double.MinValue, Double.MaxValue) Then txbpHReading.Text = CalibrationSupportString
@@ -525,8 +533,9 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Toggles the reciprocating step table. Opening it adds rows, names them and fills their
-    ''' defaults; closing it hides the table and brings the custom button back.
+    ''' Toggles the reciprocating step table. Opening it adds rows the first time, names them and
+    ''' fills their defaults; closing it hides the table with its Start and repeat controls and
+    ''' brings the custom button back.
     ''' </summary>
     Private Sub btnUSReciprocating_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUSReciprocating.Click
         If dgvReciprocating.Visible = False Then
@@ -534,8 +543,8 @@ Partial Public Class frmMain
             TurnOffCustomButtons()
             'Move the table up to open space in the GUI
             dgvReciprocating.Location = New Point(156, 28)
-            'Add rows to the reciprocating table
-            dgvReciprocating.Rows.Add(8)
+            'Add rows to the reciprocating table, once: opened again, it keeps its steps
+            If dgvReciprocating.Rows.Count = 0 Then dgvReciprocating.Rows.Add(8)
             'Enlarge the headers and format the table
             dgvReciprocating.RowHeadersWidth = 80
             DGVSupport.SizeTable(dgvReciprocating, 0, 0, False, False, False, 0, 0)
@@ -560,7 +569,10 @@ Partial Public Class frmMain
             lblCusTimes.Visible = True
         Else
             dgvReciprocating.Visible = False
-            btnCustomStartRec.Visible = True
+            btnCustomStartRec.Visible = False
+            lblCustRep.Visible = False
+            txbRecipRepeat.Visible = False
+            lblCusTimes.Visible = False
             TurnOnCustomButtons()
         End If
     End Sub

@@ -28,6 +28,8 @@ Partial Public Class frmMain
         ' still-running program call reads it.
         Static terminating As Boolean = False
 
+        ' A click while the button shows "Wait" does nothing: the stopped run is still unwinding.
+        If btnCustomStartRec.Text = "Wait" Then Exit Sub
         ' Stop branch: it only raises the flags and returns. The button stays at "Wait" until the
         ' running call leaves its loops and sets the text back to "Start".
         If btnCustomStartRec.Text = "Stop" Then
@@ -187,6 +189,10 @@ Partial Public Class frmMain
 ' advances.
 TerminatePass:
                 Next
+
+                ' Both syringes get the value saved from syringe 1 before the run.
+                Pump.PAW(1) = r1HomeSpeed
+                Pump.PAW(2) = r1HomeSpeed
             End If
             ' Reached both after a finished run and when validation fails. It gives the grid and
             ' buttons back to the user.
@@ -196,17 +202,13 @@ TerminatePass:
             dgvReciprocating.ReadOnly = False
             btnUSReciprocating.Visible = True
 
-            ' Both syringes get the value saved from syringe 1 before the run.
-            Pump.PAW(1) = r1HomeSpeed
-            Pump.PAW(2) = r1HomeSpeed
-
             Pump.Speed(0, 0)
             UnlockTabpages()
         End If
     End Sub
 
     ''' <summary>
-    ''' Checks the grid before a run. The result starts as True, and the first failed check sets it
+    ''' Checks the grid and the repeat count before a run. The result starts as True, and the first failed check sets it
     ''' to False and stops scanning, so later rows are not examined.
     ''' </summary>
     Public Function CustomRecipReady() As Boolean
@@ -214,6 +216,8 @@ TerminatePass:
         Dim tempStr As String
 
         CustomRecipReady = True
+        ' The repeat count must be a number, as the run converts it with CInt.
+        If Not IsDouble(txbRecipRepeat.Text, Integer.MinValue, Integer.MaxValue) Then Return False
         ' The program assumes empty syringes at the start: Dispense picks its syringe by volume,
         ' and Reciprocate shuttles syringe 1's volume.
         If (Pump.CurrentVolume(1) > 0) Or (Pump.CurrentVolume(2) > 0) Then
@@ -223,6 +227,8 @@ TerminatePass:
 
         ' Rows are checked in order until the first empty step type. An empty first row means
         ' there is no program, so the check fails. An empty later row simply ends the checking.
+        ' Any other cell a step needs is read with Convert.ToString, so an empty one (Nothing)
+        ' fails the check.
         For i = 0 To 7
             ' Withdraw, Dispense and Reciprocate need text in columns 1 and 2. Their rate in
             ' column 3 is checked against syringe 1's minimum and maximum rate.
@@ -231,44 +237,44 @@ TerminatePass:
                 Exit For
             End If
             If dgvReciprocating.Rows(i).Cells(0).Value.ToString = "Withdraw" Then
-                If dgvReciprocating.Rows(i).Cells(1).Value.ToString = "" Or dgvReciprocating.Rows(i).Cells(2).Value.ToString = "" Then
+                If Convert.ToString(dgvReciprocating.Rows(i).Cells(1).Value) = "" Or Convert.ToString(dgvReciprocating.Rows(i).Cells(2).Value) = "" Then
                     CustomRecipReady = False
                     Exit For
                 End If
-                tempStr = dgvReciprocating.Rows(i).Cells(3).Value.ToString
+                tempStr = Convert.ToString(dgvReciprocating.Rows(i).Cells(3).Value)
                 ' The rate bounds come from syringe 1 for every step type, including Dispense and
                 ' Reciprocate steps that also drive syringe 2.
                 If Not IsDouble(tempStr, Pump.MinimumRate(1), Pump.MaximumRate(1)) Then
                     CustomRecipReady = False
                     Exit For
                 End If
-                tempStr = dgvReciprocating.Rows(i).Cells(4).Value.ToString
+                tempStr = Convert.ToString(dgvReciprocating.Rows(i).Cells(4).Value)
                 ' The withdraw volume must be at least 0.001. There is no upper bound here.
                 If Not IsDouble(tempStr, 0.001, Double.MaxValue) Then
                     CustomRecipReady = False
                     Exit For
                 End If
             ElseIf dgvReciprocating.Rows(i).Cells(0).Value.ToString = "Dispense" Then
-                If dgvReciprocating.Rows(i).Cells(1).Value.ToString = "" Or dgvReciprocating.Rows(i).Cells(2).Value.ToString = "" Then
+                If Convert.ToString(dgvReciprocating.Rows(i).Cells(1).Value) = "" Or Convert.ToString(dgvReciprocating.Rows(i).Cells(2).Value) = "" Then
                     CustomRecipReady = False
                     Exit For
                 End If
-                tempStr = dgvReciprocating.Rows(i).Cells(3).Value.ToString
+                tempStr = Convert.ToString(dgvReciprocating.Rows(i).Cells(3).Value)
                 If Not IsDouble(tempStr, Pump.MinimumRate(1), Pump.MaximumRate(1)) Then
                     CustomRecipReady = False
                     Exit For
                 End If
             ElseIf dgvReciprocating.Rows(i).Cells(0).Value.ToString = "Reciprocate" Then
-                If dgvReciprocating.Rows(i).Cells(1).Value.ToString = "" Or dgvReciprocating.Rows(i).Cells(2).Value.ToString = "" Then
+                If Convert.ToString(dgvReciprocating.Rows(i).Cells(1).Value) = "" Or Convert.ToString(dgvReciprocating.Rows(i).Cells(2).Value) = "" Then
                     CustomRecipReady = False
                     Exit For
                 End If
-                tempStr = dgvReciprocating.Rows(i).Cells(3).Value.ToString
+                tempStr = Convert.ToString(dgvReciprocating.Rows(i).Cells(3).Value)
                 If Not IsDouble(tempStr, Pump.MinimumRate(1), Pump.MaximumRate(1)) Then
                     CustomRecipReady = False
                     Exit For
                 End If
-                tempStr = dgvReciprocating.Rows(i).Cells(5).Value.ToString
+                tempStr = Convert.ToString(dgvReciprocating.Rows(i).Cells(5).Value)
                 ' The duration in hours only needs to be a non-negative number. Zero is accepted
                 ' and gives a step that ends at once.
                 If Not IsDouble(tempStr, 0, Double.MaxValue) Then
@@ -276,7 +282,7 @@ TerminatePass:
                     Exit For
                 End If
             ElseIf dgvReciprocating.Rows(i).Cells(0).Value.ToString = "Pause" Then
-                tempStr = dgvReciprocating.Rows(i).Cells(5).Value.ToString
+                tempStr = Convert.ToString(dgvReciprocating.Rows(i).Cells(5).Value)
                 If Not IsDouble(tempStr, 0, Double.MaxValue) Then
                     CustomRecipReady = False
                     Exit For
@@ -349,11 +355,13 @@ TerminatePass:
                 End If
             End If
         Catch ex As Exception
-            ' Any failure during a tick stops polling and marks the controller absent, without
-            ' tearing the controller down.
+            ' Any failure during a tick stops polling and logging and marks the controller absent,
+            ' without tearing the controller down.
             e1 = ex
             TCTimer.Stop()
             MyTC.IsPresent = False
+            TempLog.IsLogging = False
+            ResetTCMenus()
         End Try
     End Sub
 
@@ -518,7 +526,8 @@ TerminatePass:
                 ' Close branch. Setting the flag keeps a tick already under way from starting the
                 ' timer again.
                 ExitTemperatureTimerFlag = True
-                MyTC.Cont.DeleteController()
+                ' A controller that lost power was already torn down by the timer tick.
+                If MyTC.Cont IsNot Nothing Then MyTC.Cont.DeleteController()
                 MyTC.IsPresent = False
                 ' UI cleanup errors are ignored here, so the menu is still renamed and the
                 ' checkbox hidden afterwards.
@@ -702,11 +711,15 @@ TerminatePass:
             wide = CInt(tall * 0.04)                               ' tall * 72 / 1800
             left = centerOfLines - CInt(wide * 0.5)
             gx.FillEllipse(Brushes.Black, left, high - 1, wide, wide)
-            gx.Dispose()
         Catch ex As Exception
             ' All drawing errors are swallowed except one with this exact message, which is
             ' rethrown so a requested abort still reaches the caller.
             If ex.Message = "User requested abort" Then Throw
+        Finally
+            ' The graphics, pen and font are released whether or not the drawing finished.
+            If gx IsNot Nothing Then gx.Dispose()
+            If myPen IsNot Nothing Then myPen.Dispose()
+            myFont.Dispose()
         End Try
 
     End Sub

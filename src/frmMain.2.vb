@@ -87,6 +87,8 @@ Partial Public Class frmMain
             ' are read only after it returns.
             Dim frmInitialize1 As New frmInitialize
             frmInitialize1.ShowDialog()
+            ' Disposed at once, so no path below leaves it undisposed.
+            frmInitialize1.Dispose()
 
 
             ' A new syringe configuration ends the session at once: the form closes and none of
@@ -108,7 +110,6 @@ Partial Public Class frmMain
                 Me.Close()
                 Exit Sub
             End If
-            frmInitialize1.Dispose()
             TabControl1.Enabled = True
             GlobalAbortFlag = False
             ' Selecting the first prime pump fires cbxTAPrimePump_SelectedIndexChanged, which
@@ -272,9 +273,10 @@ Partial Public Class frmMain
             If cbxPrimePump.SelectedIndex >= 0 Then
                 ' Ports count from 1 and indexes from 0, so port 3 becomes index 2. Once
                 ' InitTimedAdditionControls has added its handler, setting this index also sends a
-                ' Port command to the pump.
-                cbxPrimePort.SelectedIndex = Pump.CurrentPort(cbxPrimePump.SelectedIndex + 1) - 1
-                txbPrimeSpeed.Text = Format(Pump.CurrentSpeed(cbxPrimePump.SelectedIndex + 1), "0.00")
+                ' Port command to the pump. The address is the number in the selected item's text.
+                Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
+                cbxPrimePort.SelectedIndex = Pump.CurrentPort(AddressNum) - 1
+                txbPrimeSpeed.Text = Format(Pump.CurrentSpeed(AddressNum), "0.00")
             Else
                 cbxPrimePort.SelectedIndex = -1
                 txbPrimeSpeed.Text = ""

@@ -192,8 +192,9 @@ Partial Public Class frmMain
             If IsDouble(txbTA_flushrate.Text, 0.0001) Then
                 dispenseRate = CDbl(txbTA_flushrate.Text)
             Else
+                ' No flush, but the controls locked at the start are still restored.
                 MessageBox.Show("Invalid flush volume")
-                Exit Sub
+                GoTo RestoreControls
             End If
 
             ' The flush draws from the flush port and not the inlet port, but it still delivers
@@ -215,7 +216,7 @@ Partial Public Class frmMain
                 ' ml flush with 5 ml syringes gives 6 ≤ 10, so each pump draws 3 ml.
                 If flushVol > (Pump.SyrigeSize(PumpAddress_1) * 2) Then
                     DualTimedDispense(PumpAddress_1, PumpAddress_2, flushVol, dispenseRate, toInletPort,
-                                    toOutletPort, txbTA_Delivered_ml, fillRate)
+                                    toOutletPort, txbTAFlushVol, fillRate)
                 Else
                     flushVol = flushVol / 2
 
@@ -247,6 +248,7 @@ Partial Public Class frmMain
             End If
         End If
         ' Restores the controls locked at the start. The last step checks for empty syringes.
+RestoreControls:
         mnuTA_Start.Enabled = True
         mnuTA_Abort.Enabled = False
 
@@ -257,6 +259,7 @@ Partial Public Class frmMain
         cbxTA_InletPort.Enabled = True
         cbxTA_OutletPort.Enabled = True
         lsbTAPump1.Enabled = True
+        lsbTAPump2.Enabled = True
         gbxPrime.Enabled = True
         lblTA_Running.Visible = False
 
@@ -681,7 +684,7 @@ Partial Public Class frmMain
 
                         'If the pause button was clicked, wait here until it resumes
                         If Pump.PauseRun Then
-                            Pump.ServicePause(pumpDispense)
+                            Pump.ServicePause(If(pumpDispense = 1, address_1, address_2))
                             If TypeOf textBox Is TextBox Then
                                 CType(textBox, TextBox).Text = "Updating"
                             ElseIf TypeOf textBox Is DataGridViewTextBoxCell Then
@@ -798,7 +801,8 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-            ' Other exceptions are caught without changing the return value already set.
+            ' Any other exception is swallowed here, so the caller sees only the False result.
+            DualTimedDispense = False
             If ex.Message = "User requested abort" Then
                 Throw
             End If
@@ -809,8 +813,8 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Returns a factor from 0 to 1 for the addition rate, based on the temperature limits. 1 means
-    ''' no change and 0 means stop. If a limit box does not parse, the exception is swallowed and
-    ''' the value set so far is returned.
+    ''' no change and 0 means stop. If a limit box does not parse, 0 is returned; any other
+    ''' exception is swallowed and the value set so far is returned.
     ''' </summary>
     Public Function UpdateLimitViolations() As Double
         Dim reduceRate As Double = 1
@@ -856,6 +860,10 @@ Partial Public Class frmMain
                 End If
             End If
 
+        Catch ex As InvalidCastException
+            ' A limit box that does not parse stops the addition rather than leaving it at full
+            ' rate.
+            reduceRate = 0
         Catch ex As Exception
 
         End Try

@@ -294,6 +294,7 @@ Partial Public Class frmMain
                         ' A step type of None ends the program at this row, the same as an empty
                         ' address.
                         ProgName(i).HasData = False
+                        FirstEmptyItem = i
                         Exit For
                     End If
                 End If

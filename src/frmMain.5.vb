@@ -269,6 +269,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
         If PumpData > 0 Then
             If MessageBox.Show("Table 2 has " & PumpData.ToString & " program steps.  Is this correct?", "Table 2 Steps", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
                 For i = 0 To 7
+                    dgvCAPump1.Rows(i).DefaultCellStyle.BackColor = Color.White
                     dgvCAPump2.Rows(i).DefaultCellStyle.BackColor = Color.White
                 Next i
                 Exit Sub
@@ -361,14 +362,15 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
             dgvCAPump2.Rows(0).DefaultCellStyle.BackColor = (GetColor(20, 0, 65, 0))
 
             ' Time to empty is the syringe content divided by the rate in minutes: 5 in the
-            ' syringe at 2 per minute gives an EmptyTime 2.5 minutes ahead.
-            CAInfo_1.StepData(0).EmptyTime = DateTime.Now.AddMinutes(Pump.CurrentVolume(Me.CAInfo_1.Address) / CAInfo_1.StepData(0).DeliveryRate)
+            ' syringe at 2 per minute gives an EmptyTime 2.5 minutes ahead. A pause-only step with
+            ' no rate ends its delivery at once, and its pause follows.
+            CAInfo_1.StepData(0).EmptyTime = DateTime.Now.AddMinutes(If(CAInfo_1.StepData(0).DeliveryRate > 0, Pump.CurrentVolume(Me.CAInfo_1.Address) / CAInfo_1.StepData(0).DeliveryRate, 0))
             CAInfo_1.StepData(0).StepStartTime = DateTime.Now
             ' Home drives the plunger back and starts delivery; pump 2 is started directly after,
             ' so both deliver together, and the run timer starts once both are going.
             Pump.Home(Me.CAInfo_1.Address, False, False)
 
-            CAInfo_2.StepData(0).EmptyTime = DateTime.Now.AddMinutes(Pump.CurrentVolume(Me.CAInfo_2.Address) / CAInfo_2.StepData(0).DeliveryRate)
+            CAInfo_2.StepData(0).EmptyTime = DateTime.Now.AddMinutes(If(CAInfo_2.StepData(0).DeliveryRate > 0, Pump.CurrentVolume(Me.CAInfo_2.Address) / CAInfo_2.StepData(0).DeliveryRate, 0))
             CAInfo_2.StepData(0).StepStartTime = DateTime.Now
             Pump.Home(Me.CAInfo_2.Address, False, False)
             CAProgramStartTime = Date.Now
@@ -401,7 +403,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
                             ' After a refill the empty time is worked out again from the new
                             ' syringe content, and the same outlet and rate switch used for step 0
                             ' is repeated.
-                            CAInfo_1.StepData(CAInfo_1.CurrentStep).EmptyTime = DateTime.Now.AddMinutes(Pump.CurrentVolume(Me.CAInfo_1.Address) / CAInfo_1.StepData(CAInfo_1.CurrentStep).DeliveryRate)
+                            CAInfo_1.StepData(CAInfo_1.CurrentStep).EmptyTime = DateTime.Now.AddMinutes(If(CAInfo_1.StepData(CAInfo_1.CurrentStep).DeliveryRate > 0, Pump.CurrentVolume(Me.CAInfo_1.Address) / CAInfo_1.StepData(CAInfo_1.CurrentStep).DeliveryRate, 0))
                             CAInfo_1.StepData(CAInfo_1.CurrentStep).StepStartTime = DateTime.Now
                             Pump.Home(Me.CAInfo_1.Address, False, False)
                             CAInfo_1.IsFilling = False
@@ -436,7 +438,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
                         If Pump.IsReady(Me.CAInfo_2.Address, -1) Then
                             Pump.Port(Me.CAInfo_2.Address, CAInfo_2.StepData(CAInfo_2.CurrentStep).OutletPort, True)
                             Pump.Speed(Me.CAInfo_2.Address, CAInfo_2.StepData(CAInfo_2.CurrentStep).DeliveryRate)
-                            CAInfo_2.StepData(CAInfo_2.CurrentStep).EmptyTime = DateTime.Now.AddMinutes(Pump.CurrentVolume(Me.CAInfo_2.Address) / CAInfo_2.StepData(CAInfo_2.CurrentStep).DeliveryRate)
+                            CAInfo_2.StepData(CAInfo_2.CurrentStep).EmptyTime = DateTime.Now.AddMinutes(If(CAInfo_2.StepData(CAInfo_2.CurrentStep).DeliveryRate > 0, Pump.CurrentVolume(Me.CAInfo_2.Address) / CAInfo_2.StepData(CAInfo_2.CurrentStep).DeliveryRate, 0))
                             CAInfo_2.StepData(CAInfo_2.CurrentStep).StepStartTime = DateTime.Now
                             Pump.Home(Me.CAInfo_2.Address, False, False)
                             CAInfo_2.IsFilling = False

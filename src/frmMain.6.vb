@@ -341,16 +341,16 @@ Partial Public Class frmMain
             'Mark the cells that have data in rows next to the cells
             Try
                 ' Scans down from the top and stops at the first row whose port cell isn't
-                ' alphabetic. An empty port cell makes ToString throw, and the inner Catch
-                ' silently ends the scan there as well.
+                ' alphabetic, an empty port cell included.
                 For i = 0 To dgvPA.Rows.Count - 1
-                    If IsAlpha(dgvPA.Rows(i).Cells(0).Value.ToString) Then
+                    If IsAlpha(Convert.ToString(dgvPA.Rows(i).Cells(0).Value)) Then
                         ' A row counts as valid when it has a port letter, a volume checked
                         ' against 0.00001, and a rate checked against this pump's minimum rate.
-                        ' Valid rows turn lime, and the others turn red and set Alert.
+                        ' Valid rows turn lime, and the others, empty cells included, turn red
+                        ' and set Alert.
                         If IsAlpha(dgvPA.Rows(i).Cells(0).Value.ToString) And
-                          IsDouble(dgvPA.Rows(i).Cells(1).Value.ToString, 0.00001, Double.MaxValue) And
-                          IsDouble(dgvPA.Rows(i).Cells(2).Value.ToString, Pump.MinimumRate(PAProg.Address), Double.MaxValue) Then
+                          IsDouble(Convert.ToString(dgvPA.Rows(i).Cells(1).Value), 0.00001, Double.MaxValue) And
+                          IsDouble(Convert.ToString(dgvPA.Rows(i).Cells(2).Value), Pump.MinimumRate(PAProg.Address), Double.MaxValue) Then
                             TotalDataLines += 1
                             dgvPA.Rows(i).DefaultCellStyle.BackColor = Color.Lime
                         Else
@@ -370,9 +370,11 @@ Partial Public Class frmMain
                 End If
             Catch ex As Exception
             End Try
+            ' The rows scanned, red ones among them; valid rows after a red one still run.
+            StoppedAt = i
 
-            ' Clears the lime and red marks from the first TotalDataLines rows.
-            For i = 0 To TotalDataLines - 1
+            ' Clears the lime and red marks from the rows scanned.
+            For i = 0 To StoppedAt - 1
                 dgvPA.Rows(i).DefaultCellStyle.BackColor = Color.White
             Next
 
@@ -390,12 +392,11 @@ Partial Public Class frmMain
             PAProg.InletPort = AscW(cbxPAPump1Inlet.SelectedItem.ToString) - AscW("A"c) + 1
             PAProg.FillSpeed = CDbl(txbPAFill1Rate.Text)
 
-            For i = 0 To TotalDataLines - 1       'Assign the data to the PAProg.PAStep structure
-                ' The rate here is checked across the full Double range, so any number that parses
-                ' is accepted at this point.
+            For i = 0 To StoppedAt - 1       'Assign the data to the PAProg.PAStep structure
+                ' The same checks as the scan, so a red row the user ran anyway is left out.
                 If IsAlpha(dgvPA.Rows(i).Cells(0).Value.ToString) And
-                   IsDouble(dgvPA.Rows(i).Cells(1).Value.ToString, 0.00001, Double.MaxValue) And
-                   IsDouble(dgvPA.Rows(i).Cells(2).Value.ToString, Double.MinValue, Double.MaxValue) Then
+                   IsDouble(Convert.ToString(dgvPA.Rows(i).Cells(1).Value), 0.00001, Double.MaxValue) And
+                   IsDouble(Convert.ToString(dgvPA.Rows(i).Cells(2).Value), Pump.MinimumRate(PAProg.Address), Double.MaxValue) Then
                     PAProg.PAStep(i).DispensePort = AscW(dgvPA.Rows(i).Cells(0).Value.ToString) - AscW("A"c) + 1
                     PAProg.PAStep(i).TotalVolume = CDbl(dgvPA.Rows(i).Cells(1).Value.ToString)
                     PAProg.PAStep(i).Rate_mlmin = CDbl(dgvPA.Rows(i).Cells(2).Value.ToString)
@@ -473,6 +474,9 @@ Partial Public Class frmMain
             PATimer.Start()
             PASecondsTimer.Start()
         Catch ex As Exception
+            ' A pump that fails at the start ends the run as End Experiment does.
+            MessageBox.Show("An error occured in the program." & vbNewLine & ex.Message, "Program Abort", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            TerminateExpPA()
         End Try
     End Sub
 
@@ -554,6 +558,11 @@ Partial Public Class frmMain
                             PAProg.VolumeNeededPerCycle -= PAProg.PAStep(rowCounter).AliquoteVolume
                             PAProg.PAStep(rowCounter).HasData = False
                             dgvPA.Rows(rowCounter).Cells(4).Value = "Done"
+                        ElseIf PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed < PAProg.PAStep(rowCounter).AliquoteVolume Then
+                            ' Less than an aliquot left: the row's last aliquot is only what it
+                            ' still needs, 0.1 ml of a 0.6 ml total in 0.25 ml aliquots.
+                            PAProg.VolumeNeededPerCycle -= PAProg.PAStep(rowCounter).AliquoteVolume - (PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed)
+                            PAProg.PAStep(rowCounter).AliquoteVolume = PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed
                         End If
                     End If
                 Next rowCounter

@@ -220,8 +220,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub btnIOTest3_Click(sender As Object, e As EventArgs) Handles btnIOTest3.Click
-        ' The third status label is fed from input number 0, not input 3.
-        If Pump.GetInput(MCAddress, 0) = 1 Then 'High?
+        If Pump.GetInput(MCAddress, 3) = 1 Then 'High?
             lblIOState3.Text = "High"
         Else 'Low
             lblIOState3.Text = "Low"

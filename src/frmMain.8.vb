@@ -480,8 +480,8 @@ Partial Public Class frmMain
                     Entry = InputBox("Enter the number Of beeps To sound.", "Audio Notice", "3")
                     If Entry = "" Then Exit Sub
 
-                    ' IsInteger is given 0 as its lower bound.
-                    If IsInteger(Entry, 0, Integer.MaxValue) Then
+                    ' At least one beep is needed.
+                    If IsInteger(Entry, 1, Integer.MaxValue) Then
                         IsValid = True
                     Else
                         IsValid = False
@@ -1012,7 +1012,8 @@ Partial Public Class frmMain
             End Select
 
         Catch ex As Exception
-
+            ' A step that fails to build is reported, so the user knows it was not added whole.
+            MessageBox.Show("An error occured building the step." & vbNewLine & ex.Message, "Program Builder Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
         End Try
 

@@ -322,6 +322,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub lsbPBPorts_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles lsbPBPorts.SelectedIndexChanged
         PBCommPort.Close()
+        ' Clearing the list when remote mode is turned on again leaves no port to open.
+        If lsbPBPorts.SelectedItem Is Nothing Then Exit Sub
         PBCommPort.BaudRate = 9600
         PBCommPort.ReadTimeout = 10
         PBCommPort.NewLine = vbCr
@@ -345,15 +347,16 @@ Partial Public Class frmMain
     ''' command text plus OK or BAD. IO commands are tested first, then TIMEDDISPENSE, and
     ''' everything else goes to InturpretCommand. The commands run here, in the handler. The event
     ''' is raised off the UI thread, so screen output is left to PBTimer_Tick through
-    ''' PBData.ExternalCommand. Any exception, including a ReadLine timeout, ends the handler
-    ''' without a reply.
+    ''' PBData.ExternalCommand. A ReadLine timeout ends the handler without a reply; any other
+    ''' exception is answered with the command text and BAD.
     ''' </summary>
     Private Sub PBCommPort_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles PBCommPort.DataReceived
-        Dim command As String
+        Dim command, received As String
         Dim addr, address As Integer, Retval As Boolean, Temp As String
         Dim TotalTime As Double, Rate As Double, port1, port2 As Integer
         Try
             command = PBCommPort.ReadLine
+            received = command
 
             If command.Length > 0 Then
                 ' Only the most recent command is held; a second command that arrives before the
@@ -374,14 +377,13 @@ Partial Public Class frmMain
                 ElseIf command.ToUpper.Contains("TIMEDDISPENSE") Then
                     command = command.Replace(" ", "") 'remove any spaces
                     command = command.Substring(command.IndexOf("(") + 1) 'Isolate the command and parameters
-                    ' Subtracting 48 (ASCII "0") turns one digit character into its value, so only
-                    ' addresses 0 to 9 are read; "12" is read as address 1.
-                    addr = Asc(command(0)) - 48
+                    ' The address is the text before the first comma, so "12" is address 12.
+                    addr = CInt(command.Substring(0, command.IndexOf(",")))
                     'Extract the first parameter
                     command = command.Substring(command.IndexOf(",") + 1)
                     ' With spaces removed, "TimedDispense(2, 10, 0.5, 3)" is cut as "2,10,0.5,3)",
                     ' giving address 2, TotalTime 10, Rate 0.5 and port1 3. All three commas must
-                    ' be present, or Substring throws and no reply is sent.
+                    ' be present, or Substring throws and the line is answered BAD.
                     Temp = command.Substring(0, command.IndexOf(","))
                     TotalTime = CDbl(Temp)
                     'Extract the second parameter
@@ -390,15 +392,15 @@ Partial Public Class frmMain
                     Rate = CDbl(Temp)
                     'Extract the third parameter
                     command = command.Substring(command.IndexOf(",") + 1)
-                    ' port1 is a single digit, read the same way as the address.
+                    ' port1 is a single digit: subtracting 48 (ASCII "0") gives its value.
                     port1 = Asc(command(0)) - 48
                     'find the Port of interest for fluid delvery and make sure it is presently in the fluid delivery position.
-                    port2 = Pump.CurrentPort(1)
-                    ' port2 is always pump 1's current port, whatever the address, and the speed
-                    ' passed is the addressed pump's default speed. The dispense call runs inside
-                    ' this event before the reply is written.
+                    port2 = Pump.CurrentPort(addr)
+                    ' port2 is the addressed pump's current port, and the speed passed is its
+                    ' default speed. The dispense call runs inside this event before the reply,
+                    ' the line as received, is written.
                     TimedDispense(addr, TotalTime, Rate, port1, port2, Nothing, Pump.DefaultSpeed(addr))
-                    PBCommPort.WriteLine(command & "OK")
+                    PBCommPort.WriteLine(received & "OK")
 
                 Else
                     ' For ordinary commands, InturpretCommand's True or False alone decides
@@ -413,6 +415,8 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
+            ' A line that was read is answered BAD, so the remote host is not left waiting.
+            If received <> "" AndAlso PBCommPort.IsOpen Then PBCommPort.WriteLine(received & "BAD")
         End Try
     End Sub
 

@@ -591,9 +591,10 @@ Partial Public Class frmMain
                     End If
                 Next
             Catch ex As Exception
+                MessageBox.Show("An error occured in the program." & vbNewLine & ex.Message, "Program Abort", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             End Try
-            ' Any exception during the run is caught with no message and ends the run, and
-            ' execution continues here to restore the editor.
+            ' Any exception during the run is reported and ends the run, and execution continues
+            ' here to restore the editor.
             rtbPBOutput.ReadOnly = False
             rtbPBOutput.Select(0, 0)
             rtbPBOutput.ScrollToCaret()

@@ -75,7 +75,9 @@ Public Class frmNewSyringe
         End If
 
         ' The label stays visible while the three pump calls run and is hidden once they return.
+        ' It is painted at once, as the calls below run on this thread.
         Me.lblHome.Visible = True
+        Me.lblHome.Refresh()
    
         ' Size and port count go to the pump before the homing command, all to the same address.
         frmMain.Pump.SetSyringeSize(SubAddress, dblVolume)

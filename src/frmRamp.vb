@@ -175,7 +175,7 @@ Public Class frmRamp
                         dgvRamp.Rows(e.RowIndex).Cells(2).Value = ""
                         dgvRamp.Rows(e.RowIndex).Cells(4).Value = ""
                         dgvRamp.Rows(e.RowIndex).Cells(5).Value = ""
-                        Exit Sub
+                        Exit Try
                     End If
                     ' The variable holds the new rate here, and after the next line it is reused
                     ' for the start to end difference.
@@ -191,9 +191,10 @@ Public Class frmRamp
                 Else
                     dgvRamp.Rows(e.RowIndex).Cells(2).Value = ""
                 End If
-            ElseIf e.ColumnIndex = 3 Then 'wait for setpoint
+            ElseIf e.ColumnIndex = 4 Then 'hold time
                 ' The hold cell is rewritten as a non-negative number with two decimals, or reset
-                ' to "0.00" if the value does not parse.
+                ' to "0.00" if the value does not parse; the step and total times follow it. The
+                ' wait-for-setpoint checkbox in column 3 changes neither.
                 If GeneralCode.IsDouble(e.FormattedValue, 0.0, Double.MaxValue) Then
                     dgvRamp.Rows(e.RowIndex).Cells(4).Value = Format(CDbl(e.FormattedValue), "0.00")
                 Else

@@ -7,8 +7,8 @@ Public Class frmSyringePump
     '*** Declarations ***'
     Private ThisSyringePump As SyringePumpDef
     ''' <summary>
-    ''' Address of the pump last picked in lsbPump, set when the selection changes and used by the
-    ''' three Setup menu actions; SaveData instead reads the address again from the list text.
+    ''' Address of the pump last picked in lsbPump, set when the selection changes and used by
+    ''' SaveData and the three Setup menu actions.
     ''' </summary>
     Private SelectedAddress As Integer
     '**********************************************************************************************************************************'
@@ -63,17 +63,18 @@ Public Class frmSyringePump
         Next
 
         ' Setting the index raises lsbPump_SelectedIndexChanged through its Handles clause, which
-        ' loads the first pump's values into the controls and sets SelectedAddress.
-        lsbPump.SelectedIndex = 0
+        ' loads the first pump's values into the controls and sets SelectedAddress. With no module
+        ' present the list is empty and nothing is selected.
+        If lsbPump.Items.Count > 0 Then lsbPump.SelectedIndex = 0
         Application.DoEvents()
 
-        ' The option checkboxes reflect the address found by the loop above, so they always show
-        ' the first present pump rather than the one picked later.
-        If ThisSyringePump.IsIO_OptionInstalled(i) Then
+        ' The option checkboxes reflect the address found by the loop above, the first present
+        ' pump; selecting another pump shows its own options.
+        If i <= 16 AndAlso ThisSyringePump.IsIO_OptionInstalled(i) Then
             ckbIO.Checked = True
         End If
 
-        If ThisSyringePump.Is120vOutlet_OptionInstalled(i) Then
+        If i <= 16 AndAlso ThisSyringePump.Is120vOutlet_OptionInstalled(i) Then
             ckbOutlet.Checked = True
         End If
 
@@ -82,19 +83,28 @@ Public Class frmSyringePump
         btnSave.Visible = False
 
         ' The change handlers are attached only after the first pump's values are loaded above, so
-        ' filling the fields does not count as an edit. txbHomePort has no handler, so editing it
-        ' alone never shows Save.
+        ' filling the fields does not count as an edit.
         AddHandler lsbSyringeSize.SelectedIndexChanged, AddressOf lsbSyringeSize_SelectedIndexChanged
         AddHandler lsbValvePorts.SelectedIndexChanged, AddressOf lsbValvePorts_SelectedIndexChanged
         AddHandler txbPAW.TextChanged, AddressOf txbPAW_TextChanged
         AddHandler txbDefaultSpeed.TextChanged, AddressOf txbDefaultSpeed_TextChanged
         AddHandler txbBLS.TextChanged, AddressOf txbBLS_TextChanged
+        AddHandler txbHomePort.TextChanged, AddressOf txbHomePort_TextChanged
 
     End Sub
     '**********************************************************************************************************************************'
 
     '*** Form Selection changed ***'
     Private Sub lsbPump_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lsbPump.SelectedIndexChanged
+
+        ' Edits not yet saved belong to the pump selected before (SelectedAddress), and are offered
+        ' for saving to it before the new pump's values replace them.
+        If btnSave.Visible = True Then
+            If MessageBox.Show("Do you want to save changes to the syringe pump definition before selecting another pump?", "Save Changes",
+                               MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
+                SaveData()
+            End If
+        End If
 
         Try
             ' Loads the chosen pump's stored settings into the editing controls. Any exception in
@@ -156,6 +166,8 @@ Public Class frmSyringePump
             txbDefaultSpeed.Text = Format(ThisSyringePump.DefaultSpeed(address), "0.00")
             txbBLS.Text = ThisSyringePump.BackLashSteps(address).ToString
             txbHomePort.Text = ThisSyringePump.HomePort(address).ToString
+            ckbIO.Checked = ThisSyringePump.IsIO_OptionInstalled(address)
+            ckbOutlet.Checked = ThisSyringePump.Is120vOutlet_OptionInstalled(address)
 
         Catch ex As Exception
             ' Fallback values used when reading the pump fails. txbBLS is not reset here and keeps
@@ -167,12 +179,14 @@ Public Class frmSyringePump
             txbHomePort.Text = "1"
         End Try
 
+        ' Loading a pump's values is not an edit.
+        btnSave.Visible = False
         Application.DoEvents()
 
     End Sub
 
     ''' <summary>
-    ''' This handler and the four below only mark the form as edited by showing Save. Nothing is
+    ''' This handler and the five below only mark the form as edited by showing Save. Nothing is
     ''' written to the pump until SaveData runs.
     ''' </summary>
     Private Sub lsbSyringeSize_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -205,6 +219,12 @@ Public Class frmSyringePump
 
     End Sub
 
+    Private Sub txbHomePort_TextChanged(sender As Object, e As EventArgs)
+
+        btnSave.Visible = True
+
+    End Sub
+
     '*******************************************************************************************************************************'
 
     '*** Close Forms ***'
@@ -229,15 +249,14 @@ Public Class frmSyringePump
     '*** Save The Data ***'
     Public Sub SaveData()
         Dim address As Integer
-        ' Takes the address from the item currently selected, for example "Pump 5" gives 5.
-        Dim sTemp As String = lsbPump.SelectedItem.ToString
-        address = GeneralCode.ExtractNumberFromString(sTemp)
+        ' The pump whose values the controls hold, for example 5 for "Pump 5".
+        address = SelectedAddress
 
         ' Turns the list position back into a size in ml. For example index 4 stores 0.1, which is
         ' 100 ul.
         Select Case lsbSyringeSize.SelectedIndex
             Case Is = 0 'None
-                ThisSyringePump.SetSyringeSize(address, 0.01)
+                ThisSyringePump.SetSyringeSize(address, 0)
             Case Is = 1 '10 ul
                 ThisSyringePump.SetSyringeSize(address, 0.01)
             Case Is = 2 '25 ul
@@ -301,9 +320,14 @@ Public Class frmSyringePump
             txbBLS.Text = ""
         End If
 
-        ' The home port text is converted implicitly, with no range check like the fields above.
-        Dim Port As Integer = txbHomePort.Text
-        ThisSyringePump.HomePort(address) = Port
+        ' The home port must be a whole number; other text is cleared and the stored value is
+        ' left unchanged.
+        If GeneralCode.IsInteger(txbHomePort.Text, Int32.MinValue, Int32.MaxValue) = True Then
+            Dim Port As Integer = txbHomePort.Text
+            ThisSyringePump.HomePort(address) = Port
+        Else
+            txbHomePort.Text = ""
+        End If
 
         ' Must come last. Clearing an invalid field above raises its TextChanged handler, which
         ' shows Save again, and this line hides it after that.
@@ -410,9 +434,11 @@ CheckInputPositions:
             valid = GeneralCode.IsInteger(InputInt, 1, 16)
 
             ' An entry outside 1 to 16 is ignored without a message. After a change, the pump list
-            ' and SelectedAddress still show the old address.
+            ' and SelectedAddress show the new address.
             If valid = True Then
                 ThisSyringePump.ChangeModuleAddress(SelectedAddress, CInt(InputInt))
+                SelectedAddress = CInt(InputInt)
+                lsbPump.Items(lsbPump.SelectedIndex) = "Pump " & SelectedAddress.ToString
             End If
         End If
 

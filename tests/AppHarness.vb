@@ -291,6 +291,17 @@ Public Module App
         Return count
     End Function
 
+    ''' <summary>Stops (frozen) or resumes the stand-in device that stubs/devices.sh started under
+    ''' the name given (pumps, ph or tc): while stopped it answers nothing, as a device that has
+    ''' lost power or its cable.</summary>
+    Public Sub Freeze(device As String, frozen As Boolean)
+        Dim run As String = Path.GetDirectoryName(Environment.GetEnvironmentVariable("FTD2XX_TTY"))
+        Dim pid As String = File.ReadAllText(Path.Combine(run, device & ".pid")).Trim
+        Using kill As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("kill", If(frozen, "-STOP", "-CONT") & " -- -" & pid) With {.UseShellExecute = False})
+            kill.WaitForExit()
+        End Using
+    End Sub
+
     Public Function AllControls(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function

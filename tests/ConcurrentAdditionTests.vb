@@ -102,6 +102,25 @@ Public Class ConcurrentAdditionTests
     End Sub
 
     ''' <summary>
+    ''' A first step with no volume or rate only pauses; the run then goes on to the next step.
+    ''' </summary>
+    <Fact>
+    Public Sub AFirstStepThatOnlyPausesWaitsThenTheNextStepRuns()
+        ResetAndPickAddresses()
+        TypeStep(main.dgvCAPump1, 0, "A", "0", "0", "B", pause:="0.03", refill:="150")
+        TypeStep(main.dgvCAPump1, 1, "A", "0.2", "150", "C", pause:="0", refill:="150")
+        TypeStep(main.dgvCAPump2, 0, "A", "0.2", "150", "B", pause:="0", refill:="150")
+        Try
+            RunToEnd(2, 1, 3, 2)
+            Assert.Empty(OpenBoxes)
+            Assert.Equal("0.200", Cell(main.dgvCAPump1, 1, 6))
+            Assert.Equal(3, UI(Function() main.Pump.CurrentPort(1)))
+        Finally
+            EmptyBothPumps()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A program ends at its first blank row: after a two-step run, a one-step run on the same
     ''' tables does not go on to the earlier run's second step.
     ''' </summary>

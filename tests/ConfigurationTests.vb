@@ -148,6 +148,41 @@ Public Class ConfigurationTests
     End Sub
 
     <Fact>
+    Public Sub EditsAreOfferedForSavingToTheirOwnPumpAndEachFieldIsStoredAsChosen()
+        ' With no module found the dialog still opens, with no pump listed.
+        UI(Sub()
+               Using empty As New ObdeVan.frmSyringePump(New SyringePumpDef(Nothing))
+                   Assert.Equal(0, empty.lsbPump.Items.Count)
+               End Using
+           End Sub)
+        main.Pump.PAW(2) = 0
+        Dim dialog As ObdeVan.frmSyringePump = OpenConfiguration("Pump 1")
+        ' An edit to pump 1, then pump 2 picked: the edit is offered for saving to pump 1, and
+        ' pump 2's values come in unedited.
+        UI(Sub() dialog.txbPAW.Text = "300")
+        Post(Sub() dialog.lsbPump.SelectedItem = "Pump 2")
+        Answer("Do you want to save changes to the syringe pump definition", "Yes")
+        WaitUntil(Function() UI(Function() dialog.txbPAW.Text = "0"), 5, "pump 2's values")
+        Assert.Equal({300, 0}, {main.Pump.PAW(1), main.Pump.PAW(2)})
+        Assert.False(UI(Function() dialog.btnSave.Visible))
+        ' The home port alone is an edit; one that is no number is cleared, not stored.
+        UI(Sub()
+               dialog.txbHomePort.Text = "x"
+               Assert.True(dialog.btnSave.Visible)
+               dialog.btnSave.PerformClick()
+               Assert.Equal("", dialog.txbHomePort.Text)
+           End Sub)
+        Assert.Equal(1, main.Pump.HomePort(2))
+        ' None as the syringe size stores no syringe.
+        UI(Sub()
+               dialog.lsbSyringeSize.SelectedIndex = 0
+               dialog.btnSave.PerformClick()
+           End Sub)
+        Assert.Equal(0.0, main.Pump.SyringeSize(2))
+        CloseConfiguration(dialog)
+    End Sub
+
+    <Fact>
     Public Sub ChangeSyringeOrValveParksTheValveLoadsThePlungerAndSetsHome()
         Dim dialog As ObdeVan.frmSyringePump = OpenConfiguration("Pump 2")
         Post(Sub() dialog.mnuSyringeHomePosition.PerformClick())

@@ -97,6 +97,34 @@ Public Class ParallelAdditionTests
     End Sub
 
     ''' <summary>
+    ''' Rows with no total or a zero rate show red; run anyway, they are left out while the rows
+    ''' after them run. A total that is no whole number of aliquots gets a smaller last one.
+    ''' </summary>
+    <Fact>
+    Public Sub RowsInRedAreLeftOutWhenRunAnywayAndTheLastAliquotIsCutToTheTotal()
+        FreshTable("2")
+        TypeRow(0, "B", "0.6", "7.5")
+        UI(Sub()
+               TypeCell(main.dgvPA, 1, 0, "C", commit:=True)
+               main.dgvPA.CurrentCell = main.dgvPA.Rows(1).Cells(1)
+               TypeCell(main.dgvPA, 1, 2, "7.5", commit:=True)
+           End Sub)
+        TypeRow(2, "D", "0.5", "0")
+        TypeRow(3, "E", "0.5", "7.5")
+        Try
+            Post(Sub() main.mnuPAStart.PerformClick())
+            Answer("Rows in RED have invalid data.", "Yes")
+            WaitForEnd(20)
+            Assert.Equal({"0.600", "Done"}, {Cell(main.dgvPA, 0, 3), Cell(main.dgvPA, 0, 4)})
+            Assert.Equal({"0.500", "Done"}, {Cell(main.dgvPA, 3, 3), Cell(main.dgvPA, 3, 4)})
+            Assert.Equal({"", ""}, {Cell(main.dgvPA, 1, 3), Cell(main.dgvPA, 2, 3)})
+            Assert.Equal(0.0, UI(Function() main.Pump.CurrentVolume(1)))
+        Finally
+            Cleanup()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' E2: clicking a running row's Status cell pauses that outlet, which then gets no aliquot
     ''' while the other goes on; a second click resumes it to its total.
     ''' </summary>

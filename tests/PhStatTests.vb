@@ -233,9 +233,27 @@ Public Class PhStatTests
             WaitUntil(Function() Not TimerOn("CalibrationTimer"), 5, "the calibration readings to stop")
             Assert.True(UI(Function() main.btnShowpH.Visible))
 
-            ' Abort closes a calibration at its first step.
+            ' Started again, it is back at its first step, with its Load button.
             UI(Sub() main.mnupHCalibration.PerformClick())
             WaitUntil(Function() UI(Function() main.gbxpHCalibration.Visible AndAlso main.gbxpHStep.Text.StartsWith("Step 1")), 10, "the calibration panel")
+            UI(Sub()
+                   Assert.True(main.btnLoadpH.Visible)
+                   Assert.Equal("Neutral buffer pH", main.lblpH.Text)
+               End Sub)
+
+            ' A module that stops answering for a while leaves the polling going.
+            Freeze("ph", True)
+            Try
+                Thread.Sleep(3000)
+                Assert.True(TimerOn("CalibrationTimer"))
+                Assert.Empty(OpenBoxes)
+                SetpH("7.05")
+            Finally
+                Freeze("ph", False)
+            End Try
+            WaitUntil(Function() UI(Function() main.txbpHReading.Text) = "7.050", 10, "the reading once the module answers again")
+
+            ' Abort closes a calibration at its first step.
             UI(Sub() main.btnAbortCalibration.PerformClick())
             Assert.False(UI(Function() main.gbxpHCalibration.Visible))
             WaitUntil(Function() Not TimerOn("CalibrationTimer"), 5, "the calibration readings to stop")

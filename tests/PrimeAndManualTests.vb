@@ -232,10 +232,10 @@ Public Class PrimeAndManualTests
         Assert.True(UI(Function() main.gbxIO.Enabled AndAlso main.gbxIOInputADC.Enabled AndAlso main.gbxIO120Vac.Enabled))
 
         ' The stand-in wires outputs 1-3 back to inputs 1-3.
-        Dim outputs As Button() = {main.btnOutput1, main.btnOutput2}
-        Dim tests As Button() = {main.btnIOTest1, main.btnIOTest2}
-        Dim states As Label() = {main.lblIOState1, main.lblIOState2}
-        For i As Integer = 0 To 1
+        Dim outputs As Button() = {main.btnOutput1, main.btnOutput2, main.btnOutput3}
+        Dim tests As Button() = {main.btnIOTest1, main.btnIOTest2, main.btnIOTest3}
+        Dim states As Label() = {main.lblIOState1, main.lblIOState2, main.lblIOState3}
+        For i As Integer = 0 To 2
             Dim n As Integer = i
             UI(Sub()
                    Assert.Equal("Turn On", outputs(n).Text)
@@ -251,12 +251,6 @@ Public Class PrimeAndManualTests
                    Assert.Equal("Low", states(n).Text)
                End Sub)
         Next
-        ' Output 3 has no Test button of its own (the third reads input 0); the pump reads it back.
-        UI(Sub() main.btnOutput3.PerformClick())
-        Assert.Equal(1, main.Pump.GetInput(1, 3))
-        UI(Sub() main.btnOutput3.PerformClick())
-        Assert.Equal(0, main.Pump.GetInput(1, 3))
-        Assert.Equal("Turn On", UI(Function() main.btnOutput3.Text))
 
         ' The outlet radio switches output 5; the stand-in has no read-back, so only a failed
         ' command would show.
@@ -267,26 +261,17 @@ Public Class PrimeAndManualTests
                Assert.False(main.rdoIO120VacOn.Checked)
            End Sub)
 
-        ' The third Test button reads input 0, high while the pump is idle, low while it moves.
+        ' The analog input follows the plunger: 0.2 of 10 ml reads 0.20 V.
         UI(Sub()
-               main.btnIOTest3.PerformClick()
-               Assert.Equal("High", main.lblIOState3.Text)
                main.txbMC_Speed.Text = "6"
                main.btnMC_Speed.PerformClick()
                main.txbMC_Withdraw_ml.Text = "0.2"
            End Sub)
         StartClick(main.btnMC_Withdraw)
-        UI(Sub()
-               main.btnIOTest3.PerformClick()
-               Assert.Equal("Low", main.lblIOState3.Text)
-           End Sub)
         WaitUntil(Function() main.Pump.IsReady(1), 10, "the withdraw to end")
         UI(Sub()
-               ' The analog input follows the plunger: 0.2 of 10 ml reads 0.20 V.
                main.btnIOTest4.PerformClick()
                Assert.Equal("0.20", main.txbIOAnalog.Text)
-               main.btnIOTest3.PerformClick()
-               Assert.Equal("High", main.lblIOState3.Text)
                main.txbMC_Speed.Text = "300"
                main.btnMC_Speed.PerformClick()
                main.btnMC_Home.PerformClick()

@@ -289,24 +289,26 @@ Public Class ProgramBuilderTests
             Assert.Equal("120V_Outlet(1, High)OK", ask("120V_Outlet(1, High)"))
             Assert.Equal("120V_Outlet(1, Low)OK", ask("120V_Outlet(1, Low)"))
 
-            ' TimedDispense(address, ml, ml/min, inlet): draws up to 0.4 ml through port 3, then
-            ' delivers it through the port the valve was at (4). The reply is the line's tail.
+            ' TimedDispense(address, ml, ml/min, inlet): pump 2 draws up to 0.4 ml through port 3,
+            ' then delivers it through the port its valve was at (5), whatever pump 1's is. The
+            ' reply is the line as sent.
+            Assert.Equal("Port(2, 5)OK", ask("Port(2, 5)"))
             Dim inletSeen As Boolean = False
             Dim watching As Boolean = True
             Dim watcher As New Thread(Sub()
                                           While Volatile.Read(watching)
-                                              If Pump.CurrentPort(1) = 3 AndAlso Pump.CurrentVolume(1) > 0.15 Then inletSeen = True
+                                              If Pump.CurrentPort(2) = 3 AndAlso Pump.CurrentVolume(2) > 0.15 Then inletSeen = True
                                               Thread.Sleep(20)
                                           End While
                                       End Sub)
             watcher.Start()
-            Dim reply As String = ask("TimedDispense(1, 0.4, 300, 3)")
+            Dim reply As String = ask("TimedDispense(2, 0.4, 300, 3)")
             Volatile.Write(watching, False)
             watcher.Join()
-            Assert.Equal("3)OK", reply)
+            Assert.Equal("TimedDispense(2, 0.4, 300, 3)OK", reply)
             Assert.True(inletSeen, "the syringe drew through port 3")
-            Assert.Equal(4, Pump.CurrentPort(1))
-            Assert.Equal(0.0, Pump.CurrentVolume(1))
+            Assert.Equal(5, Pump.CurrentPort(2))
+            Assert.Equal(0.0, Pump.CurrentVolume(2))
 
             Assert.Equal("Dispense(1, lots)BAD", ask("Dispense(1, lots)"))
             Assert.Equal("Port(x, 2)BAD", ask("Port(x, 2)"))
@@ -326,6 +328,8 @@ Public Class ProgramBuilderTests
             UI(Sub()
                    main.Pump.Speed(1, 0)
                    main.Pump.Home(1, True)
+                   main.Pump.Speed(2, 0)
+                   main.Pump.Home(2, True)
                End Sub)
         End Try
         UI(Sub()

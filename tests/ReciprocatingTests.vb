@@ -72,4 +72,65 @@ Public Class ReciprocatingTests
            End Sub)
     End Sub
 
+    <Fact>
+    Public Sub StartRefusesAnIncompleteTableKeepsThePawAndIgnoresAClickWhileStopping()
+        ShowTab("tabUserSuggested")
+        HomeBoth(valvePort:=1)
+        main.Pump.PAW(1) = 250
+        main.Pump.PAW(2) = 250
+        Try
+            ' Closed and opened again, the table keeps its eight steps.
+            UI(Sub()
+                   If main.dgvReciprocating.Visible Then main.btnUSReciprocating.PerformClick()
+                   main.btnUSReciprocating.PerformClick()
+                   main.btnUSReciprocating.PerformClick()
+                   main.btnUSReciprocating.PerformClick()
+                   Assert.Equal(8, main.dgvReciprocating.Rows.Count)
+                   For Each row As DataGridViewRow In main.dgvReciprocating.Rows
+                       row.Cells(0).Value = Nothing
+                   Next
+               End Sub)
+            ' A Withdraw step with no port, or no repeat count, is not started.
+            TypeStep(0, "Withdraw", rate:="0.6", volume:="0.1")
+            UI(Sub()
+                   main.dgvReciprocating.Rows(0).Cells(2).Value = Nothing
+                   main.txbRecipRepeat.Text = "0"
+                   main.btnCustomStartRec.PerformClick()
+                   main.dgvReciprocating.Rows(0).Cells(2).Value = "B"
+                   main.txbRecipRepeat.Text = ""
+                   main.btnCustomStartRec.PerformClick()
+                   Assert.Equal("Start", main.btnCustomStartRec.Text)
+                   Assert.True(main.TabControl1.TabPages("TabTimedAddition").Enabled)
+                   main.txbRecipRepeat.Text = "0"
+               End Sub)
+            Assert.Equal(0.0, main.Pump.CurrentVolume(1))
+
+            ' Syringe 1 not empty: refused, and both PAW values stay as they were.
+            UI(Sub() main.Pump.Withdraw(1, 0.1, True))
+            Post(Sub() main.btnCustomStartRec.PerformClick())
+            Answer("Both syringes must be empty", "OK")
+            Assert.Equal({250, 250}, {main.Pump.PAW(1), main.Pump.PAW(2)})
+            HomeBoth()
+
+            ' Stopped during its 10 s withdraw, the run shows Wait until the withdraw ends; a click
+            ' then does nothing.
+            Dim run As ManualResetEventSlim = Post(Sub() main.btnCustomStartRec.PerformClick())
+            WaitUntil(Function() main.Pump.CurrentVolume(1) > 0, 10, "the withdraw to start")
+            UI(Sub() main.btnCustomStartRec.PerformClick())
+            Assert.Equal("Wait", UI(Function() main.btnCustomStartRec.Text))
+            Dim again As ManualResetEventSlim = Post(Sub() main.btnCustomStartRec.PerformClick())
+            WaitUntil(Function() again.IsSet, 5, "the click while waiting to return")
+            Assert.Equal("Wait", UI(Function() main.btnCustomStartRec.Text))
+            WaitUntil(Function() run.IsSet, 20, "the run to end")
+            Assert.Empty(OpenBoxes)
+            Assert.Equal("Start", UI(Function() main.btnCustomStartRec.Text))
+            Assert.Equal(0.1, main.Pump.CurrentVolume(1), 6)
+            Assert.Equal({250, 250}, {main.Pump.PAW(1), main.Pump.PAW(2)})
+        Finally
+            main.Pump.PAW(1) = 0
+            main.Pump.PAW(2) = 0
+            HomeBoth(stopFirst:=True)
+        End Try
+    End Sub
+
 End Class

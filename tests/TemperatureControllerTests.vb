@@ -129,6 +129,41 @@ Public Class TemperatureControllerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AControllerThatStopsAnsweringKeepsItsSetpointAndIsClosedFromItsMenu()
+        Dim main = App.Form
+        Dim meter = Find("tabProgramBuilder", Function() main.mnuPBFindTC)
+        ' A write the controller does not echo (it takes no register 126) is reported as failed.
+        Assert.False(UI(Function() meter.WriteRegister(126, 5)))
+        Dim setpoint = UI(Function() meter.GetSetpoint())
+        Freeze("tc", True)
+        Try
+            ' A setpoint read that fails keeps the last one read.
+            Assert.Equal(setpoint, UI(Function() meter.GetSetpoint()))
+            Assert.True(UI(Function() meter.CommError))
+            ' Six failed temperature reads in a row: the timer takes the controller down.
+            WaitUntil(Function() UI(Function() main.MyTC.Cont Is Nothing), 30, "the silent controller to be taken down")
+        Finally
+            Freeze("tc", False)
+        End Try
+        ' The menus still offer Close; clicking it gives Find back, and Find finds it again.
+        Assert.Equal("Close Controller", UI(Function() main.mnuPBFindTC.Text))
+        Post(Sub() main.mnuPBFindTC.PerformClick())
+        WaitUntil(Function() UI(Function() main.mnuPBFindTC.Text = "Find Controller" AndAlso main.mnuFindTC.Text = "Find Controller"), 10, "the menus to offer Find")
+        Find("tabProgramBuilder", Function() main.mnuPBFindTC)
+        Close(Function() main.mnuPBFindTC)
+    End Sub
+
+    <Fact>
+    Public Sub AnIdentificationWithFourHyphensTakesTheBuildDateFromItsLastField()
+        ' The reply is parsed as Find does, on a controller whose adapter is not opened here.
+        Dim controller = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Controller)), Controller)
+        controller.USB = New ObdeVanDLL.FTDI()
+        GetType(Controller).GetMethod("LoadControllerInfo", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controller, {"0012345:210-K-1-1-061524"})
+        Assert.Equal("06/15/24", controller.MyManufactureDate)
+        Assert.Equal("12345", controller.MySerialNumber)
+    End Sub
+
     ' ---- J5: setpoint edit on the meter ----
 
     <Fact>
@@ -306,6 +341,13 @@ Public Class TemperatureControllerTests
                    grid.CurrentCell = grid.Rows(2).Cells(1)
                    Assert.Equal("40.0", grid.Rows(1).Cells(0).Value)
                    Assert.Equal("0.00", grid.Rows(0).Cells(4).Value)
+                   ' A hold of 1.5 h adds to the step time (15 degrees at 60 an hour: 0.25 h).
+                   TypeCell(grid, 0, 4, "1.5")
+                   grid.CurrentCell = grid.Rows(0).Cells(3)
+                   Assert.Equal(GeneralCode.FormatTime(1.75, False), grid.Rows(0).Cells(5).Value)
+                   ' Leaving the wait-for-setpoint cell leaves the hold as it is.
+                   grid.CurrentCell = grid.Rows(2).Cells(1)
+                   Assert.Equal(1.5, CDbl(grid.Rows(0).Cells(4).Value))
                    ramp.btnSave.PerformClick()
                End Sub)
             WaitUntil(Function() Not OpenForms.OfType(Of ObdeVan.frmRamp).Any, 5, "the ramp editor to close")
@@ -316,11 +358,16 @@ Public Class TemperatureControllerTests
                    Assert.Equal({25.0, 40.0, 60.0}, cells(0).Select(Function(v) CDbl(v)))
                    Assert.Equal({40.0, 30.0, 20.0}, cells(1).Select(Function(v) CDbl(v)))
                    Assert.Equal("", cells(2)(1))
+                   Assert.Equal("1.50", ramp.dgvRamp.Rows(0).Cells(4).Value)
                End Sub)
-            Post(Sub() ramp.Close())
-            Answer("Do you want to save the ramp to the meter?", "No")
-            WaitUntil(Function() Not OpenForms.OfType(Of ObdeVan.frmRamp).Any, 5, "the ramp editor to close")
         Finally
+            ' Closed unsaved, also when a check above failed with the editor open.
+            Dim left = OpenForms.OfType(Of ObdeVan.frmRamp).FirstOrDefault
+            If left IsNot Nothing Then
+                Post(Sub() left.Close())
+                Answer("Do you want to save the ramp to the meter?", "No")
+                WaitUntil(Function() Not OpenForms.OfType(Of ObdeVan.frmRamp).Any, 5, "the ramp editor to close")
+            End If
             Close(Function() main.mnuMCFindTC)
         End Try
     End Sub

@@ -125,6 +125,7 @@ Public Class TimedAdditionTests
                    Assert.Equal(0.0, main.Pump.CurrentVolume(2))
                    Assert.Equal(2, main.Pump.CurrentPort(1))
                    Assert.Equal(2, main.Pump.CurrentPort(2))
+                   Assert.True(main.lsbTAPump2.Enabled)
                End Sub)
         Finally
             WaitForIdle(30)
@@ -170,6 +171,37 @@ Public Class TimedAdditionTests
             If OpenBox("Empty Pump") IsNot Nothing Then Answer("Empty Pump", "Cancel")
             WaitForIdle(30)
             UI(Sub() main.ckbTAaddContent.Checked = False)
+            HomeBoth()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ABadFlushRateOrAPumpErrorEndsTheAdditionWithTheTabBackAndNoFullVolumeShown()
+        HomeBoth()
+        ' The addition runs; its flush rate is not a number, so there is no flush.
+        SetUp("0.5", "300", "300", False, "1", "fast")
+        Try
+            Post(Sub() main.mnuTA_Start.PerformClick())
+            Answer("Invalid flush volume", "OK", seconds:=15)
+            WaitForIdle(10)
+            Assert.Equal("0.500", UI(Function() main.txbTA_Delivered_ml.Text))
+            Assert.Equal(0.0, UI(Function() main.Pump.CurrentVolume(1)))
+
+            ' Pump 2 has a 4-port valve; a dual addition drawing through port F (from pump 1's
+            ' list) fails when pump 2 refuses that port, and ends with nothing shown as delivered
+            ' and no flush.
+            main.Pump.SetPortCount(2, 4)
+            SetUp("12", "300", "300", True, "1", "120")
+            UI(Sub() main.cbxTA_InletPort.SelectedIndex = 5)
+            Post(Sub() main.mnuTA_Start.PerformClick())
+            WaitUntil(Function() main.Pump.CurrentPort(1) = 6, 10, "pump 1 to turn to port F")
+            WaitForIdle(10)
+            Assert.Equal("", UI(Function() main.txbTA_Delivered_ml.Text))
+            Assert.Equal({0.0, 0.0}, UI(Function() {main.Pump.CurrentVolume(1), main.Pump.CurrentVolume(2)}))
+        Finally
+            main.Pump.SetPortCount(2, 8)
+            WaitForIdle(30)
+            UI(Sub() main.cbxTADualAddition.Checked = False)
             HomeBoth()
         End Try
     End Sub
