@@ -208,8 +208,8 @@ TerminatePass:
     End Sub
 
     ''' <summary>
-    ''' Checks the grid and the repeat count before a run. The result starts as True, and the first failed check sets it
-    ''' to False and stops scanning, so later rows are not examined.
+    ''' Checks the repeat count and the grid before a run. The result starts as True, and the first
+    ''' failed check sets it to False and stops scanning, so later rows are not examined.
     ''' </summary>
     Public Function CustomRecipReady() As Boolean
         Dim i As Integer
