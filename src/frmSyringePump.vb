@@ -53,30 +53,11 @@ Public Class frmSyringePump
     End Sub
 
     Private Sub InitializeForm()
-        Dim i As Integer
-
-        ' Finds the lowest present address. If no module is present, the loop ends with i at 17.
-        For i = 1 To 16
-            If ThisSyringePump.IsModulePresent(i) Then
-                Exit For
-            End If
-        Next
-
         ' Setting the index raises lsbPump_SelectedIndexChanged through its Handles clause, which
-        ' loads the first pump's values into the controls and sets SelectedAddress. With no module
-        ' present the list is empty and nothing is selected.
+        ' loads the first pump's values and options into the controls and sets SelectedAddress.
+        ' With no module present the list is empty and nothing is selected.
         If lsbPump.Items.Count > 0 Then lsbPump.SelectedIndex = 0
         Application.DoEvents()
-
-        ' The option checkboxes reflect the address found by the loop above, the first present
-        ' pump; selecting another pump shows its own options.
-        If i <= 16 AndAlso ThisSyringePump.IsIO_OptionInstalled(i) Then
-            ckbIO.Checked = True
-        End If
-
-        If i <= 16 AndAlso ThisSyringePump.Is120vOutlet_OptionInstalled(i) Then
-            ckbOutlet.Checked = True
-        End If
 
         ' Save's visibility serves as the unsaved-changes flag, read by FormClosing, so it starts
         ' hidden.
