@@ -554,15 +554,16 @@ Partial Public Class frmMain
                         ' Uses a 0.001 tolerance in place of exact equality. For example, a 1.0 ml
                         ' total delivered in 0.25 ml aliquots is done after the fourth cycle, and
                         ' its aliquot is then dropped from the per-cycle need.
-                        If System.Math.Abs((PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed)) < 0.001 Then
+                        Dim volumeLeft As Double = PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed
+                        If System.Math.Abs(volumeLeft) < 0.001 Then
                             PAProg.VolumeNeededPerCycle -= PAProg.PAStep(rowCounter).AliquoteVolume
                             PAProg.PAStep(rowCounter).HasData = False
                             dgvPA.Rows(rowCounter).Cells(4).Value = "Done"
-                        ElseIf PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed < PAProg.PAStep(rowCounter).AliquoteVolume Then
+                        ElseIf volumeLeft < PAProg.PAStep(rowCounter).AliquoteVolume Then
                             ' Less than an aliquot left: the row's last aliquot is only what it
                             ' still needs, 0.1 ml of a 0.6 ml total in 0.25 ml aliquots.
-                            PAProg.VolumeNeededPerCycle -= PAProg.PAStep(rowCounter).AliquoteVolume - (PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed)
-                            PAProg.PAStep(rowCounter).AliquoteVolume = PAProg.PAStep(rowCounter).TotalVolume - PAProg.PAStep(rowCounter).TotalVolumeDispensed
+                            PAProg.VolumeNeededPerCycle -= PAProg.PAStep(rowCounter).AliquoteVolume - volumeLeft
+                            PAProg.PAStep(rowCounter).AliquoteVolume = volumeLeft
                         End If
                     End If
                 Next rowCounter
