@@ -7,9 +7,9 @@ Partial Public Class frmMain
 
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponentPart5()
-        Dim ao As System.Windows.Forms.DataVisualization.Charting.ChartArea = New System.Windows.Forms.DataVisualization.Charting.ChartArea()
-        Dim ap As Legend = New System.Windows.Forms.DataVisualization.Charting.Legend()
-        Dim aq As Series = New System.Windows.Forms.DataVisualization.Charting.Series()
+        Dim ChartArea1 As System.Windows.Forms.DataVisualization.Charting.ChartArea = New System.Windows.Forms.DataVisualization.Charting.ChartArea()
+        Dim Legend1 As Legend = New System.Windows.Forms.DataVisualization.Charting.Legend()
+        Dim Series1 As Series = New System.Windows.Forms.DataVisualization.Charting.Series()
         Me.gbxpHStatInfo.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.gbxpHStatInfo.Location = New System.Drawing.Point(432, 20)
         Me.gbxpHStatInfo.Name = "gbxpHStatInfo"
@@ -174,26 +174,26 @@ Partial Public Class frmMain
         '
         'Chart1
         '
-        ao.AxisX.Title = "Time (min)"
-        ao.InnerPlotPosition.Auto = False
-        ao.InnerPlotPosition.Height = 84.26004!
-        ao.InnerPlotPosition.Width = 94.0!
-        ao.InnerPlotPosition.X = 5.0!
-        ao.InnerPlotPosition.Y = 2.79255!
-        ao.Name = "ChartArea1"
-        Me.Chart1.ChartAreas.Add(ao)
-        ap.Name = "Legend1"
-        Me.Chart1.Legends.Add(ap)
+        ChartArea1.AxisX.Title = "Time (min)"
+        ChartArea1.InnerPlotPosition.Auto = False
+        ChartArea1.InnerPlotPosition.Height = 84.26004!
+        ChartArea1.InnerPlotPosition.Width = 94.0!
+        ChartArea1.InnerPlotPosition.X = 5.0!
+        ChartArea1.InnerPlotPosition.Y = 2.79255!
+        ChartArea1.Name = "ChartArea1"
+        Me.Chart1.ChartAreas.Add(ChartArea1)
+        Legend1.Name = "Legend1"
+        Me.Chart1.Legends.Add(Legend1)
         Me.Chart1.Location = New System.Drawing.Point(435, 189)
         Me.Chart1.Name = "Chart1"
-        aq.BorderWidth = 2
-        aq.ChartArea = "ChartArea1"
-        aq.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
-        aq.Color = System.Drawing.Color.Red
-        aq.Legend = "Legend1"
-        aq.Name = "pH"
-        aq.XValueType = System.Windows.Forms.DataVisualization.Charting.ChartValueType.[Double]
-        Me.Chart1.Series.Add(aq)
+        Series1.BorderWidth = 2
+        Series1.ChartArea = "ChartArea1"
+        Series1.ChartType = System.Windows.Forms.DataVisualization.Charting.SeriesChartType.Line
+        Series1.Color = System.Drawing.Color.Red
+        Series1.Legend = "Legend1"
+        Series1.Name = "pH"
+        Series1.XValueType = System.Windows.Forms.DataVisualization.Charting.ChartValueType.[Double]
+        Me.Chart1.Series.Add(Series1)
         Me.Chart1.Size = New System.Drawing.Size(851, 378)
         Me.Chart1.TabIndex = 7
         Me.Chart1.Text = "Chart1"
