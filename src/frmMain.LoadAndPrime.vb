@@ -112,7 +112,7 @@ Partial Public Class frmMain
             End If
             TabControl1.Enabled = True
             GlobalAbortFlag = False
-            ' Selecting the first prime pump fires cbxTAPrimePump_SelectedIndexChanged, which
+            ' Selecting the first prime pump fires cbxPrimePump_SelectedIndexChanged, which
             ' shows that pump's current port in cbxPrimePort.
             cbxPrimePump.SelectedIndex = 0
 
@@ -318,10 +318,9 @@ Partial Public Class frmMain
     ''' The speed is sent only when IsDouble accepts the text within 0 and Double.MaxValue. The
     ''' address is the number taken from the selected item's text, so item "2" gives address 2.
     ''' </summary>
-    Private Sub btnTA_Speed_Click(sender As Object, e As EventArgs) Handles btnPrimeSpeed.Click
+    Private Sub btnPrimeSpeed_Click(sender As Object, e As EventArgs) Handles btnPrimeSpeed.Click
         If IsDouble(txbPrimeSpeed.Text, 0, Double.MaxValue) Then
-            Dim ModNumber As String = cbxPrimePump.SelectedItem.ToString
-            Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+            Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
             Pump.Speed(AddressNum, txbPrimeSpeed.Text)
         End If
     End Sub
@@ -331,10 +330,9 @@ Partial Public Class frmMain
     ''' click only sets TerminateRequested, and the next pass sends Terminate and then keeps waiting
     ''' for IsReady before re-enabling the controls.
     ''' </summary>
-    Private Sub btnTA_Home_Click(sender As Object, e As EventArgs) Handles btnPrimeHome.Click
+    Private Sub btnPrimeHome_Click(sender As Object, e As EventArgs) Handles btnPrimeHome.Click
         Call ChangePrimeControls(0)
-        Dim ModNumber As String = cbxPrimePump.SelectedItem.ToString
-        Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+        Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
         btnPrimeStop.Visible = True
         Pump.Home(AddressNum, False, False)
         ' The flag is cleared after the move starts, so a stop request left over from an earlier
@@ -355,11 +353,10 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Same disable, poll and terminate pattern as the home move, around a Fill command.
     ''' </summary>
-    Private Sub btnTA_Fill_Click(sender As Object, e As EventArgs) Handles btnPrimeFill.Click
+    Private Sub btnPrimeFill_Click(sender As Object, e As EventArgs) Handles btnPrimeFill.Click
         Call ChangePrimeControls(0)
 
-        Dim ModNumber As String = cbxPrimePump.SelectedItem.ToString
-        Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+        Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
         btnPrimeStop.Visible = True
         Pump.Fill(AddressNum, False)
         TerminateRequested = False
@@ -375,14 +372,13 @@ Partial Public Class frmMain
         Call ChangePrimeControls(1)
     End Sub
 
-    Private Sub btnTA_Withdraw_Click(sender As Object, e As EventArgs) Handles btnPrimeWithdraw.Click
+    Private Sub btnPrimeWithdraw_Click(sender As Object, e As EventArgs) Handles btnPrimeWithdraw.Click
         ' Nothing moves unless the volume is at least 0.0001. The text itself is passed to
         ' Withdraw unchanged.
         If IsDouble(txbPrimeWithdrawVol.Text, 0.0001, Double.MaxValue) Then
             Call ChangePrimeControls(0)
 
-            Dim ModNumber As String = cbxPrimePump.SelectedItem.ToString
-            Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+            Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
             btnPrimeStop.Visible = True
             Pump.Withdraw(AddressNum, txbPrimeWithdrawVol.Text, False)
             TerminateRequested = False
@@ -399,13 +395,12 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub btnTA_Dispense_Click(sender As Object, e As EventArgs) Handles btnPrimeDispense.Click
+    Private Sub btnPrimeDispense_Click(sender As Object, e As EventArgs) Handles btnPrimeDispense.Click
         ' Here Dispense is sent before the Stop button appears, and TerminateRequested is cleared
         ' both before the wait loop and after it.
         If IsDouble(txbPrimeDispenseVol.Text, 0.0001, Double.MaxValue) Then
             Call ChangePrimeControls(0)
-            Dim ModNumber As String = cbxPrimePump.SelectedItem.ToString
-            Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+            Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
             Pump.Dispense(AddressNum, txbPrimeDispenseVol.Text, False)
             btnPrimeStop.Visible = True
             TerminateRequested = False
@@ -426,18 +421,17 @@ Partial Public Class frmMain
     ''' Only raises the flag. Whichever prime wait loop is running sends Terminate on its next 50 ms
     ''' pass.
     ''' </summary>
-    Private Sub bthTAPrimeStop_Click(sender As Object, e As EventArgs) Handles btnPrimeStop.Click
+    Private Sub btnPrimeStop_Click(sender As Object, e As EventArgs) Handles btnPrimeStop.Click
         TerminateRequested = True
     End Sub
     ''' <summary>
     ''' Attached with AddHandler in InitTimedAdditionControls rather than Handles. The port number
     ''' is index + 1. Any exception, such as no pump being selected, is ignored.
     ''' </summary>
-    Private Sub cbxTA_PrimePort_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbxPrimePort_SelectedIndexChanged(sender As Object, e As EventArgs)
         Try
 
-            Dim ModNumber As String = cbxPrimePump.SelectedItem.ToString
-            Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+            Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
             Pump.Port(AddressNum, cbxPrimePort.SelectedIndex + 1, True)
 
         Catch ex As Exception
@@ -449,10 +443,9 @@ Partial Public Class frmMain
     ''' Shows the chosen pump's current port. Because the port box handler is attached, this also
     ''' sends that same port back to the pump. Errors are ignored.
     ''' </summary>
-    Private Sub cbxTAPrimePump_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxPrimePump.SelectedIndexChanged
+    Private Sub cbxPrimePump_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxPrimePump.SelectedIndexChanged
         Try
-            Dim ModNumber As String = cbxPrimePump.SelectedItem.ToString
-            Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+            Dim AddressNum As Integer = ExtractNumberFromString(cbxPrimePump.SelectedItem.ToString)
             cbxPrimePort.SelectedIndex = Pump.CurrentPort(AddressNum) - 1
         Catch ex As Exception
 
@@ -617,12 +610,11 @@ Partial Public Class frmMain
         Dim i As Integer
         For i = 1 To 16
             If Pump.IsModulePresent(i) Then
-                Dim volume As Double = Pump.CurrentVolume(i)
-                If volume > 0.0 Then
-                    Dim FF As String = InputBox("Empty Pump " & i.ToString & " on what port? [Enter 1-" & Pump.PortCount(i) & "]", "Select Dispense Port")
-                    If IsInteger(FF, 1, Pump.PortCount(i)) Then
+                If Pump.CurrentVolume(i) > 0.0 Then
+                    Dim EmptyPort As String = InputBox("Empty Pump " & i.ToString & " on what port? [Enter 1-" & Pump.PortCount(i) & "]", "Select Dispense Port")
+                    If IsInteger(EmptyPort, 1, Pump.PortCount(i)) Then
                         If Pump.CurrentSpeed(i) < Pump.SyrigeSize(i) * 2 Then Pump.Speed(i, Pump.SyrigeSize(i) * 2)
-                        Pump.Port(i, FF, True)
+                        Pump.Port(i, EmptyPort, True)
                         Pump.Home(i, False, False)
                     End If
                 End If
@@ -669,7 +661,7 @@ Partial Public Class frmMain
         TATimer.Interval = 100
         ' Attached only here, after the lists are filled, so the port box changes made while
         ' loading send no Port commands to the pump.
-        AddHandler Me.cbxPrimePort.SelectedIndexChanged, AddressOf cbxTA_PrimePort_SelectedIndexChanged
+        AddHandler Me.cbxPrimePort.SelectedIndexChanged, AddressOf cbxPrimePort_SelectedIndexChanged
     End Sub
 
     Private Sub TATimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TATimer.Tick
@@ -686,8 +678,7 @@ Partial Public Class frmMain
         ' Loads the chosen pump's port letters into the inlet, outlet, flush and prime boxes. The
         ' defaults are inlet A, outlet B and flush C, which always exist because every box gets at
         ' least three letters.
-        Dim ModNumber As String = lsbTAPump1.SelectedItem.ToString
-        Dim AddressNum As Integer = ExtractNumberFromString(ModNumber)
+        Dim AddressNum As Integer = ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString)
         LoadComboBoxes(cbxTA_InletPort, AddressNum)
         LoadComboBoxes(cbxTA_OutletPort, AddressNum)
         LoadComboBoxes(cbxTA_FlushPort, AddressNum)

@@ -190,21 +190,21 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Refuses to start if any present syringe holds volume. It then reads the rows in order into
-    ''' ProgName until the first empty or "None" address and checks each pump step's rates. After
+    ''' ProgSteps until the first empty or "None" address and checks each pump step's rates. After
     ''' the user confirms, it checks that a temperature controller is present for any non-pump step
     ''' and runs the steps one after another. Every exit path re-enables the prime button, and after
     ''' a run the menus and grid are unlocked.
     ''' </summary>
     Private Sub mnuMR_Start_Click(sender As Object, e As EventArgs) Handles mnuMR_Start.Click
-        Dim ProgName(15) As MyMRStep
+        Dim ProgSteps(15) As MyMRStep
         Dim i As Integer
         ' Stays 16 when all sixteen rows hold steps, so later loops up to FirstEmptyItem - 1 then
         ' cover every row.
         Dim FirstEmptyItem As Integer = 16
-        Dim InputData As DataGridViewCellStyle = New DataGridViewCellStyle
-        Dim InputError As Boolean
+        Dim CellStyle As DataGridViewCellStyle = New DataGridViewCellStyle
+        Dim InputOK As Boolean
         Dim Temp As String
-        Dim StartTime As Date
+        Dim PauseEndTime As Date
         Dim Col As Integer
         Dim Row As Integer
 
@@ -212,7 +212,7 @@ Partial Public Class frmMain
         btnMRPrime.Enabled = False
 
         ' This red style is applied to the first rate or refill cell that is out of range.
-        InputData.BackColor = Color.Red
+        CellStyle.BackColor = Color.Red
 
         'check for any syringe volumes previously in the syringe
         For i = 1 To 16 Step 1
@@ -227,7 +227,7 @@ Partial Public Class frmMain
 
         ' True here means the input is acceptable; a rate out of range sets it to False. The same
         ' variable later holds TimedDispense's result, where False marks an aborted step.
-        InputError = True
+        InputOK = True
         Try
             ' Commits the cell still being edited so that its typed value is the one read below.
             dgvMR.EndEdit()
@@ -237,63 +237,63 @@ Partial Public Class frmMain
             ' gap are never read or run.
             For i = 0 To 15 Step 1
                 If dgvMR.Rows(i).Cells(0).Value Is Nothing Then
-                    ProgName(i).HasData = False
+                    ProgSteps(i).HasData = False
                     FirstEmptyItem = i
                     Exit For
                 End If
                 Temp = dgvMR.Rows(i).Cells(0).Value.ToString
                 If Temp = "None" Or Temp = "" Then
-                    ProgName(i).HasData = False
+                    ProgSteps(i).HasData = False
                     FirstEmptyItem = i
                     Exit For
                 Else
-                    ProgName(i).HasData = True
+                    ProgSteps(i).HasData = True
 
-                    ProgName(i).StepType = GetMRProgramStep(i)
-                    If ProgName(i).StepType = MRTypeEnum.PumpStep Then
+                    ProgSteps(i).StepType = GetMRProgramStep(i)
+                    If ProgSteps(i).StepType = MRTypeEnum.PumpStep Then
                         Temp = dgvMR.Rows(i).Cells(2).Value.ToString
                         ' Port letters become numbers by subtracting 64 from the character code:
                         ' "A" (65) gives 1 and "C" (67) gives 3.
-                        ProgName(i).InletPort = AscW(Temp) - 64 'convert from ASCII to integer
+                        ProgSteps(i).InletPort = AscW(Temp) - 64 'convert from ASCII to integer
                         Temp = dgvMR.Rows(i).Cells(3).Value.ToString
-                        ProgName(i).OutletPort = AscW(Temp) - 64 'convert from ASCII to integer
+                        ProgSteps(i).OutletPort = AscW(Temp) - 64 'convert from ASCII to integer
                         ' These are implicit conversions from the cell values. Non-numeric text,
                         ' or a port cell with no value, throws, and the exception is reported as a
                         ' table input error.
-                        ProgName(i).Address = dgvMR.Rows(i).Cells(0).Value
-                        ProgName(i).Volume_ml = dgvMR.Rows(i).Cells(4).Value
-                        ProgName(i).Rate_mlmin = dgvMR.Rows(i).Cells(5).Value
+                        ProgSteps(i).Address = dgvMR.Rows(i).Cells(0).Value
+                        ProgSteps(i).Volume_ml = dgvMR.Rows(i).Cells(4).Value
+                        ProgSteps(i).Rate_mlmin = dgvMR.Rows(i).Cells(5).Value
                         ' The first rate outside the module's range is marked red and parsing
-                        ' stops there. The later check on InputError then ends the start without
+                        ' stops there. The later check on InputOK then ends the start without
                         ' any message.
-                        If (ProgName(i).Rate_mlmin < Pump.MinimumRate(ProgName(i).Address)) Or (ProgName(i).Rate_mlmin > Pump.MaximumRate(ProgName(i).Address)) Then
-                            InputError = False
-                            dgvMR.Rows(i).Cells(5).Style = InputData
+                        If (ProgSteps(i).Rate_mlmin < Pump.MinimumRate(ProgSteps(i).Address)) Or (ProgSteps(i).Rate_mlmin > Pump.MaximumRate(ProgSteps(i).Address)) Then
+                            InputOK = False
+                            dgvMR.Rows(i).Cells(5).Style = CellStyle
                             Exit For
                         End If
-                        ProgName(i).RefillRate_mlmin = dgvMR.Rows(i).Cells(6).Value
-                        If (ProgName(i).RefillRate_mlmin < Pump.MinimumRate(ProgName(i).Address)) Or (ProgName(i).RefillRate_mlmin > Pump.MaximumRate(ProgName(i).Address)) Then
-                            InputError = False
-                            dgvMR.Rows(i).Cells(6).Style = InputData
+                        ProgSteps(i).RefillRate_mlmin = dgvMR.Rows(i).Cells(6).Value
+                        If (ProgSteps(i).RefillRate_mlmin < Pump.MinimumRate(ProgSteps(i).Address)) Or (ProgSteps(i).RefillRate_mlmin > Pump.MaximumRate(ProgSteps(i).Address)) Then
+                            InputOK = False
+                            dgvMR.Rows(i).Cells(6).Style = CellStyle
                             Exit For
                         End If
                         ' A pause that is not a non-negative number is taken as 0 rather than
                         ' reported as an error.
                         If IsDouble(dgvMR.Rows(i).Cells(7).Value.ToString, 0, Double.MaxValue) Then
-                            ProgName(i).Pause_min = dgvMR.Rows(i).Cells(7).Value
+                            ProgSteps(i).Pause_min = dgvMR.Rows(i).Cells(7).Value
                         Else
-                            ProgName(i).Pause_min = 0
+                            ProgSteps(i).Pause_min = 0
                         End If
-                    ElseIf ProgName(i).StepType = MRTypeEnum.TempStep Then
-                        ProgName(i).Temperature = dgvMR.Rows(i).Cells(8).Value
-                    ElseIf ProgName(i).StepType = MRTypeEnum.CoolingStep Then
-                        ProgName(i).Temperature = dgvMR.Rows(i).Cells(8).Value
-                    ElseIf ProgName(i).StepType = MRTypeEnum.HeatingStep Then
-                        ProgName(i).Temperature = dgvMR.Rows(i).Cells(8).Value
+                    ElseIf ProgSteps(i).StepType = MRTypeEnum.TempStep Then
+                        ProgSteps(i).Temperature = dgvMR.Rows(i).Cells(8).Value
+                    ElseIf ProgSteps(i).StepType = MRTypeEnum.CoolingStep Then
+                        ProgSteps(i).Temperature = dgvMR.Rows(i).Cells(8).Value
+                    ElseIf ProgSteps(i).StepType = MRTypeEnum.HeatingStep Then
+                        ProgSteps(i).Temperature = dgvMR.Rows(i).Cells(8).Value
                     Else
                         ' A step type of None ends the program at this row, the same as an empty
                         ' address.
-                        ProgName(i).HasData = False
+                        ProgSteps(i).HasData = False
                         FirstEmptyItem = i
                         Exit For
                     End If
@@ -306,12 +306,12 @@ Partial Public Class frmMain
             Exit Sub                'exit the start process
         End Try
 
-        If InputError = False Then
+        If InputOK = False Then
             btnMRPrime.Enabled = True
             Exit Sub
         End If
 
-        If ProgName(0).HasData = False Then
+        If ProgSteps(0).HasData = False Then
             MessageBox.Show("The program has no steps.", "Program Data", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
             btnMRPrime.Enabled = True
             Exit Sub                'exit the start process
@@ -325,12 +325,12 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        InputData.BackColor = Color.White
+        CellStyle.BackColor = Color.White
         ' Resets columns 0 to 9 of every program row to white, removing red marks left by earlier
         ' failed starts.
         For i = 0 To (FirstEmptyItem - 1) Step 1
             For Col = 0 To 9 Step 1
-                dgvMR.Rows(i).Cells(Col).Style = InputData
+                dgvMR.Rows(i).Cells(Col).Style = CellStyle
             Next Col
         Next i
 
@@ -338,7 +338,7 @@ Partial Public Class frmMain
         For i = 0 To (FirstEmptyItem - 1) Step 1
             ' A single heating, cooling or temperature step anywhere in the program is enough to
             ' require the controller before anything runs.
-            If ProgName(i).StepType <> MRTypeEnum.PumpStep Then
+            If ProgSteps(i).StepType <> MRTypeEnum.PumpStep Then
                 If MyTC.IsPresent = False Then
                     MessageBox.Show("The program requires a temperature controller to be present.   Connect the controller and then try to start the program again.", "J-GARLENOR Controller Required", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     btnMRPrime.Enabled = True
@@ -354,14 +354,11 @@ Partial Public Class frmMain
         Try
             'make sure to wait for temp setpoint to be reached
             'remove all highlights in the datagridview
-            Dim BC As DataGridViewCellStyle = New DataGridViewCellStyle
-
             LockTabPages(TabMultiReagent)
             mnuMRFile.Enabled = False
             mnuMRAboutTop.Enabled = False
 
-            BC.BackColor = Color.CornflowerBlue
-            InputData.BackColor = Color.White
+            CellStyle.BackColor = Color.White
 
             dgvMR.ReadOnly = True
             mnuMR_Start.Enabled = False
@@ -373,7 +370,7 @@ Partial Public Class frmMain
 
             ' Steps run strictly in order, and each one holds this handler until it is finished.
             For i = 0 To (FirstEmptyItem - 1) Step 1
-                If ProgName(i).HasData = False Then Exit For
+                If ProgSteps(i).HasData = False Then Exit For
                 'set the row STEP number text
                 txbMRStep.Text = (i + 1).ToString
 
@@ -385,51 +382,51 @@ Partial Public Class frmMain
                 'highlight current row
                 dgvMR.Rows(i).Selected = True
 
-                If ProgName(i).StepType = MRTypeEnum.PumpStep Then
+                If ProgSteps(i).StepType = MRTypeEnum.PumpStep Then
                     ' The row's column 9 cell is passed along with the step's settings. A False
                     ' result makes the user choose between ending the whole program and going on
                     ' to the next step.
-                    InputError = TimedDispense(ProgName(i).Address, ProgName(i).Volume_ml, ProgName(i).Rate_mlmin, ProgName(i).InletPort, ProgName(i).OutletPort, dgvMR.Rows(i).Cells(9), ProgName(i).RefillRate_mlmin)
-                    If InputError = False Then   'is inputerror is false, then the program was aborted
+                    InputOK = TimedDispense(ProgSteps(i).Address, ProgSteps(i).Volume_ml, ProgSteps(i).Rate_mlmin, ProgSteps(i).InletPort, ProgSteps(i).OutletPort, dgvMR.Rows(i).Cells(9), ProgSteps(i).RefillRate_mlmin)
+                    If InputOK = False Then   'if InputOK is false, then the program was aborted
                         If MessageBox.Show("Do you want to abort the remaining program?", "Step Abort Requested", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
                             Exit For
                         Else
                             ' When the user continues, the module is switched to its inlet port,
                             ' its speed is set to 0 and it is homed before the next step begins.
-                            Pump.Port(ProgName(i).Address, ProgName(i).InletPort, True)
-                            Pump.Speed(ProgName(i).Address, 0)
-                            Pump.Home(ProgName(i).Address, True, False)
+                            Pump.Port(ProgSteps(i).Address, ProgSteps(i).InletPort, True)
+                            Pump.Speed(ProgSteps(i).Address, 0)
+                            Pump.Home(ProgSteps(i).Address, True, False)
                         End If
-                    ElseIf ProgName(i).Pause_min > 0 Then
-                        ' StartTime actually holds the end of the pause. The pause cell shows the
+                    ElseIf ProgSteps(i).Pause_min > 0 Then
+                        ' PauseEndTime holds the end of the pause. The pause cell shows the
                         ' countdown, and DoEvents keeps the form and its menus responsive.
                         ' Afterwards the cell gets back its original minutes, for example 1.5
                         ' shows "1.5".
-                        StartTime = Now.AddMinutes(ProgName(i).Pause_min)
-                        Do While Now < StartTime
-                            dgvMR.Rows(i).Cells(7).Value = FormatTime(StartTime.Subtract(Now), False, True, True, True, False)
+                        PauseEndTime = Now.AddMinutes(ProgSteps(i).Pause_min)
+                        Do While Now < PauseEndTime
+                            dgvMR.Rows(i).Cells(7).Value = FormatTime(PauseEndTime.Subtract(Now), False, True, True, True, False)
                             Application.DoEvents()
                         Loop
-                        dgvMR.Rows(i).Cells(7).Value = Format(ProgName(i).Pause_min, "0.0")
+                        dgvMR.Rows(i).Cells(7).Value = Format(ProgSteps(i).Pause_min, "0.0")
                         dgvMR.Rows(i).Selected = False
                     End If
-                ElseIf ProgName(i).StepType = MRTypeEnum.TempStep Then
+                ElseIf ProgSteps(i).StepType = MRTypeEnum.TempStep Then
                     ' A temperature step only sends the setpoint and moves straight on without
                     ' waiting for it.
-                    MyTC.Cont.MyMeter.SetSetpoint(ProgName(i).Temperature)
-                ElseIf ProgName(i).StepType = MRTypeEnum.HeatingStep Then
-                    MyTC.Cont.MyMeter.SetSetpoint(ProgName(i).Temperature)
+                    MyTC.Cont.MyMeter.SetSetpoint(ProgSteps(i).Temperature)
+                ElseIf ProgSteps(i).StepType = MRTypeEnum.HeatingStep Then
+                    MyTC.Cont.MyMeter.SetSetpoint(ProgSteps(i).Temperature)
                     ' Polls every 2 seconds until the reading is no more than 0.5 degrees below
                     ' the target; with a target of 60, the run continues once the reading is 59.5
                     ' or higher.
-                    Do While MyTC.Cont.MyMeter.Data.Temperature < (ProgName(i).Temperature - 0.5)
+                    Do While MyTC.Cont.MyMeter.Data.Temperature < (ProgSteps(i).Temperature - 0.5)
                         DelayMS(2000)
                     Loop
-                ElseIf ProgName(i).StepType = MRTypeEnum.CoolingStep Then
-                    MyTC.Cont.MyMeter.SetSetpoint(ProgName(i).Temperature)
+                ElseIf ProgSteps(i).StepType = MRTypeEnum.CoolingStep Then
+                    MyTC.Cont.MyMeter.SetSetpoint(ProgSteps(i).Temperature)
                     ' Mirror of the heating wait: with a target of 10, the run continues once the
                     ' reading is 10.5 or lower.
-                    Do While MyTC.Cont.MyMeter.Data.Temperature > (ProgName(i).Temperature + 0.5)
+                    Do While MyTC.Cont.MyMeter.Data.Temperature > (ProgSteps(i).Temperature + 0.5)
                         DelayMS(2000)
                     Loop
                 End If

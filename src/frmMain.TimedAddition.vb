@@ -14,14 +14,14 @@ Partial Public Class frmMain
         Dim CanStart As Boolean = True
         Dim address_2 As Integer
         Dim address_1 As Integer
-        Dim VolRemain As Double
+        Dim Rate As Double
 
         ' The pump address is the number taken from the selected list entry's text. address_2 is
         ' read only in dual mode and stays 0 otherwise.
-        address_1 = CInt(ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString))
+        address_1 = ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString)
 
         If cbxTADualAddition.Checked Then
-            address_2 = CInt(ExtractNumberFromString(lsbTAPump2.SelectedItem.ToString))
+            address_2 = ExtractNumberFromString(lsbTAPump2.SelectedItem.ToString)
 
             If address_1 = address_2 Then
                 MessageBox.Show("The address of Pump 1 and Pump 2 are the same.", "Data Input Error",
@@ -46,11 +46,11 @@ Partial Public Class frmMain
                 CanStart = False
             End If
         End If
-        ' VolRemain is reused here to hold a rate in ml/min. A value that is not numeric and one
-        ' outside pump 1's minimum and maximum rate give the same message.
+        ' Rate holds a rate in ml/min. A value that is not numeric and one outside pump 1's
+        ' minimum and maximum rate give the same message.
         If IsDouble(txbTA_Rate_mmin.Text) Then
-            VolRemain = CDbl(txbTA_Rate_mmin.Text)
-            If VolRemain > Pump.MaximumRate(address_1) Or VolRemain < Pump.MinimumRate(address_1) Then
+            Rate = CDbl(txbTA_Rate_mmin.Text)
+            If Rate > Pump.MaximumRate(address_1) Or Rate < Pump.MinimumRate(address_1) Then
                 MessageBox.Show("The addition rate is a non-allowed value.", "Data Input Error",
                                 MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 CanStart = False
@@ -63,8 +63,8 @@ Partial Public Class frmMain
 
         ' The refill rate is checked against the same pump 1 limits as the dispense rate.
         If IsDouble(txbTAFillRate_mlmin.Text) Then
-            VolRemain = CDbl(txbTAFillRate_mlmin.Text)
-            If VolRemain > Pump.MaximumRate(address_1) Or VolRemain < Pump.MinimumRate(address_1) Then
+            Rate = CDbl(txbTAFillRate_mlmin.Text)
+            If Rate > Pump.MaximumRate(address_1) Or Rate < Pump.MinimumRate(address_1) Then
                 MessageBox.Show("The refill rate is a non-allowed value.", "Data Input Error",
                                 MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 CanStart = False
@@ -166,7 +166,7 @@ Partial Public Class frmMain
         ' Single mode uses only pump 1. Dual mode alternates both pumps so that one refills while
         ' the other dispenses.
         If Not cbxTADualAddition.Checked Then
-            PumpAddress_1 = CInt(ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString))
+            PumpAddress_1 = ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString)
 
             returnValue = TimedDispense(PumpAddress_1, dispensedVolume, dispenseRate, toInletPort, toOutletPort,
                                     txbTA_Delivered_ml, fillRate)
@@ -174,8 +174,8 @@ Partial Public Class frmMain
             ' an abort it keeps the last running figure.
             If returnValue Then txbTA_Delivered_ml.Text = Format(dispensedVolume, "0.000")
         Else
-            PumpAddress_1 = CInt(ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString))
-            PumpAddress_2 = CInt(ExtractNumberFromString(lsbTAPump2.SelectedItem.ToString))
+            PumpAddress_1 = ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString)
+            PumpAddress_2 = ExtractNumberFromString(lsbTAPump2.SelectedItem.ToString)
 
             returnValue = DualTimedDispense(PumpAddress_1, PumpAddress_2, dispensedVolume, dispenseRate,
                                             toInletPort, toOutletPort, txbTA_Delivered_ml, fillRate)
@@ -343,10 +343,10 @@ RestoreControls:
             Dim PumpAddress_1 As Integer
             Dim PumpAddress_2 As Integer
 
-            PumpAddress_1 = CInt(ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString))
+            PumpAddress_1 = ExtractNumberFromString(lsbTAPump1.SelectedItem.ToString)
 
             If cbxTADualAddition.Checked Then
-                PumpAddress_2 = CInt(ExtractNumberFromString(lsbTAPump2.SelectedItem.ToString))
+                PumpAddress_2 = ExtractNumberFromString(lsbTAPump2.SelectedItem.ToString)
                 txbTA_Volume_ml.Text = Format(Pump.CurrentVolume(PumpAddress_1) + Pump.CurrentVolume(PumpAddress_2),
                                               "0.000")
             Else
