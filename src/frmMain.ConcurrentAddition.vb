@@ -21,7 +21,7 @@ Private Sub mnuCASave_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
     ' SelectedIndex is -1 when no address is chosen, so nothing is saved until an address is
     ' picked.
-    If CInt(cbxCAAddress1.SelectedIndex) < 0 Then
+    If cbxCAAddress1.SelectedIndex < 0 Then
         MessageBox.Show("You must specify the Pump Address for the table before a method can be recalled", "Method Recall", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
         Exit Sub
     End If
@@ -55,9 +55,7 @@ End Sub
 ''' </summary>
 Private Sub mnuCARecall_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCARecall.Click
 
-    Dim Answer As String = ""
-
-    If CInt(cbxCAAddress1.SelectedIndex) < 0 Then
+    If cbxCAAddress1.SelectedIndex < 0 Then
         MessageBox.Show("You must specify the Pump Address for the table before a method can be recalled", "Method Recall", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
         Exit Sub
     End If
@@ -84,7 +82,7 @@ End Sub
 ''' </summary>
 Private Sub mnuCADelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCADelete.Click
     Try
-        If CInt(cbxCAAddress1.SelectedIndex) < 0 Then
+        If cbxCAAddress1.SelectedIndex < 0 Then
             MessageBox.Show("You must specify the Pump Address for the table before a method can be recalled", "Method Recall", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             Exit Sub
         End If
@@ -123,7 +121,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
     Dim i As Integer
     Dim Volume As Double
     Dim tempString As String
-    Dim PumpData As Integer
+    Dim StepCount As Integer
 
     ClosePrimeBox()
 
@@ -143,7 +141,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
             ' Only the first eight rows are read, and reading stops at the first row where any of
             ' columns 0 to 3 is Nothing or empty; later rows are ignored.
             dgvCAPump1.EndEdit()
-            PumpData = 0
+            StepCount = 0
             ReDim CAInfo_1.StepData(7)
 
             For i = 0 To 7
@@ -195,7 +193,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
                 ' Accepted rows are highlighted so the user can check them against the count asked
                 ' for below.
                 dgvCAPump1.Rows(i).DefaultCellStyle.BackColor = GetColor(20, 0, 65, 0)
-                PumpData += 1
+                StepCount += 1
 
             Next i
 
@@ -204,11 +202,11 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
             Exit Sub
         End Try
 
-        ' PumpData is 0 when row 0 was blank, and a program with no steps is refused.
-        If PumpData > 0 Then
+        ' StepCount is 0 when row 0 was blank, and a program with no steps is refused.
+        If StepCount > 0 Then
             ' Answering No removes the highlight and abandons the start, leaving the tables
             ' editable.
-            If MessageBox.Show("Table 1 has " & PumpData.ToString & " program steps.  Is this correct?", "Table 1 Steps", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
+            If MessageBox.Show("Table 1 has " & StepCount.ToString & " program steps.  Is this correct?", "Table 1 Steps", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
                 For i = 0 To 7
                     dgvCAPump1.Rows(i).DefaultCellStyle.BackColor = Color.White
                 Next i
@@ -222,7 +220,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
         ' Table 2 is read by exactly the same rules as table 1 and fills CAInfo_2.
         Try
             dgvCAPump2.EndEdit()
-            PumpData = 0
+            StepCount = 0
             ReDim CAInfo_2.StepData(7)
 
             For i = 0 To 7
@@ -258,7 +256,7 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
                 End If
 
                 dgvCAPump2.Rows(i).DefaultCellStyle.BackColor = GetColor(20, 0, 65, 0)
-                PumpData += 1
+                StepCount += 1
             Next i
 
         Catch ex As Exception
@@ -266,8 +264,8 @@ Private Sub mnuCAStart_Click(ByVal sender As Object, ByVal e As System.EventArgs
             Exit Sub
         End Try
 
-        If PumpData > 0 Then
-            If MessageBox.Show("Table 2 has " & PumpData.ToString & " program steps.  Is this correct?", "Table 2 Steps", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
+        If StepCount > 0 Then
+            If MessageBox.Show("Table 2 has " & StepCount.ToString & " program steps.  Is this correct?", "Table 2 Steps", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
                 For i = 0 To 7
                     dgvCAPump1.Rows(i).DefaultCellStyle.BackColor = Color.White
                     dgvCAPump2.Rows(i).DefaultCellStyle.BackColor = Color.White

@@ -81,10 +81,10 @@ Partial Public Class frmMain
                     End If
                     ' VolumeAlreadyAdded restarts at zero for the new step. The refill branch
                     ' above adds one syringe size to it on each later refill.
-                    CAInfo_1.StepData(CAInfo_1.CurrentStep).VolumeAlreadyAdded = 0D
+                    CAInfo_1.StepData(CAInfo_1.CurrentStep).VolumeAlreadyAdded = 0.0
                     CAInfo_1.StepData(CAInfo_1.CurrentStep).EmptyTime = Now.AddHours(5)
                     ' Highlights the new active row, and the row just finished goes back to white.
-                    dgvCAPump1.Rows(CAInfo_1.CurrentStep).DefaultCellStyle.BackColor = GetColor(20, 0, &H41, 0)
+                    dgvCAPump1.Rows(CAInfo_1.CurrentStep).DefaultCellStyle.BackColor = GetColor(20, 0, 65, 0)
                     dgvCAPump1.Rows(CAInfo_1.CurrentStep - 1).DefaultCellStyle.BackColor = Color.White
                 Else
                     ' No further step has data, so pump 1 stops and its last row is written back
@@ -157,9 +157,9 @@ Partial Public Class frmMain
                         Pump.Withdraw(CAInfo_2.Address, CAInfo_2.StepData(CAInfo_2.CurrentStep).Volume, False)
                         CAInfo_2.StepData(CAInfo_2.CurrentStep).VolumeRemaining = 0
                     End If
-                    CAInfo_2.StepData(CAInfo_2.CurrentStep).VolumeAlreadyAdded = 0D
+                    CAInfo_2.StepData(CAInfo_2.CurrentStep).VolumeAlreadyAdded = 0.0
                     CAInfo_2.StepData(CAInfo_2.CurrentStep).EmptyTime = Now.AddHours(5)
-                    dgvCAPump2.Rows(CAInfo_2.CurrentStep).DefaultCellStyle.BackColor = GetColor(20, 0, &H41, 0)
+                    dgvCAPump2.Rows(CAInfo_2.CurrentStep).DefaultCellStyle.BackColor = GetColor(20, 0, 65, 0)
                     dgvCAPump2.Rows(CAInfo_2.CurrentStep - 1).DefaultCellStyle.BackColor = Color.White
                 Else
                     ' No more data rows, so pump 2 goes inactive and its row is restored to white.
@@ -186,20 +186,20 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub mnuCApause_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCApause.Click
         'Toggle the pause flag and change the text in the menu
-        Static nowNow As DateTime
+        Static PauseStart As DateTime
 
         ' Pump.PauseRun holds the paused state, so the same menu item toggles it.
         If Pump.PauseRun = False Then
             mnuCApause.Text = "Resume Delivery"
             Pump.PauseRun = True
-            nowNow = Now
+            PauseStart = Now
             Pump.ServicePause(0)
         Else
             mnuCApause.Text = "Pause Delivery"
             Pump.PauseRun = False
             ' The length of the pause in minutes. For example, pausing at 10:00:00 and resuming at
             ' 10:07:30 gives 7.5.
-            Dim PauseTime As Double = Now().Subtract(nowNow).TotalMinutes
+            Dim PauseTime As Double = Now().Subtract(PauseStart).TotalMinutes
             'Now adjust all of the times in the experiment
             CAInfo_1.StepData(CAInfo_1.CurrentStep).StepStartTime = CAInfo_1.StepData(CAInfo_1.CurrentStep).StepStartTime.AddMinutes(PauseTime)
             ' Only the current step of each pump and the program start time are shifted by the
@@ -270,21 +270,21 @@ Partial Public Class frmMain
      Handles cbxPAAddress1.SelectedIndexChanged
         'Put code here to store the address, reload the boxes, clear/load the datagrids
 
-        PAProg.Address = CInt(ExtractNumberFromString(cbxPAAddress1.SelectedItem.ToString))
+        PAProg.Address = ExtractNumberFromString(cbxPAAddress1.SelectedItem.ToString)
         FormatPAdgv()
         LoadComboBoxes(cbxPAPump1Inlet, PAProg.Address)
         cbxPAPump1Inlet.SelectedIndex = 0
         txbPAFill1Rate.Text = Format(Pump.DefaultSpeed(PAProg.Address), "0.000")
         ' Digits grow as the rate shrinks: four decimals at 0.001 or more, five down to 0.0001,
         ' and six below that. For example, 0.00025 is shown as "0.00025".
-        Dim MinVol As Double = Pump.MinimumRate(PAProg.Address)
-        If MinVol >= 0.001 Then
-            lblPAMinimumRate.Text = "Minimum Delivery Rate (ml/min): " + Format(MinVol, "0.0000") + " ml/min"
+        Dim MinRate As Double = Pump.MinimumRate(PAProg.Address)
+        If MinRate >= 0.001 Then
+            lblPAMinimumRate.Text = "Minimum Delivery Rate (ml/min): " + Format(MinRate, "0.0000") + " ml/min"
         Else
-            If MinVol >= 0.0001 Then
-                lblPAMinimumRate.Text = "Minimum Delivery Rate (ml/min): " + Format(MinVol, "0.00000") + " ml/min"
+            If MinRate >= 0.0001 Then
+                lblPAMinimumRate.Text = "Minimum Delivery Rate (ml/min): " + Format(MinRate, "0.00000") + " ml/min"
             Else
-                lblPAMinimumRate.Text = "Minimum Delivery Rate (ml/min): " + Format(MinVol, "0.000000") + " ml/min"
+                lblPAMinimumRate.Text = "Minimum Delivery Rate (ml/min): " + Format(MinRate, "0.000000") + " ml/min"
             End If
         End If
         lblPAMaxRate.Text = "Maximum Delivery Rate (ml/min): " + Format(Pump.MaximumRate(PAProg.Address), "0.000")
@@ -415,7 +415,7 @@ Partial Public Class frmMain
                     ' with the syringe contents before each cycle.
                     PAProg.VolumeNeededPerCycle += PAProg.PAStep(i).AliquoteVolume
                     PAProg.TotalVolumeNeededForExperiment += PAProg.PAStep(i).TotalVolume
-                    PAProg.PAStep(i).TotalVolumeDispensed = 0D
+                    PAProg.PAStep(i).TotalVolumeDispensed = 0.0
                     PAProg.PAStep(i).HasData = True
                 Else
                     PAProg.PAStep(i).HasData = False

@@ -60,15 +60,13 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub lsbMyPumps_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lsbMyPumps.SelectedIndexChanged
-        Dim Temp As String
         Dim min As Double
 
         ' SelectedItem must not be Nothing here. A cleared selection (index -1) would make
         ' ToString fail.
-        Temp = lsbMyPumps.SelectedItem.ToString
         ' The pump address is whatever number ExtractNumberFromString finds in the list text. The
         ' port combo, the labels and all later commands depend on it.
-        MCAddress = CInt(ExtractNumberFromString(Temp))
+        MCAddress = ExtractNumberFromString(lsbMyPumps.SelectedItem.ToString)
         LoadComboBoxes(cbxMC_Port, MCAddress)
         lblMCSize.Text = "Syringe Size (ml) : " & Pump.SyrigeSize(MCAddress)
         lblMCPorts.Text = "Valve Ports : " & Pump.PortCount(MCAddress).ToString
@@ -355,7 +353,7 @@ Partial Public Class frmMain
         dgvComment.RowHeadersWidth = 100 'Set the row headers wide enough to hold a time string
         For i As Integer = 0 To 9
             'create a nice readable identifier for each row header
-            dgvComment.Rows(i).HeaderCell.Value = "Note " & (CInt(i) + 1).ToString
+            dgvComment.Rows(i).HeaderCell.Value = "Note " & (i + 1).ToString
         Next
         'set new columns size
         My.Forms.DGVSupport.SizeTable(dgvComment, 0, 0, False, False, False, 0, 0)
