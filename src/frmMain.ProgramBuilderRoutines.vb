@@ -352,8 +352,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub PBCommPort_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles PBCommPort.DataReceived
         Dim command, received As String
-        Dim addr, address As Integer, Retval As Boolean, Temp As String
-        Dim TotalTime As Double, Rate As Double, port1, port2 As Integer
+        Dim addr As Integer
+        Dim Volume As Double, Rate As Double, port1, port2 As Integer
         Try
             command = PBCommPort.ReadLine
             received = command
@@ -382,14 +382,12 @@ Partial Public Class frmMain
                     'Extract the first parameter
                     command = command.Substring(command.IndexOf(",") + 1)
                     ' With spaces removed, "TimedDispense(2, 10, 0.5, 3)" is cut as "2,10,0.5,3)",
-                    ' giving address 2, TotalTime 10, Rate 0.5 and port1 3. All three commas must
+                    ' giving address 2, Volume 10, Rate 0.5 and port1 3. All three commas must
                     ' be present, or Substring throws and the line is answered BAD.
-                    Temp = command.Substring(0, command.IndexOf(","))
-                    TotalTime = CDbl(Temp)
+                    Volume = CDbl(command.Substring(0, command.IndexOf(",")))
                     'Extract the second parameter
                     command = command.Substring(command.IndexOf(",") + 1)
-                    Temp = command.Substring(0, command.IndexOf(","))
-                    Rate = CDbl(Temp)
+                    Rate = CDbl(command.Substring(0, command.IndexOf(",")))
                     'Extract the third parameter
                     command = command.Substring(command.IndexOf(",") + 1)
                     ' port1 is a single digit: subtracting 48 (ASCII "0") gives its value.
@@ -399,14 +397,13 @@ Partial Public Class frmMain
                     ' port2 is the addressed pump's current port, and the speed passed is its
                     ' default speed. The dispense call runs inside this event before the reply,
                     ' the line as received, is written.
-                    TimedDispense(addr, TotalTime, Rate, port1, port2, Nothing, Pump.DefaultSpeed(addr))
+                    TimedDispense(addr, Volume, Rate, port1, port2, Nothing, Pump.DefaultSpeed(addr))
                     PBCommPort.WriteLine(received & "OK")
 
                 Else
                     ' For ordinary commands, InturpretCommand's True or False alone decides
                     ' between OK and BAD.
-                    Retval = InturpretCommand(command, False)
-                    If Retval = True Then
+                    If InturpretCommand(command, False) = True Then
                         PBCommPort.WriteLine(command & "OK")
                     Else
                         PBCommPort.WriteLine(command & "BAD")
@@ -443,13 +440,13 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function InturpretIOCommand(ByRef command As String) As Boolean
         Dim o As Integer
-        Dim pHAddress As Integer
+        Dim firstPumpFound As Integer
 
         InturpretIOCommand = True
-        ' If no module is present, pHAddress stays 0 and that address is used.
+        ' If no module is present, firstPumpFound stays 0 and that address is used.
         For o = 1 To 16
             If Pump.IsModulePresent(o) Then
-                pHAddress = o
+                firstPumpFound = o
                 Exit For
             End If
         Next
@@ -458,19 +455,19 @@ Partial Public Class frmMain
             ' containing "1" acts on input 1; "Input 3" reaches the third test. Any GetInput
             ' result other than 1 is reported as "0".
             If command.Contains("1") Then
-                If Pump.GetInput(pHAddress, 1) = 1 Then
+                If Pump.GetInput(firstPumpFound, 1) = 1 Then
                     command += "1"
                 Else
                     command += "0"
                 End If
             ElseIf command.Contains("2") Then
-                If Pump.GetInput(pHAddress, 2) = 1 Then
+                If Pump.GetInput(firstPumpFound, 2) = 1 Then
                     command += "1"
                 Else
                     command += "0"
                 End If
             ElseIf command.Contains("3") Then
-                If Pump.GetInput(pHAddress, 3) = 1 Then
+                If Pump.GetInput(firstPumpFound, 3) = 1 Then
                     command += "1"
                 Else
                     command += "0"
@@ -482,21 +479,21 @@ Partial Public Class frmMain
             If command.Contains("1") Then
                 ' "OFF" contains no "ON", so "Output 2 off" sets output 2 Low.
                 If command.ToUpper.Contains("ON") Then
-                    Pump.SetUserOutput(pHAddress, 1, SyringePumpDef.OutputStates.High)
+                    Pump.SetUserOutput(firstPumpFound, 1, SyringePumpDef.OutputStates.High)
                 Else
-                    Pump.SetUserOutput(pHAddress, 1, SyringePumpDef.OutputStates.Low)
+                    Pump.SetUserOutput(firstPumpFound, 1, SyringePumpDef.OutputStates.Low)
                 End If
             ElseIf command.Contains("2") Then
                 If command.ToUpper.Contains("ON") Then
-                    Pump.SetUserOutput(pHAddress, 2, SyringePumpDef.OutputStates.High)
+                    Pump.SetUserOutput(firstPumpFound, 2, SyringePumpDef.OutputStates.High)
                 Else
-                    Pump.SetUserOutput(pHAddress, 2, SyringePumpDef.OutputStates.Low)
+                    Pump.SetUserOutput(firstPumpFound, 2, SyringePumpDef.OutputStates.Low)
                 End If
             ElseIf command.Contains("3") Then
                 If command.ToUpper.Contains("ON") Then
-                    Pump.SetUserOutput(pHAddress, 3, SyringePumpDef.OutputStates.High)
+                    Pump.SetUserOutput(firstPumpFound, 3, SyringePumpDef.OutputStates.High)
                 Else
-                    Pump.SetUserOutput(pHAddress, 3, SyringePumpDef.OutputStates.Low)
+                    Pump.SetUserOutput(firstPumpFound, 3, SyringePumpDef.OutputStates.Low)
                 End If
             Else
                 InturpretIOCommand = False
@@ -518,7 +515,7 @@ Partial Public Class frmMain
         Dim rate As Double
 
         'Extract out the pump address of the checked radio button
-        addr = CInt(ExtractNumberFromString(CType(sender, Windows.Forms.RadioButton).Text))
+        addr = ExtractNumberFromString(CType(sender, Windows.Forms.RadioButton).Text)
 
         rate = Pump.MinimumRate(addr)
         If rate >= 0.001 Then

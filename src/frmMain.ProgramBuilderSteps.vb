@@ -37,7 +37,7 @@ Partial Public Class frmMain
         ' Four slots, indices 0 to 3, hold the per-pump volumes for Parallel Dispense and
         ' Parallel Withdraw in pump order. Slots for pumps beyond TotalModules stay 0 and are
         ' not written out.
-        Dim ReagentName(3) As Double
+        Dim PumpVolumes(3) As Double
 
         ' Any exception thrown below is caught and discarded by the empty Catch, and the click
         ' adds nothing. This includes the NullReferenceException from SelectedItem.ToString
@@ -450,7 +450,7 @@ Partial Public Class frmMain
                     Else
                         ' The text is written exactly as typed, not reformatted, so "1.50"
                         ' stays "1.50".
-                        AddCommand("Delay_Seconds(, " & Entry.ToString & ")", True, False)
+                        AddCommand("Delay_Seconds(, " & Entry & ")", True, False)
                     End If
 
                 Case "Delay_Minutes"
@@ -471,7 +471,7 @@ Partial Public Class frmMain
                         Exit Sub
                     Else
                         ' As with seconds, the typed text goes into the step unchanged.
-                        AddCommand("Delay_Minutes(, " & Entry.ToString & ")", True, False)
+                        AddCommand("Delay_Minutes(, " & Entry & ")", True, False)
                     End If
 
                 Case "Beep"
@@ -615,9 +615,9 @@ Partial Public Class frmMain
                         PBData.IfIsOpen = True
                         ' Any selection other than rdoPBPump1 writes pump 2 into the step.
                         If rdoPBPump1.Checked Then
-                            AddCommand("If_Input(1, " & Entry.ToString & ", IsHigh)", False, False)
+                            AddCommand("If_Input(1, " & Entry & ", IsHigh)", False, False)
                         Else
-                            AddCommand("If_Input(2, " & Entry.ToString & ", IsHigh)", False, False)
+                            AddCommand("If_Input(2, " & Entry & ", IsHigh)", False, False)
                         End If
 
                         ' Records that this If was opened while a Do was open.
@@ -649,9 +649,9 @@ Partial Public Class frmMain
                         gbxPBEndIf.Visible = True
                         PBData.IfIsOpen = True
                         If rdoPBPump1.Checked Then
-                            AddCommand("If_Input(1, " & Entry.ToString & ", IsLow)", False, False)
+                            AddCommand("If_Input(1, " & Entry & ", IsLow)", False, False)
                         Else
-                            AddCommand("If_Input(2, " & Entry.ToString & ", IsLow)", False, False)
+                            AddCommand("If_Input(2, " & Entry & ", IsLow)", False, False)
                         End If
 
                         ' Records an If opened inside an open Do, as in the IsHigh branch.
@@ -669,7 +669,7 @@ Partial Public Class frmMain
 
                         If IsInteger(Entry, 1, 3) Then
                             ' Example: channel 2 is written as "WaitForHigh(, 2)".
-                            AddCommand("WaitForHigh(, " & Entry.ToString & ")", True, False)
+                            AddCommand("WaitForHigh(, " & Entry & ")", True, False)
                         Else
                             MessageBox.Show("Invalid Input selection.  Range Is 1 To 3.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                             Exit Sub
@@ -686,7 +686,7 @@ Partial Public Class frmMain
 
                         If IsInteger(Entry, 1, 3) Then
                             ' Example: channel 1 is written as "WaitForLow(, 1)".
-                            AddCommand("WaitForLow(, " & Entry.ToString & ")", True, False)
+                            AddCommand("WaitForLow(, " & Entry & ")", True, False)
                         Else
                             MessageBox.Show("Invalid Input selection.  Range Is 1 To 3.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                             Exit Sub
@@ -838,7 +838,7 @@ Partial Public Class frmMain
                     If IsDouble(Entry, 0, Double.MaxValue) Then
                         ' Only IsDouble's lower bound of 0 applies. These volumes are not
                         ' compared with any syringe size.
-                        ReagentName(0) = CDbl(Entry)
+                        PumpVolumes(0) = CDbl(Entry)
                     Else
                         MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         Exit Sub
@@ -850,7 +850,7 @@ Partial Public Class frmMain
 
                     'Convert input to a double and declare it valid if it is within the allowable limits.
                     If IsDouble(Entry, 0, Double.MaxValue) Then
-                        ReagentName(1) = CDbl(Entry)
+                        PumpVolumes(1) = CDbl(Entry)
                     Else
                         MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         Exit Sub
@@ -863,7 +863,7 @@ Partial Public Class frmMain
                         If Entry = "" Then Exit Sub
                         'Convert input to a double and declare it valid if it is within the allowable limits.
                         If IsDouble(Entry, 0, Double.MaxValue) Then
-                            ReagentName(2) = CDbl(Entry)
+                            PumpVolumes(2) = CDbl(Entry)
                         Else
                             MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                             Exit Sub
@@ -877,7 +877,7 @@ Partial Public Class frmMain
                         If Entry = "" Then Exit Sub
                         'Convert input to a double and declare it valid if it is within the allowable limits.
                         If IsDouble(Entry, 0, Double.MaxValue) Then
-                            ReagentName(3) = CDbl(Entry)
+                            PumpVolumes(3) = CDbl(Entry)
                         Else
                             MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                             Exit Sub
@@ -886,23 +886,23 @@ Partial Public Class frmMain
 
                     'Add one command for the first pump then add commands for additional pumps depending on the number installed.
                     'The only difference in all of the commands is the name of the syringe pump being written to the program
-                    AddCommand("Parallel Dispense(1, " & Format(ReagentName(0), "0.0000") & ", False)", False, False)
+                    AddCommand("Parallel Dispense(1, " & Format(PumpVolumes(0), "0.0000") & ", False)", False, False)
                     ' Only the last step written for the installed module count gets True as
                     ' its third AddCommand argument. Example: TotalModules = 3 writes pumps 1
                     ' and 2 with False and pump 3 with True.
                     If Pump.TotalModules = 2 Then
-                        AddCommand("Parallel Dispense(2, " & Format(ReagentName(1), "0.0000") & ", False)", False, True)
+                        AddCommand("Parallel Dispense(2, " & Format(PumpVolumes(1), "0.0000") & ", False)", False, True)
                     Else
-                        AddCommand("Parallel Dispense(2, " & Format(ReagentName(1), "0.0000") & ", False)", False, False)
+                        AddCommand("Parallel Dispense(2, " & Format(PumpVolumes(1), "0.0000") & ", False)", False, False)
                     End If
 
                     ' Pump 3's step is written only with three or more modules, and carries
                     ' True only when three is the count.
                     If Pump.TotalModules > 2 Then
                         If Pump.TotalModules = 3 Then
-                            AddCommand("Parallel Dispense(3, " & Format(ReagentName(2), "0.0000") & ", False)", False, True)
+                            AddCommand("Parallel Dispense(3, " & Format(PumpVolumes(2), "0.0000") & ", False)", False, True)
                         Else
-                            AddCommand("Parallel Dispense(3, " & Format(ReagentName(2), "0.0000") & ", False)", False, False)
+                            AddCommand("Parallel Dispense(3, " & Format(PumpVolumes(2), "0.0000") & ", False)", False, False)
                         End If
                     End If
 
@@ -910,7 +910,7 @@ Partial Public Class frmMain
                     ' True. Volumes keep four decimals, so 0.5 becomes "0.5000".
                     If Pump.TotalModules > 3 Then
                         If Pump.TotalModules > 3 Then
-                            AddCommand("Parallel Dispense(4, " & Format(ReagentName(3), "0.0000") & ", False)", False, True)
+                            AddCommand("Parallel Dispense(4, " & Format(PumpVolumes(3), "0.0000") & ", False)", False, True)
                         End If
                     End If
 
@@ -930,7 +930,7 @@ Partial Public Class frmMain
                     'Convert input to a double and declare it valid if it is within the allowable limits.
                     If IsDouble(Entry, 0, Double.MaxValue) Then
                         ' Only the lower bound of 0 applies. The syringe size is not checked.
-                        ReagentName(0) = CDbl(Entry)
+                        PumpVolumes(0) = CDbl(Entry)
                     Else
                         MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         Exit Sub
@@ -941,7 +941,7 @@ Partial Public Class frmMain
 
                     'Convert input to a double and declare it valid if it is within the allowable limits.
                     If IsDouble(Entry, 0, Double.MaxValue) Then
-                        ReagentName(1) = CDbl(Entry)
+                        PumpVolumes(1) = CDbl(Entry)
                     Else
                         MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                         Exit Sub
@@ -954,7 +954,7 @@ Partial Public Class frmMain
 
                         'Convert input to a double and declare it valid if it is within the allowable limits.
                         If IsDouble(Entry, 0, Double.MaxValue) Then
-                            ReagentName(2) = CDbl(Entry)
+                            PumpVolumes(2) = CDbl(Entry)
                         Else
                             MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                             Exit Sub
@@ -968,7 +968,7 @@ Partial Public Class frmMain
 
                         'Convert input to a double and declare it valid if it is within the allowable limits.
                         If IsDouble(Entry, 0, Double.MaxValue) Then
-                            ReagentName(3) = CDbl(Entry)
+                            PumpVolumes(3) = CDbl(Entry)
                         Else
                             MessageBox.Show("The volume entered is not valid.  Either the volume is less than 0 ml or it exceeds the volume of the syringe.", "Invalid Input", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                             Exit Sub
@@ -977,22 +977,22 @@ Partial Public Class frmMain
 
                     'Add one command for the first pump then add commands for additional pumps depending on the number installed.
                     'The only difference in all of the commands is the name of the syringe pump being written to the program
-                    AddCommand("Parallel Withdraw(1, " & Format(ReagentName(0), "0.0000") & ", False)", False, False)
+                    AddCommand("Parallel Withdraw(1, " & Format(PumpVolumes(0), "0.0000") & ", False)", False, False)
                     ' The True third argument again marks the last step written: pump 2 when
                     ' exactly two modules are installed.
                     If Pump.TotalModules = 2 Then
-                        AddCommand("Parallel Withdraw(2, " & Format(ReagentName(1), "0.0000") & ", False)", False, True)
+                        AddCommand("Parallel Withdraw(2, " & Format(PumpVolumes(1), "0.0000") & ", False)", False, True)
                     Else
-                        AddCommand("Parallel Withdraw(2, " & Format(ReagentName(1), "0.0000") & ", False)", False, False)
+                        AddCommand("Parallel Withdraw(2, " & Format(PumpVolumes(1), "0.0000") & ", False)", False, False)
                     End If
 
                     If Pump.TotalModules > 2 Then
                         ' With exactly three modules, pump 3 carries True. With more, pump 4
                         ' carries it below.
                         If Pump.TotalModules = 3 Then
-                            AddCommand("Parallel Withdraw(3, " & Format(ReagentName(2), "0.0000") & ", False)", False, True)
+                            AddCommand("Parallel Withdraw(3, " & Format(PumpVolumes(2), "0.0000") & ", False)", False, True)
                         Else
-                            AddCommand("Parallel Withdraw(3, " & Format(ReagentName(2), "0.0000") & ", False)", False, False)
+                            AddCommand("Parallel Withdraw(3, " & Format(PumpVolumes(2), "0.0000") & ", False)", False, False)
                         End If
                     End If
 
@@ -1000,7 +1000,7 @@ Partial Public Class frmMain
                     ' modules exist.
                     If Pump.TotalModules > 3 Then
                         If Pump.TotalModules > 3 Then
-                            AddCommand("Parallel Withdraw(4, " & Format(ReagentName(3), "0.0000") & ", False)", False, True)
+                            AddCommand("Parallel Withdraw(4, " & Format(PumpVolumes(3), "0.0000") & ", False)", False, True)
                         End If
                     End If
 

@@ -24,10 +24,10 @@ Partial Public Class frmMain
     End Structure
 
     ''' <summary>
-    ''' Integer fields of a new structure start at zero, so a fresh LD has StartLine, LoopCount and
-    ''' TerminalCount all 0 until code sets them.
+    ''' Integer fields of a new structure start at zero, so a fresh LoopData has StartLine,
+    ''' LoopCount and TerminalCount all 0 until code sets them.
     ''' </summary>
-    Public Structure LD
+    Public Structure LoopData
         Dim StartLine As Integer
         Dim LoopCount As Integer
         Dim TerminalCount As Integer

@@ -17,8 +17,6 @@ Partial Public Class frmMain
 		Dim lineNumber As Integer
 		Dim firstCharIndexOfTheLine As Integer
 		Dim loopIndex As Integer
-		Dim IfIndex As Integer
-		Dim linenum As Integer
 		
         If PBData.IfIsOpen = True Then
             ' Contains is a case-sensitive substring test, so "EndIf" also matches and gets the
@@ -31,9 +29,9 @@ Partial Public Class frmMain
             End If
         End If
 
-		For IfIndex = 1 To PBData.LoopDepth
+		For loopIndex = 1 To PBData.LoopDepth
 			command = vbTab + command 'For every existing loop insert a tab beginning at the start of the line, this forces it to align with the last command
-		Next IfIndex
+		Next loopIndex
 
 
         If PBData.LoopDepth > 0 Then
@@ -378,7 +376,7 @@ Partial Public Class frmMain
     Private Sub mnuPBStart_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuPBStart.Click
         ' Loops is indexed by nesting level 1 to 3, and a balanced script never uses element 0.
         ' loopCount is the current level, 0 outside any loop.
-        Dim Loops(3) As LD
+        Dim Loops(3) As LoopData
         Dim loopCount As Integer
         Dim lineCount As Integer
         Dim command As String
@@ -387,7 +385,7 @@ Partial Public Class frmMain
         Dim i As Integer
         Dim FindEndIf As Boolean
         Dim lineByLineMode As Boolean
-        Dim pumpAddress As Integer
+        Dim inputNumber As Integer
 
         ' Starting is refused while an If or Loop is still open, since the jumps below depend on
         ' matching Close_Loop, Else and EndIf lines.
@@ -526,8 +524,8 @@ Partial Public Class frmMain
                         ' digit (its code minus 48, so "3" gives 3) and used as the input number
                         ' on firstPumpFound. When that input reads 1, execution simply continues
                         ' into the If body.
-                        pumpAddress = AscW(command(9)) - 48
-                        If Pump.GetInput(firstPumpFound, pumpAddress) = 1 Then
+                        inputNumber = AscW(command(9)) - 48
+                        If Pump.GetInput(firstPumpFound, inputNumber) = 1 Then
                             'DO NOTHING
                         Else
                             'ELSE branch here
@@ -557,7 +555,7 @@ Partial Public Class frmMain
                     ElseIf command.Contains("EndIf") Then
                         ' EndIf is only a marker; matching it here keeps it away from
                         ' InturpretCommand, and the assignment does not change the flow.
-                        pumpAddress = 1
+                        inputNumber = 1
                     ElseIf command.Length > 0 Then
                         ' Pause is checked before each ordinary command. It polls every 100 ms
                         ' with DoEvents so the form can keep handling input that clears
