@@ -1107,9 +1107,9 @@ Public Module ControllerSupport
             Dim rx(6) As Byte                         ' used to hold the value recieved from the command
             ' -32768 is the failure value handed back to callers; GetTemperature treats anything
             ' at or below -2501 as failure.
-            Const CRCoffset As Integer = -32768
+            Const FailureValue As Integer = -32768
 
-            result = CRCoffset
+            result = FailureValue
             Try
                 ' build up the command to read a register from the meter
                 command(0) = Address                    ' Meter Address
@@ -1145,14 +1145,14 @@ Public Module ControllerSupport
                 ' When neither attempt passed the CRC check, the loop ran to completion and left
                 ' errorcount at 3.
                 If errorcount > 2 Then
-                    Return CRCoffset
+                    Return FailureValue
                 End If
 
             Catch ex As Exception
                 ' Any exception during the exchange is shown in a message box and turned into the
                 ' failure value.
                 MessageBox.Show("Error occured in function GetRegister()", "Data Transmit Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-                Return CRCoffset
+                Return FailureValue
             End Try
 
             Return result
@@ -1678,14 +1678,12 @@ Public Module ControllerSupport
             ' Replaces the live temperature in the textbox with the setpoint read from the device
             ' and unlocks the textbox; the star brought forward here is what the user clicks to
             ' finish.
-            Dim tempvalue As Double
             Try
                 EditingSetpoint = True                  ' Start edit mode
                 txbTemperature.ContextMenuStrip = Nothing
                 RedStar.BringToFront()                  'Bring the edit star forward so Setpoint can be edited
                 'Take the old value of the Data.Setpoint and load it into the textbox
-                tempvalue = GetSetpoint()
-                txbTemperature.Text = tempvalue.ToString("0.0")
+                txbTemperature.Text = GetSetpoint().ToString("0.0")
                 txbTemperature.ReadOnly = False         'Can now edit the value
             Catch ex As Exception
                 ' Any exception while reading or showing the setpoint undoes the edit state, so

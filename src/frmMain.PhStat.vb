@@ -267,7 +267,7 @@ Partial Public Class frmMain
                 pHstatData.StartTime = Now
                 ' A Date that was never set equals the default midnight value, so the chart origin
                 ' is set only once and later runs continue on the same time axis.
-                If pHstatData.ChartStartTime = #12:00:00 AM# Then
+                If pHstatData.ChartStartTime = Date.MinValue Then
                     pHstatData.ChartStartTime = Now
                 End If
 
@@ -367,7 +367,7 @@ Partial Public Class frmMain
             pHStatTabTimer.Start()
         End If
 
-        If pHstatData.ChartStartTime = #12:00:00 AM# Then pHstatData.ChartStartTime = Now
+        If pHstatData.ChartStartTime = Date.MinValue Then pHstatData.ChartStartTime = Now
 
     End Sub
     '------------ This event is fired every few seconds to plot the pH. The pHStatTab.Interval Property controls the cycle. ---------------

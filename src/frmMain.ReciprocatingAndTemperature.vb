@@ -16,9 +16,8 @@ Partial Public Class frmMain
     ''' volume, 5 duration in hours, 6 live status text.
     ''' </summary>
     Private Sub btnCustomStartRec_Click(sender As Object, e As EventArgs) Handles btnCustomStartRec.Click
-        ' save home speeds
-        Static reciprocatingHomespeed As Integer = 1
-        Dim r1HomeSpeed, r2HomeSpeed As Integer
+        ' save the PAW
+        Dim SavedPAW As Integer
 
         Dim i, s As Integer
         Dim Port As String
@@ -53,7 +52,7 @@ Partial Public Class frmMain
 
                 ' The PAW(1) value is kept so it can be written back after the run. Both syringes
                 ' run with PAW at zero while the program executes.
-                r1HomeSpeed = Pump.PAW(1)
+                SavedPAW = Pump.PAW(1)
                 Pump.PAW(1) = 0
                 Pump.PAW(2) = 0
 
@@ -191,8 +190,8 @@ TerminatePass:
                 Next
 
                 ' Both syringes get the value saved from syringe 1 before the run.
-                Pump.PAW(1) = r1HomeSpeed
-                Pump.PAW(2) = r1HomeSpeed
+                Pump.PAW(1) = SavedPAW
+                Pump.PAW(2) = SavedPAW
             End If
             ' Reached both after a finished run and when validation fails. It gives the grid and
             ' buttons back to the user.
@@ -309,7 +308,6 @@ TerminatePass:
     ''' is powered and no exit was asked for.
     ''' </summary>
     Private Sub TCTimer_Tick(sender As Object, e As EventArgs) Handles TCTimer.Tick
-        Dim e1 As Exception
         Static cnt1 As Integer = 0
 
         Try
@@ -357,7 +355,6 @@ TerminatePass:
         Catch ex As Exception
             ' Any failure during a tick stops polling and logging and marks the controller absent,
             ' without tearing the controller down.
-            e1 = ex
             TCTimer.Stop()
             MyTC.IsPresent = False
             TempLog.IsLogging = False
@@ -444,8 +441,7 @@ TerminatePass:
     ''' </summary>
     Private Sub mnuTAFindTC_Click(sender As Object, e As EventArgs) Handles mnuFindTC.Click, mnuUSFindTC.Click, mnuMCFindTC.Click, mnuPAFindTC.Click, mnuMRFindTC.Click, mnuCAFindTC.Click, mnuPBFindTC.Click, mnuAnalogFindTC.Click
         Dim devCount As Integer
-        Dim tcLocation As Point
-        Dim devIndex, devType, devID, locID As Integer
+        Dim devFlags, devType, devID, locID As Integer
         Dim serialNumber As String = Space(64)
         Dim description As String = Space(64)
         Dim devHandle As Integer
@@ -462,7 +458,7 @@ TerminatePass:
                     serialNumber = Space(64)
                     ' The serial number and description buffers are 64 spaces, which the call
                     ' overwrites with null-terminated text.
-                    ftStatus = FT_GetDeviceInfoDetail(0, devIndex, devType, devID, locID, serialNumber, description, devHandle)
+                    ftStatus = FT_GetDeviceInfoDetail(0, devFlags, devType, devID, locID, serialNumber, description, devHandle)
                     ' Any other device ID is ignored: nothing changes and no message is shown.
                     If devID = &H403A988 Then
                         ' A controller already open is deleted before it is replaced, so two
@@ -474,11 +470,10 @@ TerminatePass:
                         MyTC.SerialNumber = serialNumberStr.TrimStart("0"c)
                         ' In D2XX a return value of 0 from FT_Open means success. On failure the
                         ' device is simply left unopened.
-                        If FT_Open(0, devHandle) = 0 Then
+                        If FT_Open(0, devHandle) = FT_OK Then
                             ' The controller's display is placed at a fixed point chosen by the
                             ' tab now selected.
-                            tcLocation = GetLocation()
-                            Dim MyCont As New Controller(devHandle, tcLocation)
+                            Dim MyCont As New Controller(devHandle, GetLocation())
                             ' An unpowered meter is discarded at once, so MyTC stays absent.
                             If Not MyCont.MyMeter.IsPowered Then
                                 MyCont.MyMeter.DeleteMeter()

@@ -74,8 +74,8 @@ Public Class frmRamp
                 ' Uses the values just written to the cells: for a 25 to 125 step at rate 50 with
                 ' a hold of 1.50, the result is 100 / 50 + 1.50 = 3.5, which is handed to
                 ' FormatTime.
-                Dim stepSeconds As Double = (Math.Abs(CDbl(dgvRamp.Rows(iStep).Cells(1).Value) - CDbl(dgvRamp.Rows(iStep).Cells(0).Value))) / CDbl(dgvRamp.Rows(iStep).Cells(2).Value) + CDbl(dgvRamp.Rows(iStep).Cells(4).Value)
-                dgvRamp.Rows(iStep).Cells(5).Value = GeneralCode.FormatTime(stepSeconds, False)
+                Dim stepHours As Double = (Math.Abs(CDbl(dgvRamp.Rows(iStep).Cells(1).Value) - CDbl(dgvRamp.Rows(iStep).Cells(0).Value))) / CDbl(dgvRamp.Rows(iStep).Cells(2).Value) + CDbl(dgvRamp.Rows(iStep).Cells(4).Value)
+                dgvRamp.Rows(iStep).Cells(5).Value = GeneralCode.FormatTime(stepHours, False)
                 ' Called once per loaded step, so the total is rebuilt from scratch each time and
                 ' ends up covering every loaded step.
                 AdjustTotalTime()
@@ -127,31 +127,31 @@ Public Class frmRamp
                     Exit Try
                 End If
             End If
-            Dim MinValue As Double
+            Dim ClampedTemp As Double
             If e.ColumnIndex = 0 Then  ' starting temp
                 ' Any parsable number is accepted, then clamped into the sensor range: with limits
                 ' of -50 and 300 an entry of 350 is stored as "300.0".
                 If GeneralCode.IsDouble(e.FormattedValue.ToString, Double.MinValue, Double.MaxValue) Then
-                    MinValue = e.FormattedValue
-                    If MinValue < Meter.Data.SensorMinimum Then
-                        MinValue = Meter.Data.SensorMinimum 'setpoint minimum
-                    ElseIf MinValue > Meter.Data.SensorMaximum Then
-                        MinValue = Meter.Data.SensorMaximum
+                    ClampedTemp = e.FormattedValue
+                    If ClampedTemp < Meter.Data.SensorMinimum Then
+                        ClampedTemp = Meter.Data.SensorMinimum 'setpoint minimum
+                    ElseIf ClampedTemp > Meter.Data.SensorMaximum Then
+                        ClampedTemp = Meter.Data.SensorMaximum
                     End If
-                    dgvRamp.Rows(e.RowIndex).Cells(0).Value = Format(MinValue, "0.0")
+                    dgvRamp.Rows(e.RowIndex).Cells(0).Value = Format(ClampedTemp, "0.0")
                 Else
                     dgvRamp.Rows(e.RowIndex).Cells(0).Value = ""
                 End If
             ElseIf e.ColumnIndex = 1 Then 'ending temp
                 ' The end value is clamped the same way as the start value.
                 If GeneralCode.IsDouble(e.FormattedValue.ToString, Double.MinValue, Double.MaxValue) Then
-                    MinValue = e.FormattedValue
-                    If MinValue < Meter.Data.SensorMinimum Then
-                        MinValue = Meter.Data.SensorMinimum 'setpoint minimum
-                    ElseIf MinValue > Meter.Data.SensorMaximum Then
-                        MinValue = Meter.Data.SensorMaximum
+                    ClampedTemp = e.FormattedValue
+                    If ClampedTemp < Meter.Data.SensorMinimum Then
+                        ClampedTemp = Meter.Data.SensorMinimum 'setpoint minimum
+                    ElseIf ClampedTemp > Meter.Data.SensorMaximum Then
+                        ClampedTemp = Meter.Data.SensorMaximum
                     End If
-                    dgvRamp.Rows(e.RowIndex).Cells(1).Value = Format(MinValue, "0.0")
+                    dgvRamp.Rows(e.RowIndex).Cells(1).Value = Format(ClampedTemp, "0.0")
                 Else
                     dgvRamp.Rows(e.RowIndex).Cells(1).Value = ""
                 End If
@@ -162,7 +162,7 @@ Public Class frmRamp
                     If dgvRamp.Rows(e.RowIndex).Cells(1).Value.ToString = "" Then
                         dgvRamp.Rows(e.RowIndex + 1).Cells(0).Value = ""
                     Else
-                        dgvRamp.Rows(e.RowIndex + 1).Cells(0).Value = Format(MinValue, "0.0")
+                        dgvRamp.Rows(e.RowIndex + 1).Cells(0).Value = Format(ClampedTemp, "0.0")
                     End If
                 End If
             ElseIf e.ColumnIndex = 2 Then 'ramp rate
@@ -185,8 +185,8 @@ Public Class frmRamp
                     ' A missing hold time defaults to "0.00", so the step time can be computed
                     ' from the rate alone.
                     If dgvRamp.Rows(e.RowIndex).Cells(4).Value Is Nothing OrElse dgvRamp.Rows(e.RowIndex).Cells(4).Value.ToString = "" Then dgvRamp.Rows(e.RowIndex).Cells(4).Value = "0.00"
-                    Dim stepSeconds As Double = deltaTemp / CDbl(dgvRamp.Rows(e.RowIndex).Cells(2).Value) + CDbl(dgvRamp.Rows(e.RowIndex).Cells(4).Value)
-                    dgvRamp.Rows(e.RowIndex).Cells(5).Value = GeneralCode.FormatTime(stepSeconds, False)
+                    Dim stepHours As Double = deltaTemp / CDbl(dgvRamp.Rows(e.RowIndex).Cells(2).Value) + CDbl(dgvRamp.Rows(e.RowIndex).Cells(4).Value)
+                    dgvRamp.Rows(e.RowIndex).Cells(5).Value = GeneralCode.FormatTime(stepHours, False)
                     AdjustTotalTime()
                 Else
                     dgvRamp.Rows(e.RowIndex).Cells(2).Value = ""
@@ -201,8 +201,8 @@ Public Class frmRamp
                     dgvRamp.Rows(e.RowIndex).Cells(4).Value = "0.00"
                 End If
                 Dim deltaTemp As Double = Math.Abs(CDbl(dgvRamp.Rows(e.RowIndex).Cells(1).Value) - CDbl(dgvRamp.Rows(e.RowIndex).Cells(0).Value))
-                Dim stepSeconds As Double = deltaTemp / CDbl(dgvRamp.Rows(e.RowIndex).Cells(2).Value) + CDbl(dgvRamp.Rows(e.RowIndex).Cells(4).Value)
-                dgvRamp.Rows(e.RowIndex).Cells(5).Value = GeneralCode.FormatTime(stepSeconds, False)
+                Dim stepHours As Double = deltaTemp / CDbl(dgvRamp.Rows(e.RowIndex).Cells(2).Value) + CDbl(dgvRamp.Rows(e.RowIndex).Cells(4).Value)
+                dgvRamp.Rows(e.RowIndex).Cells(5).Value = GeneralCode.FormatTime(stepHours, False)
                 AdjustTotalTime()
             End If
             ' column 4 is checkbox	
