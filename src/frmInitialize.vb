@@ -63,9 +63,9 @@ Public Class frmInitialize
                         dgvPumps.Rows(mdl - 1).Cells(0).Value = mdl.ToString
                         dgvPumps.Rows(mdl - 1).Cells(1).Value = Format(MyPump.SyrigeSize(mdl), "0.0")
                         dgvPumps.Rows(mdl - 1).Cells(2).Value = MyPump.PortCount(mdl).ToString
-                        ' A pump whose user variable 11 is not exactly 100.0 gets a yellow address
-                        ' cell, and lblCurrent explains the marking.
-                        If MyPump.ReadUserVariable(mdl, 11) <> 100.0 Then
+                        ' A pump whose StallPower user variable is not exactly 100.0 gets a yellow
+                        ' address cell, and lblCurrent explains the marking.
+                        If MyPump.ReadUserVariable(mdl, SyringePumpDef.UserVariable.StallPower) <> 100.0 Then
                             dgvPumps.Rows(mdl - 1).Cells(0).Style.BackColor = Color.Yellow
                             lblCurrent.Visible = True
                         End If

@@ -91,8 +91,7 @@ Public Class frmSyringePump
             ' Loads the chosen pump's stored settings into the editing controls. Any exception in
             ' this block falls back to the default values in the Catch.
             Dim address As Integer
-            Dim sTemp As String = lsbPump.SelectedItem.ToString
-            address = GeneralCode.ExtractNumberFromString(sTemp)
+            address = GeneralCode.ExtractNumberFromString(lsbPump.SelectedItem.ToString)
             SelectedAddress = address
 
             ' Matches the stored size, in ml, exactly against the list's values. For example 2.5
@@ -304,8 +303,7 @@ Public Class frmSyringePump
         ' The home port must be a whole number; other text is cleared and the stored value is
         ' left unchanged.
         If GeneralCode.IsInteger(txbHomePort.Text, Int32.MinValue, Int32.MaxValue) = True Then
-            Dim Port As Integer = txbHomePort.Text
-            ThisSyringePump.HomePort(address) = Port
+            ThisSyringePump.HomePort(address) = txbHomePort.Text
         Else
             txbHomePort.Text = ""
         End If
@@ -373,7 +371,7 @@ CheckInputPositions:
     Private Sub mnuStall_Click(sender As Object, e As EventArgs) Handles mnuStall.Click
 
         Dim response As DialogResult
-        Dim Port As String
+        Dim StallPercent As String
 
         response = MessageBox.Show("This adjusts the amount of current that's used to drive the plunger of the syringe.  The current used to drive the plunger determines at what pressure it will stall in the event that the outlet line becomes blocked." & vbCrLf &
                                    "Other factor that affect stall pressure is the size of the syringe and the delivery rate." & vbCrLf &
@@ -384,13 +382,13 @@ CheckInputPositions:
         ' Every path writes StallPower. Answering No stores 100, the same value shown as the
         ' default in the input box.
         If response = DialogResult.Yes Then
-            Port = InputBox("Enter the percent maximum current used to driver the syringe plunger.   This will change the stall pressure." & vbCrLf &
+            StallPercent = InputBox("Enter the percent maximum current used to driver the syringe plunger.   This will change the stall pressure." & vbCrLf &
                             "Range: 20-100",
                             "Set Maximum Plunger Current", "100")
             ' Entries from 20 to 100 are saved as given, so "50" stores 50. Anything else,
             ' including "150" or a cancelled box, stores 100.
-            If GeneralCode.IsInteger(Port, 20, 100) Then
-                ThisSyringePump.SaveUserVariable(SelectedAddress, SyringePumpDef.UserVariable.StallPower, CInt(Port))
+            If GeneralCode.IsInteger(StallPercent, 20, 100) Then
+                ThisSyringePump.SaveUserVariable(SelectedAddress, SyringePumpDef.UserVariable.StallPower, CInt(StallPercent))
             Else
                 ThisSyringePump.SaveUserVariable(SelectedAddress, SyringePumpDef.UserVariable.StallPower, 100)
             End If
