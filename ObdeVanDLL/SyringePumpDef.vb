@@ -665,7 +665,7 @@ Public Class SyringePumpDef
         Dim clock As Stopwatch = Stopwatch.StartNew
         Do
             Dim text As String = pending.ToString
-            Dim ends As Integer = text.IndexOfAny({ChrW(13), ChrW(10)})
+            Dim ends As Integer = text.IndexOfAny({ControlChars.Cr, ControlChars.Lf})
             If ends >= 0 Then
                 pending.Remove(0, ends + 1)
                 If ends > 0 Then Return text.Substring(0, ends).Trim

@@ -180,7 +180,7 @@ Module PumpLine
             pending.Append(Encoding.ASCII.GetString(buffer, 0, count))
             Do
                 Dim text As String = pending.ToString
-                Dim ends As Integer = text.IndexOfAny({ChrW(13), ChrW(10)})
+                Dim ends As Integer = text.IndexOfAny({ControlChars.Cr, ControlChars.Lf})
                 If ends < 0 Then Exit Do
                 pending.Remove(0, ends + 1)
                 Dim reply As String = Handle(text.Substring(0, ends).Trim)

@@ -150,8 +150,7 @@ Module TemperatureController
     End Function
 
     Private Function WithCrc(body As Byte()) As Byte()
-        Dim c = Crc(body, body.Length)
-        Return body.Concat(c).ToArray()
+        Return body.Concat(Crc(body, body.Length)).ToArray()
     End Function
 
     ''' <summary>Moves the temperature on to now: first-order toward the setpoint, rate capped.</summary>
