@@ -1,6 +1,6 @@
 
 ''' <summary>
-''' The Concurrent Addition tab (jobs D1-D3) on the stand-in pump line: two grids of steps, one
+''' The Concurrent Addition tab on the stand-in pump line: two grids of steps, one
 ''' for each of modules 1 and 2, run together from the tab's own menus.
 ''' </summary>
 Public Class ConcurrentAdditionTests
@@ -70,7 +70,7 @@ Public Class ConcurrentAdditionTests
     End Sub
 
     ''' <summary>
-    ''' D1: pump 1 runs two steps (the second from other ports) while pump 2 runs one; the run
+    ''' Pump 1 runs two steps (the second from other ports) while pump 2 runs one; the run
     ''' ends once both have delivered, each step's Delivered cell ends at its volume, and both
     ''' syringes end empty at their last outlet.
     ''' </summary>
@@ -149,7 +149,7 @@ Public Class ConcurrentAdditionTests
     End Sub
 
     ''' <summary>
-    ''' D2: Pause Delivery freezes both plungers while the menu reads Resume Delivery; resuming
+    ''' Pause Delivery freezes both plungers while the menu reads Resume Delivery; resuming
     ''' shifts the steps' times by the pause, so the run ends only once each step's volume is
     ''' delivered (unshifted times end it early, with liquid still in the syringes).
     ''' </summary>
@@ -187,7 +187,7 @@ Public Class ConcurrentAdditionTests
         End Try
     End Sub
 
-    ''' <summary>D2: Reset Program clears both addresses and every step's cells.</summary>
+    ''' <summary>Reset Program clears both addresses and every step's cells.</summary>
     <Fact>
     Public Sub ResetProgramClearsBothTablesAndAddresses()
         ResetAndPickAddresses()
@@ -208,12 +208,12 @@ Public Class ConcurrentAdditionTests
     End Sub
 
     ''' <summary>
-    ''' D3: Save Method stores both tables under one name in ConcurrentAddition_1.txt and _2.txt;
+    ''' Save Method stores both tables under one name in ConcurrentAddition_1.txt and _2.txt;
     ''' Recall Method loads both back after a reset; Delete Method removes the name from both files.
     ''' </summary>
     <Fact>
     Public Sub MethodsAreSavedRecalledAndDeletedForBothTables()
-        Const name As String = "h5c two pumps"
+        Const name As String = "two pumps"
         Dim file1 As String = main.DefaultPath & "\ConcurrentAddition_1.txt"
         Dim file2 As String = main.DefaultPath & "\ConcurrentAddition_2.txt"
         ResetAndPickAddresses()

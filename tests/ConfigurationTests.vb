@@ -79,8 +79,7 @@ Public Class ConfigurationTests
     Private Sub CloseConfiguration(dialog As ObdeVan.frmSyringePump)
         Post(Sub() dialog.mnuFormClose.PerformClick())
         WaitUntil(Function()
-                      Dim ask As Form = OpenBox("Do you want to save changes")
-                      If ask IsNot Nothing Then Answer("Do you want to save changes", "No")
+                      If OpenBox("Do you want to save changes") IsNot Nothing Then Answer("Do you want to save changes", "No")
                       Return Not OpenForms.OfType(Of ObdeVan.frmSyringePump).Any
                   End Function, 10, "the pump configuration dialog to close")
     End Sub

@@ -40,10 +40,10 @@ Public Class ControllerDriverTests
         Try
             FT_CreateDeviceInfoList(count)
             Assert.Equal(1, count)
-            Assert.Equal(0, FT_GetDeviceInfoDetail(0, flags, type, id, loc, serial, description, handle))
+            Assert.Equal(FT_OK, FT_GetDeviceInfoDetail(0, flags, type, id, loc, serial, description, handle))
             Assert.Equal(&H403A988, id)
             Assert.Equal(serialSetting, serial.Substring(0, serial.IndexOf(Chr(0))))
-            Assert.Equal(0, FT_Open(0, handle))
+            Assert.Equal(FT_OK, FT_Open(0, handle))
             Assert.NotEqual(0, handle)
 
             Dim usb As New FTDI()

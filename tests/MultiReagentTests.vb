@@ -76,7 +76,7 @@ Public Class MultiReagentTests
 
     <Fact>
     Public Sub AMethodIsSavedClearedRecalledAndDeleted()
-        Dim name As String = "h5b method " & DateTime.Now.Ticks
+        Dim name As String = "method " & DateTime.Now.Ticks
         Dim file As String = UI(Function() main.DefaultPath) & "\MultiRampMethods.txt"
         ClearSequence()
         SetStep(0, "2", "C", "E", "0.7", "45", refill:="90")

@@ -1,6 +1,6 @@
 
 ''' <summary>
-''' The Parallel Addition tab (jobs E1-E3) on the stand-in pump line: module 1 doses several
+''' The Parallel Addition tab on the stand-in pump line: module 1 doses several
 ''' outlets in turn, one aliquot each per interval, until every outlet has its total.
 ''' </summary>
 Public Class ParallelAdditionTests
@@ -65,7 +65,7 @@ Public Class ParallelAdditionTests
     End Sub
 
     ''' <summary>
-    ''' E1: Start fills the syringe once and doses outlets B and C in turn, 0.25 ml each per
+    ''' Start fills the syringe once and doses outlets B and C in turn, 0.25 ml each per
     ''' 2 s cycle, until each has its total; the Delivered column ends at the totals, each row
     ''' reads Done, the Running label goes and the syringe ends empty at the last outlet.
     ''' </summary>
@@ -125,7 +125,7 @@ Public Class ParallelAdditionTests
     End Sub
 
     ''' <summary>
-    ''' E2: clicking a running row's Status cell pauses that outlet, which then gets no aliquot
+    ''' Clicking a running row's Status cell pauses that outlet, which then gets no aliquot
     ''' while the other goes on; a second click resumes it to its total.
     ''' </summary>
     <Fact>
@@ -153,7 +153,7 @@ Public Class ParallelAdditionTests
     End Sub
 
     ''' <summary>
-    ''' E3: End Experiment, clicked while a dose is moving, stops the run: no more aliquots, the
+    ''' End Experiment, clicked while a dose is moving, stops the run: no more aliquots, the
     ''' Running label goes and the syringe is emptied on the port given. Reset Experiment then
     ''' sets every row's port to B, clears volume, rate and status and zeroes the runtime.
     ''' </summary>

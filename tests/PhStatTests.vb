@@ -103,7 +103,7 @@ Public Class PhStatTests
     <Fact>
     Public Sub APHStatRunDosesAcidLogsItsRowsTakesNewValuesAndPausesResumesAndStops()
         Dim main As ObdeVan.frmMain = App.Form
-        Dim log As String = Path.Combine(Path.GetTempPath(), "h7-phstat-" & Guid.NewGuid.ToString("N") & ".csv")
+        Dim log As String = Path.Combine(Path.GetTempPath(), "phstat-" & Guid.NewGuid.ToString("N") & ".csv")
         Try
             SetpH(RunpH)
             SetUp("7.0", "2", main.rdoNonePump2)

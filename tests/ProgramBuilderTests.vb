@@ -1,7 +1,7 @@
 Imports System.IO.Ports
 
 ''' <summary>
-''' The Program Builder tab (jobs F1-F6) on the stand-in pump line: scripts built from the command
+''' The Program Builder tab on the stand-in pump line: scripts built from the command
 ''' list and run from the Start menu, the File menu's script files, the comments table, the If/Else
 ''' and outlet script commands, and remote control over a serial line.
 ''' </summary>
@@ -98,9 +98,8 @@ Public Class ProgramBuilderTests
         Answer("Enter the number Of seconds To delay.", "OK", "0.2")
         WaitForLines(7)
 
-        Dim script As String = UI(Function() main.rtbPBOutput.Text)
         Assert.Equal("Port(1, 2)" & vbLf & vbTab & "Loop(2)" & vbLf & vbTab & "    Withdraw(1, 0.1000)" & vbLf & vbTab & "Close_Loop(1)" & vbLf &
-                     "Port(1, 3)" & vbLf & "Dispense(1, 0.0500)" & vbLf & "Delay_Seconds(1, 0.2)" & vbLf, script)
+                     "Port(1, 3)" & vbLf & "Dispense(1, 0.0500)" & vbLf & "Delay_Seconds(1, 0.2)" & vbLf, UI(Function() main.rtbPBOutput.Text))
 
         ' Two passes of 0.1 ml in through port 2, then 0.05 ml out through port 3: 0.15 ml is left,
         ' so the run ends by asking where to empty the pump.

@@ -1,6 +1,6 @@
 
 ''' <summary>
-''' The User Suggested tab's reciprocating program (jobs H1-H2) on the stand-in pump line: a step
+''' The User Suggested tab's reciprocating program on the stand-in pump line: a step
 ''' table for modules 1 and 2, run for one pass with its Start button.
 ''' </summary>
 Public Class ReciprocatingTests

@@ -51,7 +51,7 @@ Public Class TemperatureControllerTests
         Return GetType(ObdeVan.frmMain).Assembly.GetType("ObdeVan.My.MySettings").GetProperty("Default", BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing)
     End Function
 
-    ' ---- J1, J2: find and close ----
+    ' ---- find and close ----
 
     <Fact>
     Public Sub FindShowsTheMeterAndCloseRemovesItKeepingItsName()
@@ -164,7 +164,7 @@ Public Class TemperatureControllerTests
         Assert.Equal("12345", controller.MySerialNumber)
     End Sub
 
-    ' ---- J5: setpoint edit on the meter ----
+    ' ---- setpoint edit on the meter ----
 
     <Fact>
     Public Sub TheMetersSquaresAndRedStarEditTheSetpoint()
@@ -212,7 +212,7 @@ Public Class TemperatureControllerTests
         End Try
     End Sub
 
-    ' ---- J4: log temperature ----
+    ' ---- log temperature ----
 
     <Fact>
     Public Sub LogTemperatureDataWritesSecondsAndTemperatureRows()
@@ -242,7 +242,7 @@ Public Class TemperatureControllerTests
         End Try
     End Sub
 
-    ' ---- C1: Multi-Reagent temperature steps ----
+    ' ---- Multi-Reagent temperature steps ----
 
     <Fact>
     Public Sub MultiReagentHeatsCoolsAndSetsTheTemperature()
@@ -281,7 +281,7 @@ Public Class TemperatureControllerTests
         End Try
     End Sub
 
-    ' ---- F: Program Builder temperature commands ----
+    ' ---- Program Builder temperature commands ----
 
     <Fact>
     Public Sub ProgramBuilderSetsTheSetpointAndPausesOnTheTemperature()
@@ -323,7 +323,7 @@ Public Class TemperatureControllerTests
         End Try
     End Sub
 
-    ' ---- J6: the ramp editor ----
+    ' ---- the ramp editor ----
 
     <Fact>
     Public Sub CreateRampEditsAndSavesTheRampShownAgainOnReopening()
@@ -376,8 +376,7 @@ Public Class TemperatureControllerTests
     Private Shared Function OpenRampEditor(meter As DigitalMeter) As ObdeVan.frmRamp
         WaitUntil(Function() UI(Function() meter.txbTemperature.ContextMenuStrip IsNot Nothing), 5, "the meter's menu")
         UI(Sub()
-               Dim item = meter.txbTemperature.ContextMenuStrip.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Create Ramp")
-               item.PerformClick()
+               meter.txbTemperature.ContextMenuStrip.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Create Ramp").PerformClick()
            End Sub)
         Dim ramp As ObdeVan.frmRamp = Nothing
         WaitUntil(Function()

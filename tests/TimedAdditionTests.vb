@@ -31,9 +31,8 @@ Public Class TimedAdditionTests
     End Sub
 
     Private Function Delivered() As Double
-        Dim text As String = UI(Function() main.txbTA_Delivered_ml.Text)
         Dim value As Double
-        Return If(Double.TryParse(text, value), value, -1)
+        Return If(Double.TryParse(UI(Function() main.txbTA_Delivered_ml.Text), value), value, -1)
     End Function
 
     Private Function Running() As Boolean
@@ -48,7 +47,7 @@ Public Class TimedAdditionTests
 
     <Fact>
     Public Sub SingleAdditionCountsUpToTheVolumeFlushesTheLineAndLogsItsProgress()
-        Dim logFile As String = Path.Combine(Path.GetTempPath, "h5b-timed-addition-log.csv")
+        Dim logFile As String = Path.Combine(Path.GetTempPath, "timed-addition-log.csv")
         If File.Exists(logFile) Then File.Delete(logFile)
         HomeBoth()
         SetUp("3", "60", "300", False, "1", "120")
