@@ -12,6 +12,10 @@ Partial Public Class frmMain
         'This subroutine handles the selection of a command chosen 
         'from the list of commands availabe in the Pump Builder.
 
+        ' Under Mono the list still holds the mouse capture here, so clicks on the prompts
+        ' below (input panel, output and input pickers) would come back as new MouseUps.
+        lsbPBInput.Capture = False
+
         Dim Cmd As String
         ' Holds the parsed volume for Dispense, Withdraw and DispenseAll. The temperature
         ' branches also reuse it to hold the entered temperature.
